@@ -1,0 +1,9 @@
+namespace ADEWrapper
+{
+    public class ADEVariable
+    {
+        public ADEVariable()
+        {
+        }
+    }
+}
