@@ -1,7 +1,6 @@
 Option Strict On
 
 Imports System.IO
-Imports System.Windows.Media.Media3D
 Imports System.Xml
 Imports System.Xml.Serialization
 

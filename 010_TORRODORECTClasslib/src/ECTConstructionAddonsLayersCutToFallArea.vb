@@ -22,7 +22,7 @@ Public Class ECTConstructionAddonsLayersCutToFallArea
     Public Property Name As String
     Public Property Count As Single
     Public Property BaseLengthOfShapeElement As Single
-    Public Property HeightOfShapeElement As ENUMCutToFallAreaType
+    Public Property HeightOfShapeElement As Single
     Public Property Slope As Single
     Public Property Thickness As Single
     Public Property SlopeInputType As ENUMCutToFallAreaType

@@ -6,12 +6,9 @@ Imports System.Xml.Serialization
 
 ''' <summary>
 ''' XML, file and clone support for an acoustic result add-on. The class declares no data members,
-''' so Serialize writes an empty root element. The Guid attribute repeats ClassId, and the two must
-''' stay identical.
+''' so Serialize writes an empty root element.
 ''' </summary>
 <Serializable()> _
-<Runtime.InteropServices.Guid("986D5B4D-EA9A-46D7-9E20-2FAC0BF0BA69")> _
-<Runtime.InteropServices.ClassInterface(Runtime.InteropServices.ClassInterfaceType.None)> _
 <ComClass(ECTConstructionResAddonsAcustic.ClassId, ECTConstructionResAddonsAcustic.InterfaceId, ECTConstructionResAddonsAcustic.EventsId)> _
 Public Class ECTConstructionResAddonsAcustic
 

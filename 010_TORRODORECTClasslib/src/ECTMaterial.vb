@@ -5,13 +5,11 @@ Imports System.Xml
 Imports System.Xml.Serialization
 
 ''' <summary>
-''' A material with identity, group, timestamps and its add-on tree. The Guid attribute repeats
-''' ClassId, and the two must stay identical. Clone copies field values only, so original and copy
+''' A material with identity, group, timestamps and its add-on tree.
+''' Clone copies field values only, so original and copy
 ''' share one Addons object and keep the same UniqueID.
 ''' </summary>
 <Serializable()> _
-<Runtime.InteropServices.Guid("57472775-5437-4FED-846A-42EEF9193AC5")> _
-<Runtime.InteropServices.ClassInterface(Runtime.InteropServices.ClassInterfaceType.None)> _
 <ComClass(ECTMaterial.ClassId, ECTMaterial.InterfaceId, ECTMaterial.EventsId)> _
 Public Class ECTMaterial
 

@@ -5,13 +5,11 @@ Imports System.Xml
 Imports System.Xml.Serialization
 
 ''' <summary>
-''' Container for a material's add-on groups and lists. The Guid attribute repeats ClassId, and the
-''' two must stay identical. Clone copies references only, so original and copy share every nested
+''' Container for a material's add-on groups and lists.
+''' Clone copies references only, so original and copy share every nested
 ''' object and both arrays.
 ''' </summary>
 <Serializable()> _
-<Runtime.InteropServices.Guid("1BC44794-0750-45CE-A56B-26951B26A826")> _
-<Runtime.InteropServices.ClassInterface(Runtime.InteropServices.ClassInterfaceType.None)> _
 <ComClass(ECTMaterialAddons.ClassId, ECTMaterialAddons.InterfaceId, ECTMaterialAddons.EventsId)> _
 Public Class ECTMaterialAddons
 

@@ -5,13 +5,11 @@ Imports System.Xml
 Imports System.Xml.Serialization
 
 ''' <summary>
-''' Root of a material set. Its XML holds the materials under Item. The Guid attribute repeats
-''' ClassId, and the two must stay identical. Clone copies only the reference to the Item array, so
+''' Root of a material set. Its XML holds the materials under Item.
+''' Clone copies only the reference to the Item array, so
 ''' original and copy share the same ECTMaterial objects.
 ''' </summary>
 <Serializable()> _
-<Runtime.InteropServices.Guid("4E915F6A-366D-4FE2-8B24-9CEAEFB33D97")> _
-<Runtime.InteropServices.ClassInterface(Runtime.InteropServices.ClassInterfaceType.None)> _
 <ComClass(ECTMaterials.ClassId, ECTMaterials.InterfaceId, ECTMaterials.EventsId)> _
 Public Class ECTMaterials
 

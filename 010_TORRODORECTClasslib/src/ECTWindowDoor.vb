@@ -4,7 +4,6 @@ Imports System.ComponentModel
 Imports System.Xml.Serialization
 
 Imports System.Windows.Threading
-Imports System.Windows.Media.Media3D
 Imports TORRODOR.ECTClasslib.GlobalsMaterials
 Imports TORRODOR.Utilities
 

@@ -7,11 +7,10 @@ Imports System.Runtime.InteropServices
 ''' A reference from a zone to one geometry unit by its unique ID. It holds no geometry itself.
 ''' </summary>
 <Serializable()> _
-<Guid("E449C25E-C191-44DF-91FB-AA7CFE08D95A")> _
 <ComClass("E449C25E-C191-44DF-91FB-AA7CFE08D95A", "FD4C02B5-B7A5-41EE-9DDE-86500BB5AC33", "6AE6D82A-51BC-461C-BA17-AB20E53967C3")> _
 Public Class ECTZoneAssignedECTGeometryUnit
     ''' <summary>
-    ''' This ID also appears in the Guid attribute and as the first ComClass argument, so all three
+    ''' This ID also appears as the first ComClass argument, so both
     ''' must change together.
     ''' </summary>
     Public Const ClassId As String = "E449C25E-C191-44DF-91FB-AA7CFE08D95A"

@@ -7,11 +7,10 @@ Imports System.Runtime.InteropServices
 ''' The zone list as a whole. One XML document or file holds every ECTZone in Item.
 ''' </summary>
 <Serializable()> _
-<Guid("C6DAD11A-CA67-4CA5-90F1-FAF016C34C99")> _
 <ComClass("C6DAD11A-CA67-4CA5-90F1-FAF016C34C99", "615E9727-3381-4965-953D-BF839AA85554", "8BD01A66-F578-403F-A59D-0325A11E13CF")> _
 Public Class ECTZones
     ''' <summary>
-    ''' The Guid attribute and ComClass both use this class ID, so keep all three in step.
+    ''' ComClass uses this class ID, so keep both in step.
     ''' </summary>
     Public Const ClassId As String = "C6DAD11A-CA67-4CA5-90F1-FAF016C34C99"
     Public Const InterfaceId As String = "615E9727-3381-4965-953D-BF839AA85554"

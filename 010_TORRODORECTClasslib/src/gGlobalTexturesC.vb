@@ -81,10 +81,25 @@ Public Class gGlobalTexturesC
         Private Const TextureINI_VERSION As Short = 1
 
         ''' <summary>
-        ''' With the Ansi alias, strings are marshalled as ANSI, so paths and values outside the
-        ''' system code page may not survive.
+        ''' Reads one key of one section of an INI file (names ignore case; the first match wins) into
+        ''' the start of lpReturnedString, at most nSize - 1 characters, and returns how many it wrote.
         ''' </summary>
-        Private Declare Ansi Function GetPrivateProfileString Lib "kernel32" Alias "GetPrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
+        Private Function GetPrivateProfileString(ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByRef lpReturnedString As String, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
+            Dim mSection As String = ""
+            Dim mValue As String = lpDefault
+            For Each mLine As String In File.ReadAllLines(lpFileName, Text.Encoding.Default)
+                mLine = mLine.Trim()
+                If mLine.StartsWith("[") And mLine.EndsWith("]") Then
+                    mSection = mLine.Substring(1, mLine.Length - 2).Trim()
+                ElseIf mLine.Contains("=") AndAlso String.Compare(mSection, lpApplicationName, True) = 0 AndAlso String.Compare(mLine.Substring(0, mLine.IndexOf("=")).Trim(), lpKeyName, True) = 0 Then
+                    mValue = mLine.Substring(mLine.IndexOf("=") + 1).Trim()
+                    Exit For
+                End If
+            Next
+            mValue = Left(mValue, nSize - 1)
+            lpReturnedString = mValue & Mid(lpReturnedString, Len(mValue) + 1)
+            Return Len(mValue)
+        End Function
 
         ''' <summary>
         ''' Reads [System] Name and DisplayName, then the sections "Texture 1", "Texture 2" and so
@@ -327,8 +342,6 @@ Public Class gGlobalTexturesC
         Else
             '2nd: use a legacy Texture File
             pOutTextureRenderType = gGlobalTextureRenderTypeENUM.gGlobalTextureRenderTypFillWithColor
-            Dim mFillColor As Windows.Media.Color
-            mFillColor = Windows.Media.Colors.Cyan
             ' The out value is a file path here. GetGeometryModel3DFromTetragon decides by
             ' IsNumeric on this value, not by the render type, so it loads the path as an image.
             pOutMusterFile = legacyTexturesPath & "\" & pTextureName
