@@ -18,12 +18,12 @@ namespace EcotechWriter
         private NumberFormatInfo mFormat;
         private XmlDocument     mEcoDoc;
 
-        private Globals _globals;
+        private NorriRio.Globals _globals;
 
         //---------------------------------------------------------------------------
         // Konstruktor
         //---------------------------------------------------------------------------
-        public EcotechWriter(string fileName, Globals glob)
+        public EcotechWriter(string fileName, NorriRio.Globals glob)
         {
             _globals = glob;
             mFileName = fileName;

@@ -15,9 +15,9 @@ namespace Geometry
     /// </summary>
     public class SimpleGeometry
     {
-        private Globals _globals;
+        private NorriRio.Globals _globals;
 
-        public SimpleGeometry(Globals glob)
+        public SimpleGeometry(NorriRio.Globals glob)
         {
             _globals = glob;
         }
