@@ -73,7 +73,7 @@ Public Property mode() As DebugModeEnum
             If (NewValue = DebugModeEnum.DebugModeFile) Then
                 NewDir = Space(512)
                 NewDir = Left(NewDir, MAX_PATH)
-                NewDir = "c:\"
+                NewDir = IO.Path.GetTempPath()
                 Me.fh = FreeFile()
                 ' ":" and "/" from the culture-formatted date and time are replaced with "_"
                 ' because Windows file names cannot contain them.

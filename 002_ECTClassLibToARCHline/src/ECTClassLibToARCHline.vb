@@ -81,7 +81,7 @@ Public Module ECTClassLibToARCHline
             lDescriptionConstructionLayers = lDescriptionConstructionLayers _
             & IIf(lDescriptionConstructionLayers = "", "", vbCr) _
             & lDescriptionLayerMaterial
-            lArchlineNrOflayers = lECTConstructionAddonsLayer.Thickness
+            lArchlineNrOflayers += lECTConstructionAddonsLayer.Thickness
         Next
 
         'create xml output
