@@ -17,6 +17,10 @@ namespace ADEWrapper
         private string _Formula="";
         private string _Result="";
 
+        internal ADETriRect()
+        {
+        }
+
         public ADETriRect(string XML)
         {
             StringReader sr = new StringReader(XML);
@@ -161,8 +165,9 @@ namespace ADEWrapper
                     break;
                 case ADETriRectAreaType.ADETriRectCircuarSegment:
                     Formula = "(a*(h-r)+s*r)/2";
+                    double h = _c * (1 - System.Math.Cos(_a / _c / 2)); // height of the segment: a = arc, b = chord, c = radius
                     Result = string.Format(nfi, "({1:n} * ({3:n} - {2:n}) + {0:n} * {2:n}) / 2 = {4:n}" , _a / scale, 
-			    _b / scale, _c / scale, 0.0/scale, _Area/scale/scale);
+			    _b / scale, _c / scale, h/scale, _Area/scale/scale);
                     break;
             }
         }

@@ -195,7 +195,7 @@ public double GetLength()
             len = Module1.pg(_p1, _p2);
             break;
         case ADEVirPrimType.ADECircArc:
-            len = (_b - _a) * (_r * Math.PI) / 360;
+            len = _b * _r * Math.PI / 180;
             break;
     }
 
@@ -217,11 +217,11 @@ public bool IsPointOnPrim(ADEPoint p)
        (Module1.pg(_p2,p) <= Module1.pg(_p1,_p2)));
     break;    
   case ADEVirPrimType.ADECircArc:
-      if (Module1.pg(_p1,p) - _r < 0.0001){
+      if (Math.Abs(Module1.pg(_p1,p) - _r) < 0.0001){
       double testPointAngle = Module1.ph(_p1,p);
       double arcEndAngle = _b + _a;
       if (arcEndAngle >= 360){ //arcs that cross 360 angular position
-       result = ((testPointAngle > _a) || (testPointAngle < 360 - arcEndAngle));
+       result = ((testPointAngle > _a) || (testPointAngle < arcEndAngle - 360));
       }else{
        result = ((testPointAngle > _a) && (testPointAngle < arcEndAngle));
       }
