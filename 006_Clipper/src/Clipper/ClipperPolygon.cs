@@ -78,7 +78,7 @@ namespace Clipper
                 for (int j = startIndex; j < startIndex + (int)origprof.PrimsPerLoop[i]; j++)
                 {
                     ADEVirPrim prim = (ADEVirPrim)origprof.Prims[j];
-                    if (prim.PrimType != ADEVirPrimType.VirPrimLine)
+                    if (prim.PrimType != ADEVirPrimType.ADELine)
                     {
                         throw new Exception("only lines are implemented");
                     }
@@ -197,7 +197,7 @@ namespace Clipper
                                 poly.AddRange(Clipper.BuildArc(center, startAngle + endAngle, startAngle, arcRadius));
                             }
                             break;
-                        case (int)ADEVirPrimType.VirPrimLine: //Line 2 Points
+                        case (int)ADEVirPrimType.ADELine: //Line 2 Points
                             IntPoint p2 = IntPointFromXML(ALPrimIt.Current.SelectSingleNode("EndPoint").OuterXml);
                             poly.Add(p2);
                             break;
@@ -441,11 +441,11 @@ namespace Clipper
                     {
                         //apply matrix
                         Point3DCollection col = new Point3DCollection();
-                        Point3D vertex = new Point3D(((Poly2Tri.Point2D)tri.Points[0]).X, ((Poly2Tri.Point2D)tri.Points[0]).Y, 0);
+                        Point3D vertex = new Point3D(tri.Points[0].X, tri.Points[0].Y, 0);
                         col.Add(matrix.Transform(vertex));
-                        vertex = new Point3D(((Poly2Tri.Point2D)tri.Points[1]).X, ((Poly2Tri.Point2D)tri.Points[1]).Y, 0);
+                        vertex = new Point3D(tri.Points[1].X, tri.Points[1].Y, 0);
                         col.Add(matrix.Transform(vertex));
-                        vertex = new Point3D(((Poly2Tri.Point2D)tri.Points[2]).X, ((Poly2Tri.Point2D)tri.Points[2]).Y, 0);
+                        vertex = new Point3D(tri.Points[2].X, tri.Points[2].Y, 0);
                         col.Add(matrix.Transform(vertex));
                         triangulateList.Add(col);
                     }
@@ -521,8 +521,8 @@ namespace Clipper
                     double x = oldX * cosT + oldY * sinT;
                     double y = (-oldX) * sinT + oldY * cosT;
 
-                    p.X = (long)x;
-                    p.Y = (long)y;
+                    p.X = (long)Math.Round(x);
+                    p.Y = (long)Math.Round(y);
                 }
             }
 
@@ -686,7 +686,7 @@ namespace Clipper
                         }
                         else
                         {
-                            poly.AddRange(PolyToPolygonPoints(_polyPoly[i]), Point2DList.WindingOrderType.CCW);
+                            poly.AddPoints(PolyToPolygonPoints(_polyPoly[i]));
                         }
                     }
                 }
