@@ -1,0 +1,189 @@
+using System;
+using System.Windows.Media.Media3D;
+using Xunit;
+
+namespace ADEWrapper.Tests
+{
+    public class ProfileTests
+    {
+        [Fact]
+        public void ProfileFromXmlWithArcHasExtentsLinesAndArcLength()
+        {
+            ADEProfile profile = new ADEProfile(Profiles.ArchXml);
+
+            Assert.True(profile.hasRoundParts);
+            Assert.Equal(0, profile.Left, 6);
+            Assert.Equal(4000, profile.Right, 6);
+            Assert.Equal(0, profile.Bottom, 6);
+            Assert.Equal(4000, profile.Top, 6);
+            Assert.Equal(Math.PI * 2000, profile.GetLongestPart(), 6);
+
+            ADEProfile lines = profile.ToLines(360);
+            Assert.Equal(1, lines.LoopCount);
+            Assert.Equal(3 + 180, lines.PrimCount);
+            Assert.False(lines.hasRoundParts);
+            ADEVirPrim last = (ADEVirPrim)lines.Prims[0];
+            for (int i = 1; i < lines.PrimCount; i++)
+            {
+                ADEVirPrim line = (ADEVirPrim)lines.Prims[i];
+                Assert.Equal(ADEVirPrimType.ADELine, line.PrimType);
+                Assert.Equal(last.p2.X, line.p1.X, 6);
+                Assert.Equal(last.p2.Y, line.p1.Y, 6);
+                last = line;
+            }
+        }
+
+        [Fact]
+        public void ArcListedAgainstTheLoopIsTurnedWhenMadeLines()
+        {
+            // same arch, but the loop runs clockwise: the arc (stored counter-clockwise) is walked from its end
+            string xml = "<Profile Perimeter=\"0\" Area=\"0\"><Loops Count=\"1\"><Loop Count=\"4\">" +
+                "<VirPrim Kind=\"2\"><StartPoint x=\"0\" y=\"0\"/><EndPoint x=\"0\" y=\"2000\"/></VirPrim>" +
+                "<VirPrim Kind=\"5\" Radius=\"2000\" StartAngle=\"0\" EndAngle=\"180\"><CenterPoint x=\"2000\" y=\"2000\"/></VirPrim>" +
+                "<VirPrim Kind=\"2\"><StartPoint x=\"4000\" y=\"2000\"/><EndPoint x=\"4000\" y=\"0\"/></VirPrim>" +
+                "<VirPrim Kind=\"2\"><StartPoint x=\"4000\" y=\"0\"/><EndPoint x=\"0\" y=\"0\"/></VirPrim>" +
+                "</Loop></Loops></Profile>";
+            ADEProfile lines = new ADEProfile(xml).ToLines(360);
+
+            ADEVirPrim firstArcLine = (ADEVirPrim)lines.Prims[1];
+            Assert.Equal(0, firstArcLine.p1.X, 6);
+            Assert.Equal(2000, firstArcLine.p1.Y, 6);
+            ADEVirPrim lastArcLine = (ADEVirPrim)lines.Prims[180];
+            Assert.Equal(4000, lastArcLine.p2.X, 6);
+            Assert.Equal(2000, lastArcLine.p2.Y, 6);
+        }
+
+        [Fact]
+        public void PointOnArcMustLieOnTheCircleWithinTheSweep()
+        {
+            ADEVirPrim arc = new ADEVirPrim();
+            arc.CreateCircArc(0, 0, 100, 300, 120); // 300 deg .. 60 deg across 0
+
+            Assert.True(arc.IsPointOnPrim(new ADEPoint(100, 0)));
+            Assert.True(arc.IsPointOnPrim(new ADEPoint(50, 50 * Math.Sqrt(3) - 1e-9)));
+            Assert.False(arc.IsPointOnPrim(new ADEPoint(50, 0)));      // inside the circle
+            Assert.False(arc.IsPointOnPrim(new ADEPoint(-100, 0)));    // on the circle, outside the sweep
+            Assert.Equal(100 * Math.PI * 120 / 180, arc.GetLength(), 6);
+        }
+
+        [Fact]
+        public void TriRectsOfAnLShapedProfile()
+        {
+            ADEProfile profile = Profiles.Polygon(new double[] { 0, 0, 6000, 0, 6000, 2000, 2000, 2000, 2000, 5000, 0, 5000 });
+
+            ADEProfile saved = new ADEProfile(profile.ToXML(Profiles.Nfi, true));
+
+            Assert.Equal(2, saved.TriRects.Count);
+            ADETriRect bottom = (ADETriRect)saved.TriRects[0];
+            ADETriRect top = (ADETriRect)saved.TriRects[1];
+            Assert.Equal(ADETriRectAreaType.ADETriRectRectangle, bottom.aType);
+            Assert.Equal(12e6, bottom.Area, 3);
+            Assert.Equal(6e6, top.Area, 3);
+            bottom.CalculateFormula(Profiles.Nfi, 1000);
+            Assert.Equal("a*b", bottom.Formula);
+            Assert.Equal("6.00 * 2.00 = 12.00", bottom.Result);
+            Assert.Equal(2000, top.Profile.Right - top.Profile.Left, 6);
+        }
+
+        [Fact]
+        public void TriRectsOfGableHoleAndArcAddUpToTheArea()
+        {
+            // wall 8000 x 3000 with a gable up to 5000 and a window hole
+            ADEProfile gable = Profiles.Polygon(new double[] { 0, 0, 8000, 0, 8000, 3000, 4000, 5000, 0, 3000 }, Profiles.Rect(1000, 1000, 2000, 2000));
+            gable.ToXML(Profiles.Nfi, true);
+            Assert.Equal(8000 * 3000 + 8000 * 2000 / 2 - 1000 * 1000, Profiles.SumOfAreas(gable.TriRects), 3);
+            Assert.Contains(gable.TriRects.ToArray(), t => ((ADETriRect)t).aType == ADETriRectAreaType.ADETriRectRightTriangle);
+
+            ADEProfile arch = new ADEProfile(Profiles.ArchXml);
+            arch.ToXML(Profiles.Nfi, true);
+            Assert.Equal(8e6 + Math.PI * 2000 * 2000 / 2, Profiles.SumOfAreas(arch.TriRects), 3);
+            ADETriRect segment = (ADETriRect)arch.TriRects[1];
+            Assert.Equal(ADETriRectAreaType.ADETriRectCircuarSegment, segment.aType);
+            segment.CalculateFormula(Profiles.Nfi, 1000);
+            Assert.Equal("(4.00 * (2.00 - 2.00) + 6.28 * 2.00) / 2 = 6.28", segment.Result);
+        }
+
+        [Fact]
+        public void ConcaveArcTakesItsSegmentOff()
+        {
+            // 4000 x 4000 square whose top is bent inwards by a half circle of radius 2000
+            string xml = "<Profile Perimeter=\"0\" Area=\"0\"><Loops Count=\"1\"><Loop Count=\"4\">" +
+                "<VirPrim Kind=\"2\"><StartPoint x=\"0\" y=\"0\"/><EndPoint x=\"4000\" y=\"0\"/></VirPrim>" +
+                "<VirPrim Kind=\"2\"><StartPoint x=\"4000\" y=\"0\"/><EndPoint x=\"4000\" y=\"4000\"/></VirPrim>" +
+                "<VirPrim Kind=\"5\" Radius=\"2000\" StartAngle=\"180\" EndAngle=\"180\"><CenterPoint x=\"2000\" y=\"4000\"/></VirPrim>" +
+                "<VirPrim Kind=\"2\"><StartPoint x=\"0\" y=\"4000\"/><EndPoint x=\"0\" y=\"0\"/></VirPrim>" +
+                "</Loop></Loops></Profile>";
+            ADEProfile profile = new ADEProfile(xml);
+            profile.ToXML(Profiles.Nfi, true);
+            Assert.Equal(16e6 - Math.PI * 2000 * 2000 / 2, Profiles.SumOfAreas(profile.TriRects), 3);
+        }
+
+        [Fact]
+        public void BooleanOperationsOfProfiles()
+        {
+            ADEProfile a = Profiles.Polygon(Profiles.Rect(0, 0, 100, 100));
+            ADEProfile b = Profiles.Polygon(Profiles.Rect(50, 50, 150, 150));
+
+            ADEProfile intersection = a.Intersect(b);
+            Assert.Equal(1, intersection.LoopCount);
+            Assert.Equal(50, intersection.Left, 6);
+            Assert.Equal(100, intersection.Top, 6);
+            Assert.Equal(0, a.Intersect(Profiles.Polygon(Profiles.Rect(200, 200, 300, 300))).LoopCount);
+            Assert.Equal(150, a.Union(b).Right, 6);
+            Assert.Equal(6, a.Difference(b).PrimCount);
+            Assert.Equal(2, a.BoolOperation(b, ProfileBoolOpType.BoolSlice).LoopCount);
+
+            Assert.True(a.IsPointInside(new ADEPoint(10, 10)));
+            Assert.False(a.IsPointInside(new ADEPoint(120, 10)));
+        }
+
+        [Fact]
+        public void SplitToMultiKeepsHolesWithTheirShell()
+        {
+            ADEProfile profile = Profiles.Polygon(Profiles.Rect(0, 0, 1000, 1000), Profiles.Rect(2000, 0, 3000, 1000), Profiles.Rect(100, 100, 200, 200));
+
+            var parts = profile.SplitToMulti(false);
+
+            Assert.Equal(2, parts.Count);
+            Assert.Equal(2, ((ADEProfile)parts[0]).LoopCount);
+            Assert.Equal(4, ((ADEProfile)parts[1]).PrimCount);
+            Assert.Equal(2000, ((ADEVirPrim)((ADEProfile)parts[1]).Prims[0]).p1.X, 6);
+        }
+
+        [Fact]
+        public void FrontalProfileOfAWallGoesBackToTheWall()
+        {
+            ADEProfile wall = Profiles.Polygon(Profiles.Rect(0, 0, 5000, 2500));
+            Vector3D normal = new Vector3D(0, -1, 0);
+            Vector3D along = new Vector3D(1, 0, 0);
+            Point3D reference = new Point3D(1000, 0, 0);
+
+            ADEProfile frontal = wall.GetFrontalProfile(normal, along, reference, 90);
+            frontal.CalcExtents();
+            Assert.Equal(1000, frontal.Left, 6);
+            Assert.Equal(6000, frontal.Right, 6);
+            Assert.Equal(2500, frontal.Top - frontal.Bottom, 6);
+
+            ADEProfile back = frontal.GetRealProfileFromFrontal(normal, along, reference, -90);
+            for (int i = 0; i < 4; i++)
+            {
+                Assert.Equal(((ADEVirPrim)wall.Prims[i]).p1.X, ((ADEVirPrim)back.Prims[i]).p1.X, 6);
+                Assert.Equal(((ADEVirPrim)wall.Prims[i]).p1.Y, ((ADEVirPrim)back.Prims[i]).p1.Y, 6);
+            }
+        }
+
+        [Fact]
+        public void TopProfileOfARoofFace()
+        {
+            // roof face rising 45 degrees towards +y from the eave at y = 1000, z = 3000
+            double s = Math.Sqrt(0.5);
+            ADEProfile face = Profiles.Polygon(Profiles.Rect(0, 0, 4000, 2000 / s));
+            ADEProfile top = face.GetTopProfile(new Vector3D(0, -s, s), new Vector3D(1, 0, 0), new Point3D(0, 1000, 3000));
+
+            Assert.Equal(0, top.Left, 6);
+            Assert.Equal(4000, top.Right, 6);
+            Assert.Equal(1000, top.Bottom, 6);
+            Assert.Equal(3000, top.Top, 6);
+        }
+    }
+}

@@ -1,0 +1,132 @@
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.Windows.Media.Media3D;
+using ADEWrapper;
+using Xunit;
+
+namespace Clipper.Tests
+{
+    public class ClipperPolygonTests
+    {
+        // 4000 x 2000 rectangle whose top is a half circle (centre 2000,2000, radius 2000), as the host exports it
+        private const string ArchXml =
+            "<Profile Perimeter=\"0\" Area=\"0\"><Loops Count=\"1\"><Loop Count=\"4\">" +
+            "<VirPrim Kind=\"2\"><StartPoint x=\"0\" y=\"0\"/><EndPoint x=\"4000\" y=\"0\"/></VirPrim>" +
+            "<VirPrim Kind=\"2\"><StartPoint x=\"4000\" y=\"0\"/><EndPoint x=\"4000\" y=\"2000\"/></VirPrim>" +
+            "<VirPrim Kind=\"5\" Radius=\"2000\" StartAngle=\"0\" EndAngle=\"180\"><CenterPoint x=\"2000\" y=\"2000\"/></VirPrim>" +
+            "<VirPrim Kind=\"2\"><StartPoint x=\"0\" y=\"2000\"/><EndPoint x=\"0\" y=\"0\"/></VirPrim>" +
+            "</Loop></Loops></Profile>";
+
+        private const double ArchArea = 4000 * 2000 + Math.PI * 2000 * 2000 / 2;
+
+        [Fact]
+        public void AreaOfAProfileWithArcFromXmlAndFromADEProfile()
+        {
+            ClipperPolygon fromProfile = new ClipperPolygon(new ADEProfile(ArchXml));
+            ClipperPolygon fromXml = new ClipperPolygon(ArchXml, "Profile");
+
+            Assert.Equal(ArchArea, fromProfile.Area, ArchArea * 1e-4);
+            Assert.Equal(ArchArea, fromXml.Area, ArchArea * 1e-4);
+            Assert.Equal(4000, fromXml.Extents.top);
+            Assert.Equal(4000, fromProfile.Extents.right);
+
+            ClipperPolygon stored = new ClipperPolygon(fromProfile.ToXML());
+            Assert.Equal(fromProfile.Area, stored.Area, 6);
+            Assert.Equal(fromProfile.Area, new ClipperPolygon(fromProfile.ToADEProfile()).Area, ArchArea * 1e-6);
+        }
+
+        [Fact]
+        public void IntersectUnionDifferenceAndOffsetOfTwoRectangles()
+        {
+            ClipperPolygon a = new ClipperPolygon(0, 100, 100, 0);
+            ClipperPolygon b = new ClipperPolygon(50, 150, 150, 50);
+
+            Assert.Equal(2500, a.Intersect(b).Area, 6);
+            Assert.Equal(17500, a.Union(b).Area, 6);
+            Assert.Equal(7500, a.Difference(b).Area, 6);
+            Assert.True(a.IsInside(new ClipperPolygon(10.0, 10.0)));
+            Assert.False(a.IsInside(new ClipperPolygon(120.0, 10.0)));
+            Assert.Equal(0, a.Intersect(new ClipperPolygon(200, 300, 300, 200)).PolyCount);
+
+            ClipperPolygon grown = a.CreateOffset(10);
+            Assert.Equal(120 * 120, grown.Area, 6);
+            Assert.Equal(-10, grown.Extents.left);
+            Assert.Equal(80 * 80, a.CreateOffset(-10).Area, 6);
+
+            ClipperPolygon withHole = a.Difference(new ClipperPolygon(40, 60, 60, 40));
+            Assert.Equal(2, withHole.PolyCount);
+            Assert.Equal(10000 - 400, withHole.Area, 6);
+            Assert.Equal(400 + 80, withHole.GetCircumference(), 6);
+            Assert.Single(withHole.SplitMultiplePolygons());
+        }
+
+        [Fact]
+        public void BooleanOperationWithSeveralClipPolygons()
+        {
+            ClipperPolygon floor = new ClipperPolygon(0, 100, 100, 0);
+            List<ClipperPolygon> rooms = new List<ClipperPolygon> { new ClipperPolygon(0, 50, 100, 0), new ClipperPolygon(50, 100, 50, 0) };
+
+            Assert.Equal(7500, floor.BooleanOperation(rooms, ClipType.ctIntersection).Area, 6);
+            Assert.Equal(2500, floor.BooleanOperation(rooms, ClipType.ctDifference).Area, 6);
+        }
+
+        [Fact]
+        public void TriangulatingASquareWithAHoleKeepsItsArea()
+        {
+            ClipperPolygon square = new ClipperPolygon(0, 10, 10, 0).Difference(new ClipperPolygon(4, 6, 6, 4));
+
+            // in the plane z = 5: x along (1,0,0), y along normal x plane vector
+            ArrayList triangles = square.Triangulate(new Vector3D(0, 0, 1), new Vector3D(1, 0, 0), new Point3D(0, 0, 5));
+
+            Assert.Equal(8, triangles.Count);
+            double area = 0;
+            foreach (Point3DCollection t in triangles)
+            {
+                Assert.Equal(3, t.Count);
+                foreach (Point3D p in t)
+                    Assert.Equal(5, p.Z, 9);
+                area += Math.Abs((t[1].X - t[0].X) * (t[2].Y - t[0].Y) - (t[2].X - t[0].X) * (t[1].Y - t[0].Y)) / 2;
+            }
+            Assert.Equal(96, area, 6);
+        }
+
+        [Fact]
+        public void RotateTranslateAndMirrorKeepTheShape()
+        {
+            ClipperPolygon rect = new ClipperPolygon(0, 10, 4, 0);
+
+            rect.Rotate(90, 5, 2);
+            Assert.Equal(40, rect.Area, 9);
+            Assert.Equal(-3, rect.Extents.bottom);
+            Assert.Equal(7, rect.Extents.right);
+
+            rect.Translate(5, 20);
+            Assert.Equal(17, rect.Extents.bottom);
+            Assert.Equal(8, rect.Extents.left);
+
+            ClipperPolygon l = new ClipperPolygon(new List<IntPoint> {
+                new IntPoint(0, 0), new IntPoint(1000, 0), new IntPoint(1000, 200), new IntPoint(200, 200), new IntPoint(200, 600), new IntPoint(0, 600) });
+            l.Mirror(true);
+            Assert.Equal(10 * 2 + 2 * 4, l.Area, 9);
+            Assert.True(l.IsInside(new ClipperPolygon(9.0, 5.0)));
+            Assert.False(l.IsInside(new ClipperPolygon(1.0, 5.0)));
+        }
+
+        [Fact]
+        public void FrontalPolygonGoesBackToItsPlane()
+        {
+            ClipperPolygon wall = new ClipperPolygon(0, 5000, 2500, 0);
+            Vector3D normal = new Vector3D(0, -1, 0);
+            Vector3D along = new Vector3D(1, 0, 0);
+            Point3D reference = new Point3D(1000, 0, 0);
+
+            ClipperPolygon frontal = wall.GetFrontalPolygon(normal, along, reference, 90);
+            Assert.Equal(1000, frontal.Extents.left);
+            Assert.Equal(wall.Area, frontal.Area, 6);
+
+            ClipperPolygon back = frontal.GetFlatPolygonFromFrontal(normal, along, reference, -90);
+            Assert.Equal(wall.Area, back.Intersect(wall).Area, 6);
+        }
+    }
+}
