@@ -162,6 +162,7 @@ namespace NorriRio
                 {
                     ClipperPolygon poly = new ClipperPolygon(row.GeoPropertiesRow.Polygon);
                     newPath.AddPath(poly.ToGraphicsPath(), false);
+                    _geoData.GeoProperties.RemoveGeoPropertiesRow(row.GeoPropertiesRow);
                 }
                 pbPreview.Image = _globals.Get2DGraphicsBitmap(pbPreview.Width, pbPreview.Height, altPath, GetExistingWindows(areaRow), newPath);
             }

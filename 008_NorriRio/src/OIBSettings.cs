@@ -1,4 +1,3 @@
-using Globals;
 using System;
 using System.Windows.Forms;
 
@@ -6,8 +5,8 @@ namespace NorriRio
 {
     public partial class OIBSettings : ComponentFactory.Krypton.Toolkit.KryptonForm
     {
-        Globals.Globals _globals;
-        public OIBSettings(Globals.Globals globs)
+        Globals _globals;
+        public OIBSettings(Globals globs)
         {
             _globals = globs;
             InitializeComponent();
@@ -17,7 +16,8 @@ namespace NorriRio
             {
                 cbCountry.Items.Add(country);
             }
-            cbCountry.SelectedIndex = 0;
+            if (cbCountry.Items.Count > 0)
+                cbCountry.SelectedIndex = 0;
             tbBuildingYear.Text = _globals.AppSettings.EcoTech_LU_BuildingYear;
             cbBuildingType.Text = _globals.AppSettings.EcoTech_LU_BuildingType;
             cbConstructionType.Text = _globals.AppSettings.EcoTech_LU_ConstructionType;
@@ -55,7 +55,8 @@ namespace NorriRio
             {
                 cb.Items.Add(xPath.Current.Value);
             }
-            cb.SelectedIndex = 0;
+            if (cb.Items.Count > 0)
+                cb.SelectedIndex = 0;
         }
 
         private void btOK_Click(object sender, EventArgs e)

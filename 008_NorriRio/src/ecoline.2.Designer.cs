@@ -2,11 +2,6 @@ namespace NorriRio
 {
     partial class ecoline
     {
-        /// <summary>
-        /// Erforderliche Designervariable.
-        /// </summary>
-        private System.ComponentModel.IContainer components = null;
-
 
         /// <summary>
         /// Erforderliche Methode für die Designerunterstützung.

@@ -1,15 +1,10 @@
-using ARCHLine_Reader;
 using ClipperWrapper;
 using ComponentFactory.Krypton.Toolkit;
-using GeoEventLog;
 using GeoModel3D;
 using GeometryDB;
-using GLEcoLine;
 using System;
 using System.Drawing;
 using System.Windows.Forms;
-using WBSAddon;
-using WBSAddon.BaksForm;
 
 namespace NorriRio{
 public partial class ecoline : KryptonForm{

@@ -8,7 +8,6 @@ using ComponentFactory.Krypton.Docking;
 using ComponentFactory.Krypton.Toolkit;
 using ComponentFactory.Krypton.Workspace;
 using ADEWrapper;
-using ECTCatalogueCntrl;
 using System.Drawing.Drawing2D;
 using GeometryDB;
 
@@ -550,7 +549,7 @@ namespace NorriRio
         UpdateSingleActualMapping(opening);
       }
 
-      for (int i = geoData.GeoProperties.Count - 1; i > 0; i--)
+      for (int i = geoData.GeoProperties.Count - 1; i >= 0; i--)
       {
         GeometryDataSet.GeoPropertiesRow pRow = geoData.GeoProperties[i];
         GeometryDataSet.AreasRow[] areas = pRow.GetAreasRows();

@@ -314,7 +314,7 @@ namespace NorriRio
                     {
                     area.GeoPropertiesRow.Deleted = true;
                     }
-                if (Math.Round( area.BruttoArea * 1000 * 1000, 2 ) < 0.01)
+                if (Math.Round( area.BruttoArea / 1000 / 1000, 2 ) < 0.01)
                     {
                     geoData.RecursiveDeleteDataRow( area );
                     }
@@ -323,7 +323,7 @@ namespace NorriRio
 
         private bool StartOnlyActivatedCommand()
             {
-            if (_globals.IsDemoProject( geoData.Projects[0].ProjectType ))
+            if (geoData.Projects.Count > 0 && _globals.IsDemoProject( geoData.Projects[0].ProjectType ))
                 {
                 KryptonMessageBox.Show( Resources.Msg_DemoFileFormat, Resources.Title_Hint, MessageBoxButtons.OK, MessageBoxIcon.Warning );
                 return false;
@@ -354,7 +354,7 @@ namespace NorriRio
                        return false;
                    case DialogResult.Yes:
                        cmdProjectSave_Execute( null, null );
-                       return true;
+                       return !projectChanged;
                    case DialogResult.No:
                        return true;
                     }
@@ -512,6 +512,11 @@ namespace NorriRio
                         UpdateActualMappingsTable();
                         }
                     }
+                else
+                    {
+                    ActualMappingsTable = PrepareActualMappingsTable();
+                    UpdateActualMappingsTable();
+                    }
                 }
             catch
                 {
@@ -567,7 +572,6 @@ namespace NorriRio
                     }
 
                 Cursor = Cursors.WaitCursor;
-                SuspendLayout();
                 startupFinished = true;
                 geoData = new GeometryDataSet();
 

@@ -20,22 +20,17 @@ using System.Data;
 using System.Diagnostics;
 using System.Security.Policy;
 
-using GDBASEOBJECTSLib;
 using EcoLine.Properties;
 
-using VersionInfo;
 using Microsoft.Win32;
 
 using EPBDBauteildaten;
 
-using Dbaudpblib;
 
 namespace NorriRio
 {
     public partial class ecoline : KryptonForm
     {
-        cucECTBuildingparts _ectSession = null;
-
         #region Buttongraphics and -tools
 
         private void SetButtonGraphics()
@@ -741,7 +736,7 @@ namespace NorriRio
 
                         Clipper.ClipperPolygon cPolygon = new Clipper.ClipperPolygon(areaRow.GeoPropertiesRow.Polygon);
 
-                        ADEWrapper.ADE.ADEProfile pLayout = cPolygon.ToADEProfile();
+                        ADEWrapper.ADEProfile pLayout = cPolygon.ToADEProfile();
 
                         pLayout.DrawInARCHline();
                     }

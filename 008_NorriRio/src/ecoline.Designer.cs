@@ -175,9 +175,9 @@ namespace NorriRio
         private ComponentFactory.Krypton.Toolkit.KryptonCommand cmdDeleteAllAsDeletedMarked;
         private ComponentFactory.Krypton.Toolkit.KryptonContextMenuItem kryptonContextMenuItem26;
 
-        private ARCHlineReader.ARCHlineReader al;
+        private ARCHlineReader.ARCHlineReader ArchlineSource;
         private GeometryDB.GeometryDataSet geoData;
-        private GeometryDB.GeometryDB _geoDB;
+        private GeometryDB.GeometryDB geoDatabase;
         private System.Data.DataRow dragdropRow;
         private PrimitiveType dragdropType;
         private GeometryDB.GeometryDataSet.BuildingsRow actBuildingRow;

@@ -278,7 +278,7 @@ namespace NorriRio
             xsIn.Defaultwertparameter = new XML_Schemas.BauteildatenEingabeDefaultwertparameter();
 
             // copy building year
-            xsIn.Defaultwertparameter.Baujahr = (short)project.BuildingYear;
+            xsIn.Defaultwertparameter.Baujahr = short.Parse(project.BuildingYear);
 
             // copy construction type (could be "System", "Montage" or "Normal")
             switch (project.ConstructionType)
