@@ -56,7 +56,7 @@ namespace EcotechWriter
                 xPrjElement.SetAttribute("UserName", prjRow.UserName);
             }
             catch { }
-            xPrjElement.SetAttribute("NorthDirection", prjRow.NorthDirection.ToString());
+            xPrjElement.SetAttribute("NorthDirection", prjRow.NorthDirection.ToString(mFormat));
             xPrjElement.SetAttribute("ConstructionType", prjRow.ConstructionType);
             xPrjElement.SetAttribute("BuildingType", prjRow.BuildingType);
             xPrjElement.SetAttribute("Province", prjRow.Province);
@@ -99,7 +99,7 @@ namespace EcotechWriter
                             XmlElement xFloor = mEcoDoc.CreateElement("Floor");
                             xFloor.SetAttribute("Index", row.Index.ToString());
                             xFloor.SetAttribute("Name", row.Name);
-                            xFloor.SetAttribute("Height", row.Height.ToString());
+                            xFloor.SetAttribute("Height", row.Height.ToString(mFormat));
                             xFloors.AppendChild(xFloor);
                         }
                     }
@@ -163,7 +163,7 @@ namespace EcotechWriter
                     { xArea.SetAttribute("NeighborRoomID", row.RoomBooksRowByNeighborRoomBooks_Areas.CadID.ToString()); }
                     catch
                     { xArea.SetAttribute("NeighborRoomID", "-1"); }
-                    xArea.SetAttribute("Floor", row.RoomBooksRow.FloorID.ToString());
+                    xArea.SetAttribute("Floor", row.RoomBooksRow.FloorsRow.Index.ToString());
                     xArea.SetAttribute("UniqueID", row.UniqueID);
                     xArea.SetAttribute("CadID", row.CadID.ToString());
                     xArea.SetAttribute("Name", row.Name);

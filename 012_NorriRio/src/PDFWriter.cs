@@ -73,7 +73,7 @@ namespace NorriRio
             mBaseFont = BaseFont.CreateFont("Helvetica", "Cp1252", BaseFont.EMBEDDED);
             fontStandard = new Font(mBaseFont, 10, Font.NORMAL);
             fontHeader = new Font(mBaseFont, 11, Font.NORMAL);
-            fontHeaderWhite = new Font(mBaseFont, 11, Font.NORMAL, BaseColor.WHITE);
+            fontHeaderWhite = new Font(mBaseFont, 11, Font.NORMAL, BaseColor.White);
             fontFormula = new Font(mBaseFont, 8, Font.NORMAL);
             fontResult = new Font(mBaseFont, 10, Font.BOLD);
             colorLightGreen = new BaseColor(136, 193, 62);
@@ -94,7 +94,7 @@ namespace NorriRio
             PdfWriter w = PdfWriter.GetInstance(mPDFOutDoc, new FileStream(mFileName, FileMode.Create));
             pdfPage p = new pdfPage();
             p.footerText = NorriRio.Properties.Resources.PDF_FooterText;
-            p.logo = iTextSharp.text.Image.GetInstance(mGlobals.imgLogo, BaseColor.WHITE);
+            p.logo = GetInstance(mGlobals.imgLogo, BaseColor.White);
             w.PageEvent = p;
 
             mPDFOutDoc.Open();
@@ -123,6 +123,7 @@ namespace NorriRio
                     switch (geoRow.AreaTypesRow.AreaTypeID)
                     {
                         case 1:
+                        case 8:
                             header = NorriRio.Properties.Resources.Header_Wall;
                             break;
                         case 2:
@@ -312,10 +313,10 @@ namespace NorriRio
                     
 					number.Transform(mPlacement);
                     
-					trigp.AddPath(number, true);
+					trigp.AddPath(number, false);
                     
 					//Pfad des TriRects zum Gesamtpfad hinzufügen
-                    gp.AddPath(trigp, true);
+                    gp.AddPath(trigp, false);
                     tic++;
                 }
             }
@@ -349,8 +350,22 @@ namespace NorriRio
 
             g.DrawPath(outlinePen, gp);
 
-            Image iImage = iTextSharp.text.Image.GetInstance(bitmap, BaseColor.WHITE);
+            Image iImage = GetInstance(bitmap, BaseColor.White);
             return iImage;
+        }
+
+        // The PDF package takes a picture as encoded bytes: drawn on the background colour, passed as PNG
+        private static Image GetInstance(System.Drawing.Image image, BaseColor background)
+        {
+            using (Bitmap flat = new Bitmap(image.Width, image.Height))
+            using (Graphics g = Graphics.FromImage(flat))
+            using (MemoryStream stream = new MemoryStream())
+            {
+                g.Clear(Color.FromArgb(background.R, background.G, background.B));
+                g.DrawImage(image, 0, 0, image.Width, image.Height);
+                flat.Save(stream, System.Drawing.Imaging.ImageFormat.Png);
+                return Image.GetInstance(stream.ToArray());
+            }
         }
 
         private string FormatValue(double value, int scale)
