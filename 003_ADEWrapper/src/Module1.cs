@@ -62,15 +62,17 @@ namespace ADEWrapper
                     {
                         ADEVirPrim circle = new ADEVirPrim();
                         if (!IsCollinear(first._p1, first._p2, second._p2))
-                        {
                             circle.CreateCircArc(first._p1, first._p2, second._p2);
+                        //short lines: each less than half the radius
+                        if (circle._r > 0 && first.GetLength() < circle._r / 2 && second.GetLength() < circle._r / 2)
+                        {
                             double tolerance = Math.Max(1e-6, circle._r * 1e-3);
                             end = i + 1;
                             while (end + 1 < prims.Count)
                             {
                                 ADEVirPrim next = (ADEVirPrim)prims[end + 1];
                                 if (next._type != ADEVirPrimType.ADELine || pg(((ADEVirPrim)prims[end])._p2, next._p1) > 1e-6 ||
-                                    Math.Abs(pg(circle._p1, next._p2) - circle._r) > tolerance || next.GetLength() > circle._r ||
+                                    Math.Abs(pg(circle._p1, next._p2) - circle._r) > tolerance || next.GetLength() >= circle._r / 2 ||
                                     IsLeftTurn(first._p1, first._p2, second._p2) != IsLeftTurn(((ADEVirPrim)prims[end])._p1, next._p1, next._p2))
                                     break;
                                 end++;
