@@ -1,6 +1,5 @@
 using System;
 using System.Collections.Generic;
-using Geometry.Primitive;
 using System.Windows.Forms;
 using GeometryDB;
 using System.Drawing;
@@ -307,9 +306,9 @@ namespace NorriRio
             if (savedData == null)
                 savedData = GetAllRoomData(roomID);             
 
-            DeleteRoomAreas(roomID, PrimitiveType.ptCeiling);
-            DeleteRoomAreas(roomID, PrimitiveType.ptFloor);
-            DeleteRoomAreas(roomID, PrimitiveType.ptRoof);
+            DeleteRoomAreas(roomID, Primitive.PrimitiveType.Slab);
+            DeleteRoomAreas(roomID, Primitive.PrimitiveType.Floor);
+            DeleteRoomAreas(roomID, Primitive.PrimitiveType.RoofPlane);
 
             AddArea(roomID, shape, new Point3D(0, 0, roomBase), (int)Orientation.down, 180, -1, savedData);
             if (addTop)
@@ -319,8 +318,8 @@ namespace NorriRio
                 cShape.Polygon.Translate(-shape.OffsetX, -shape.OffsetY);
                 AddArea(roomID, cShape, new Point3D(shape.OffsetX, shape.OffsetY, roomTop), (int)Orientation.down, 0, -1, savedData);
             }
-            DeleteRoomAreas(roomID, PrimitiveType.ptWall);
-            DeleteRoomAreas(roomID, PrimitiveType.ptInner);
+            DeleteRoomAreas(roomID, Primitive.PrimitiveType.Wall);
+            DeleteRoomAreas(roomID, Primitive.PrimitiveType.InnerWall);
             for (i = 0; i < polygon.PolyCount; i++)
             {
                 Point3D p3 = polygon.GetPoint3D(i, 0, roomBase);
@@ -551,7 +550,7 @@ namespace NorriRio
             return shape;
         }
 
-        private void DeleteRoomAreas(int roomID, PrimitiveType pType)
+        private void DeleteRoomAreas(int roomID, Primitive.PrimitiveType pType)
         {
             int i = 0;
             while (i < _geoData.Areas.Count)
@@ -619,15 +618,15 @@ namespace NorriRio
             aRow.NeighborRoomID = -1;
             aRow.CadID = aRow.AreaID;
             if (inclination == 180)
-                aRow.AreaTypeID = (int)PrimitiveType.ptFloor;
+                aRow.AreaTypeID = (int)Primitive.PrimitiveType.Floor;
             else
                 if (inclination == 0)
-                    aRow.AreaTypeID = (int)PrimitiveType.ptCeiling;
+                    aRow.AreaTypeID = (int)Primitive.PrimitiveType.Slab;
                 else
                     if (inclination == 90)
-                        aRow.AreaTypeID = (int)PrimitiveType.ptWall;
+                        aRow.AreaTypeID = (int)Primitive.PrimitiveType.Wall;
                     else
-                        aRow.AreaTypeID = (int)PrimitiveType.ptRoof;
+                        aRow.AreaTypeID = (int)Primitive.PrimitiveType.RoofPlane;
 
             if (shape.Length1 > 0)
                 aRow.Length = shape.Length1;
@@ -672,7 +671,7 @@ namespace NorriRio
             {  
                 if (sAdd.edgeIndex == shapeEdgeIndex)
                 {
-                    if ((sAdd.pType == (PrimitiveType)aRow.AreaTypeID) || (aRow.AreaTypeID == (int)PrimitiveType.ptCeiling && sAdd.pType == PrimitiveType.ptRoof))
+                    if ((sAdd.pType == (Primitive.PrimitiveType)aRow.AreaTypeID) || (aRow.AreaTypeID == (int)Primitive.PrimitiveType.Slab && sAdd.pType == Primitive.PrimitiveType.RoofPlane))
                     {
                         if (sAdd.bPartID > -1)
                         {
@@ -701,40 +700,40 @@ namespace NorriRio
         private void AddAreaTypes()
         {
             GeometryDataSet.AreaTypesRow aRow = _geoData.AreaTypes.NewAreaTypesRow();
-            aRow.Name = PrimitiveType.ptNone.ToString();
-            aRow.AreaTypeID = (int)PrimitiveType.ptNone;
+            aRow.Name = Primitive.PrimitiveType.RoomBook.ToString();
+            aRow.AreaTypeID = (int)Primitive.PrimitiveType.RoomBook;
             _geoData.AreaTypes.Rows.Add(aRow);
             aRow = _geoData.AreaTypes.NewAreaTypesRow();
-            aRow.Name = PrimitiveType.ptWall.ToString();
-            aRow.AreaTypeID = (int)PrimitiveType.ptWall;
+            aRow.Name = Primitive.PrimitiveType.Wall.ToString();
+            aRow.AreaTypeID = (int)Primitive.PrimitiveType.Wall;
             _geoData.AreaTypes.Rows.Add(aRow);
             aRow = _geoData.AreaTypes.NewAreaTypesRow();
-            aRow.Name = PrimitiveType.ptInner.ToString();
-            aRow.AreaTypeID = (int)PrimitiveType.ptInner;
+            aRow.Name = Primitive.PrimitiveType.InnerWall.ToString();
+            aRow.AreaTypeID = (int)Primitive.PrimitiveType.InnerWall;
             _geoData.AreaTypes.Rows.Add(aRow);
             aRow = _geoData.AreaTypes.NewAreaTypesRow();
-            aRow.Name = PrimitiveType.ptCeiling.ToString();
-            aRow.AreaTypeID = (int)PrimitiveType.ptCeiling;
+            aRow.Name = Primitive.PrimitiveType.Slab.ToString();
+            aRow.AreaTypeID = (int)Primitive.PrimitiveType.Slab;
             _geoData.AreaTypes.Rows.Add(aRow);
             aRow = _geoData.AreaTypes.NewAreaTypesRow();
-            aRow.Name = PrimitiveType.ptFloor.ToString();
-            aRow.AreaTypeID = (int)PrimitiveType.ptFloor;
+            aRow.Name = Primitive.PrimitiveType.Floor.ToString();
+            aRow.AreaTypeID = (int)Primitive.PrimitiveType.Floor;
             _geoData.AreaTypes.Rows.Add(aRow);
             aRow = _geoData.AreaTypes.NewAreaTypesRow();
-            aRow.Name = PrimitiveType.ptRoof.ToString();
-            aRow.AreaTypeID = (int)PrimitiveType.ptRoof;
+            aRow.Name = Primitive.PrimitiveType.RoofPlane.ToString();
+            aRow.AreaTypeID = (int)Primitive.PrimitiveType.RoofPlane;
             _geoData.AreaTypes.Rows.Add(aRow);
             aRow = _geoData.AreaTypes.NewAreaTypesRow();
-            aRow.Name = PrimitiveType.ptAperture.ToString();
-            aRow.AreaTypeID = (int)PrimitiveType.ptAperture;
+            aRow.Name = Primitive.PrimitiveType.Window.ToString();
+            aRow.AreaTypeID = (int)Primitive.PrimitiveType.Window;
             _geoData.AreaTypes.Rows.Add(aRow);
             aRow = _geoData.AreaTypes.NewAreaTypesRow();
-            aRow.Name = PrimitiveType.ptSatCell.ToString();
-            aRow.AreaTypeID = (int)PrimitiveType.ptSatCell;
+            aRow.Name = Primitive.PrimitiveType.Door.ToString();
+            aRow.AreaTypeID = (int)Primitive.PrimitiveType.Door;
             _geoData.AreaTypes.Rows.Add(aRow);
             aRow = _geoData.AreaTypes.NewAreaTypesRow();
-            aRow.Name = PrimitiveType.ptPlant.ToString();
-            aRow.AreaTypeID = (int)PrimitiveType.ptPlant;
+            aRow.Name = Primitive.PrimitiveType.Unknown.ToString();
+            aRow.AreaTypeID = (int)Primitive.PrimitiveType.Unknown;
             _geoData.AreaTypes.Rows.Add(aRow);            
         }
 
