@@ -270,7 +270,8 @@ namespace NorriRio
                 string s = xNav.SelectSingleNode("/ECTClasslib/ECTConstructions/Item/CounstructionType").Value;
                 if (s == "EXTERNAL_WALL_TO_EARTH" ||
                     s == "EXTERNAL_WALL_REAR_VENTILATED" ||
-                    s == "EXTERNAL_WALL")
+                    s == "EXTERNAL_WALL" ||
+                    s == "EXTERNAL_WALL_TO_EARTH")
                 {
                     return PrimitiveType.Wall_Ext;
                 }
@@ -306,21 +307,30 @@ namespace NorriRio
         {
             XPathDocument xDoc = new XPathDocument(new StringReader(xml));
             XPathNavigator xNav = xDoc.CreateNavigator();
-            XPathNavigator name = xNav.SelectSingleNode("/ECTClasslib/ECTConstructions/Item/Name") ??
-                xNav.SelectSingleNode("/ECTClasslib/ECTWindowDoors/Item/Name");
-            return name == null ? "" : name.Value;
-        }
-
-        public string GetNameFromQuavolioDragEventString(string xml)
-        {
-            return GetNameFromEcotechDragEventString(xml);
+            
+            try
+            {
+                return xNav.SelectSingleNode("/ECTClasslib/ECTConstructions/Item/Name").Value;
+            }
+            catch
+            {
+                try
+                {
+                    return xNav.SelectSingleNode("/ECTClasslib/ECTWindowDoors/Item/Name").Value;                   
+                }
+                catch
+                {
+                    return "";
+                }
+            }
         }
 
         public string GetUValueFromEnergyParam(string xml)
         {
+            XPathDocument xDoc = new XPathDocument(new StringReader(xml));
+            XPathNavigator xNav = xDoc.CreateNavigator();
             try
             {
-                XPathNavigator xNav = new XPathDocument(new StringReader(xml)).CreateNavigator();
                 PrimitiveType ddType = GetDragDropTypeFromXML(xml);
                 if (ddType == PrimitiveType.Window || ddType == PrimitiveType.Door)
                 {
@@ -336,25 +346,35 @@ namespace NorriRio
 
         public double GetOpeningHeightFromEnergyParam(string xml)
         {
-            return GetOpeningSizeFromEnergyParam(xml, "Height");
-        }
-
-        public double GetOpeningWidthFromEnergyParam(string xml)
-        {
-            return GetOpeningSizeFromEnergyParam(xml, "Width");
-        }
-
-        private double GetOpeningSizeFromEnergyParam(string xml, string size)
-        {
+            XPathDocument xDoc = new XPathDocument(new StringReader(xml));
+            XPathNavigator xNav = xDoc.CreateNavigator();
             try
             {
-                XPathNavigator xNav = new XPathDocument(new StringReader(xml)).CreateNavigator();
-                return xNav.SelectSingleNode("/ECTClasslib/ECTWindowDoors/Item/Addons/Body/" + size).ValueAsDouble;
+                return xNav.SelectSingleNode("/ECTClasslib/ECTWindowDoors/Item/Addons/Body/Height").ValueAsDouble;
             }
             catch
             {
                 return 1.9;
             }
+        }
+
+        public double GetOpeningWidthFromEnergyParam(string xml)
+        {
+            XPathDocument xDoc = new XPathDocument(new StringReader(xml));
+            XPathNavigator xNav = xDoc.CreateNavigator();
+            try
+            {
+                return xNav.SelectSingleNode("/ECTClasslib/ECTWindowDoors/Item/Addons/Body/Width").ValueAsDouble;
+            }
+            catch
+            {
+                return 1.9;
+            }
+        }
+
+        public string GetNameFromQuavolioDragEventString(string xml)
+        {
+            return GetNameFromEcotechDragEventString(xml);
         }
         #endregion
     }
