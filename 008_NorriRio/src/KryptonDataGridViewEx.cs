@@ -1,20 +1,11 @@
-using System.Windows.Forms;
 using ComponentFactory.Krypton.Toolkit;
 
 namespace NorriRio
 {
     /// <summary>
-    /// Data grid that opens a Krypton context menu on a right click
+    /// The data grid of the areas and openings lists (its right-click menu is the KryptonContextMenu of the grid)
     /// </summary>
     public class KryptonDataGridViewEx : KryptonDataGridView
     {
-        public KryptonContextMenu KryptonContextMenu { get; set; }
-
-        protected override void OnMouseUp(MouseEventArgs e)
-        {
-            base.OnMouseUp(e);
-            if (e.Button == MouseButtons.Right && KryptonContextMenu != null)
-                KryptonContextMenu.Show(this, e.Location);
-        }
     }
 }

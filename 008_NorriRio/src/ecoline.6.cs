@@ -1,6 +1,7 @@
 using System;
 using System.Collections;
 using System.Collections.Generic;
+using System.ComponentModel;
 using System.Data;
 using System.Drawing;
 using System.Drawing.Drawing2D;
@@ -25,6 +26,15 @@ namespace NorriRio
         private int _prevWidth = 320;
         private int _prevHeight = 200;
         private GeometryDataSet _eventsDataSet;
+
+        protected override void OnShown(EventArgs e)
+        {
+            base.OnShown(e);
+            // the splash stays in front of the main window until one of its buttons is used
+            foreach (Form form in Application.OpenForms)
+                if (form is Splash)
+                    form.BringToFront();
+        }
 
         #region Mappings
         private DataTable PrepareMappingsTable()
@@ -872,8 +882,9 @@ namespace NorriRio
                 if (geo == null || geo.IsNull("Polygon") || (!all && !geo.IsNull("Image2D")))
                     continue;
                 GraphicsPath openings = new GraphicsPath();
-                foreach (GeometryDataSet.OpeningsRow opening in area.GetOpeningsRows())
-                    openings.AddPath(new Clipper.ClipperPolygon(opening.GeoPropertiesRow.Polygon).ToGraphicsPath(), false);
+                foreach (GeometryDataSet.OpeningsRow opening in geoData.Openings)
+                    if (opening.AreaID == area.AreaID)
+                        openings.AddPath(new Clipper.ClipperPolygon(opening.GeoPropertiesRow.Polygon).ToGraphicsPath(), false);
                 geo.Image2D = BitmapToBase64(_globals.Get2DGraphicsBitmap(width, height, new Clipper.ClipperPolygon(geo.Polygon).ToGraphicsPath(), openings, null));
             }
             foreach (GeometryDataSet.OpeningsRow opening in geoData.Openings)
