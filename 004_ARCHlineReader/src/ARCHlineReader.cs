@@ -315,15 +315,15 @@ namespace ARCHlineReader
 					{						
 						case 3:
 						case 4:
-							roombook.RoomBookType = RoomBook.RoomBookTypes.HeatingModel;
+							roombook.RoomBookType = RoomBook.RoomBookTypes.BruttoRoom;
 							break;
 						default:
-							roombook.RoomBookType = RoomBook.RoomBookTypes.Room;
+							roombook.RoomBookType = RoomBook.RoomBookTypes.NettoRoom;
 							break;
 							
 					}
 					
-					if (! mD.AppSettings.App_BetaFeatures && roombook.RoomBookType != RoomBook.RoomBookTypes.HeatingModel)
+					if (! mD.AppSettings.App_BetaFeatures && roombook.RoomBookType != RoomBook.RoomBookTypes.BruttoRoom)
 						continue;
 
 					
@@ -343,7 +343,7 @@ namespace ARCHlineReader
 						roombook.Setname = "Kein Set";
 					}
 				
-					mARCHlineProject.AddSet(new PrimitiveSet(roombook.Setname, Primitive.PrimitiveType.Room));
+					mARCHlineProject.AddSet(new PrimitiveSet(roombook.Setname, Primitive.PrimitiveType.RoomBook));
 				
 					roombook.Floor = xpRoombooks.Current.SelectSingleNode("GeneralParams/Attributes/@FloorIndex").ValueAsInt;
 					roombook.Layer = mARCHlineProject.GetLayerByName(xpRoombooks.Current.SelectSingleNode("GeneralParams/Attributes/@LayerName").Value).Index;
@@ -428,7 +428,7 @@ namespace ARCHlineReader
 				Wall wall = new Wall();
 
 				Building building = mARCHlineProject.GetBuildingByIndex(xpWalls.Current.SelectSingleNode("GeneralParams/Attributes/@BuildingID").ValueAsInt);
-				if (!building.ImportIt)
+				if (building == null || !building.ImportIt)
 					continue;
 
 				wall.Floor = xpWalls.Current.SelectSingleNode("GeneralParams/Attributes/@FloorIndex").ValueAsInt;
@@ -541,7 +541,7 @@ namespace ARCHlineReader
 				Opening opening = new Opening(windows);
 
 				Building building = mARCHlineProject.GetBuildingByIndex(xpOpenings.Current.SelectSingleNode("GeneralParams/Attributes/@BuildingID").ValueAsInt);
-				if (building.ImportIt)
+				if (building != null && building.ImportIt)
 				{
 					opening.Floor = xpOpenings.Current.SelectSingleNode("GeneralParams/Attributes/@FloorIndex").ValueAsInt;
 					opening.CadID = xpOpenings.Current.SelectSingleNode("@ID").ValueAsInt;
@@ -802,7 +802,7 @@ namespace ARCHlineReader
 							tempSlab.NettoArea = tempSlab.EnergyArea;
 							tempSlab.Length = aItem.ADEProfile.GetLongestPart();
 							tempSlab.Height = tempSlab.EnergyArea / tempSlab.Length;
-							tempSlab.Position = (aItem.Inclination == 0 ? Slab.SlabPosition.LowestFloor : Slab.SlabPosition.RoofFloor);
+							tempSlab.Position = (aItem.Inclination == 0 ? Slab.SlabPosition.upper : Slab.SlabPosition.lower);
 							tempSlab.Floor = room.Floor;
 							tempSlab.Layer = room.Layer;
 							tempSlab.RoomID = room.CadID;
@@ -817,6 +817,7 @@ namespace ARCHlineReader
 							tempSlab.Inclination = aItem.Inclination;
 
 							enBuilding.AddSlab(tempSlab);
+							slabCount++;
 						}
 						else // roof
 						{
@@ -1393,7 +1394,7 @@ namespace ARCHlineReader
 					newWall.RoomID = room.CadID;
 					newWall.NeighborRoomID = -1;
 					newWall.Setname = w.Setname;
-					newWall.Orientation = CalculateOrientation(i * 22);
+					newWall.Orientation = CalculateOrientation(i * 22.5);
 					newWall.EnergyArea = 0;
 					newWall.NettoArea = 0;
 					newWall.Triangs3D = new ArrayList();

@@ -241,7 +241,7 @@ namespace Geometry
             bool setExists = false;
             if (string.IsNullOrEmpty(pSet.SetName))
             {
-                PrimitiveSet addSet = new PrimitiveSet("NoSet", pSet.SetType);
+                pSet = new PrimitiveSet("NoSet", pSet.SetType);
             }
             foreach (PrimitiveSet item in this.mSets)
             {
@@ -491,7 +491,7 @@ namespace Geometry
                         tmpRBRow.Name = room.Name;
                         tmpRBRow.BuildingID = tmpBuld.BuildingID;
                         tmpRBRow.FloorID = dataSet.GetFloorIDByIndex(room.Floor, tmpBuld.BuildingID);
-                        tmpRBRow.SetID = dataSet.GetSetIDByName(room.Setname, 0); // PrimitiveType = 0 => RoomBook
+                        tmpRBRow.SetID = this.SaveSetToDataSet(ref dataSet, prj, room.Setname, 0); // PrimitiveType = 0 => RoomBook
                         tmpRBRow.LayerID = dataSet.GetLayerIDByIndex(room.Layer);
                         tmpRBRow.ZoneID = dataSet.GetZoneIDByIndex(room.Zone);
                         GeometryDataSet.GeoPropertiesRow tmpGeoPropertyRow = dataSet.GeoProperties.NewGeoPropertiesRow();

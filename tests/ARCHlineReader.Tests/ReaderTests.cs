@@ -1,0 +1,148 @@
+using System;
+using System.IO;
+using System.Linq;
+using System.Xml;
+using GeometryDB;
+using Xunit;
+
+namespace ARCHlineReader.Tests
+{
+    // The CAD host stand-in runs while CADHOST_DRAWING names a drawing export; the tests set it, so they run one after another.
+    public class ReaderTests : IDisposable
+    {
+        private readonly string _dir = AppDomain.CurrentDomain.BaseDirectory;
+        private readonly NorriRio.Globals _globals = new NorriRio.Globals();
+        private readonly string _temp = Path.Combine(Path.GetTempPath(), "ReaderTests" + Guid.NewGuid().ToString("N"));
+
+        public ReaderTests()
+        {
+            Directory.CreateDirectory(_temp);
+        }
+
+        public void Dispose()
+        {
+            Environment.SetEnvironmentVariable(CADHost.Host.DrawingSetting, null);
+            Directory.Delete(_temp, true);
+        }
+
+        private string Drawing { get { return Path.Combine(_dir, "TwoRooms.xml"); } }
+
+        // the import as the main window runs it: reader, ReadData, EnergyProject.SaveToDataSet
+        private GeometryDataSet Import(string hostDrawing, string file)
+        {
+            Environment.SetEnvironmentVariable(CADHost.Host.DrawingSetting, hostDrawing);
+            ARCHlineReader reader = new ARCHlineReader(_dir, file, _globals);
+            Assert.True(reader.IsConnectedToARCHline);
+            Assert.True(reader.ReadData());
+            return reader.EnergyProject.SaveToDataSet();
+        }
+
+        private static GeometryDataSet.AreasRow[] Areas(GeometryDataSet data, string room, int areaType)
+        {
+            return data.Areas.Cast<GeometryDataSet.AreasRow>().Where(a => a.AreaTypeID == areaType && a.RoomBooksRow.Name == room).OrderBy(a => a.Orientation).ToArray();
+        }
+
+        [Fact]
+        public void ReadDataOfAnExportFileGivesRoomsWallsWindowSlabsAndRoof()
+        {
+            GeometryDataSet data = Import(Drawing, Drawing);
+
+            Assert.Equal(new[] { "Wohnen", "Atelier" }, data.RoomBooks.Cast<GeometryDataSet.RoomBooksRow>().Select(r => r.Name).ToArray());
+            Assert.Equal(90, data.Projects[0].NorthDirection);
+
+            // walls: areas in mm², orientation from the north direction (north along +y)
+            GeometryDataSet.AreasRow[] wallsA = Areas(data, "Wohnen", 1);
+            Assert.Equal(new[] { "N", "O", "S", "W" }, wallsA.Select(a => a.OrientationString).ToArray());
+            Assert.Equal(new[] { 12e6, 15e6, 12e6, 15e6 }, wallsA.Select(a => Math.Round(a.BruttoArea)).ToArray());
+            GeometryDataSet.AreasRow[] wallsB = Areas(data, "Atelier", 1);
+            Assert.Equal(new[] { 16e6, 17.5e6, 12e6, 17.5e6 }, wallsB.Select(a => Math.Round(a.BruttoArea)).ToArray());
+            Assert.Equal(new[] { "AW", "IW", "AW", "AW" }, wallsA.Select(a => a.Name).ToArray());
+
+            // the window sits on the south wall of the first room, which loses its area
+            GeometryDataSet.OpeningsRow window = data.Openings.Cast<GeometryDataSet.OpeningsRow>().Single();
+            GeometryDataSet.AreasRow south = wallsA[2];
+            Assert.Equal(south.AreaID, window.AreaID);
+            Assert.Equal(5, window.AreaTypeID);
+            Assert.Equal("S", window.OrientationString);
+            Assert.Equal(1.44e6, window.BruttoArea);
+            Assert.Equal(12e6 - 1.44e6, Math.Round(south.NettoArea));
+
+            // floors below, the ceiling above, the pitched roof
+            Assert.Equal(20e6, Math.Round(Areas(data, "Wohnen", 3).Single().BruttoArea));
+            Assert.Equal(20e6, Math.Round(Areas(data, "Wohnen", 2).Single().BruttoArea));
+            Assert.Single(Areas(data, "Atelier", 3));
+            Assert.Empty(Areas(data, "Atelier", 2));
+            GeometryDataSet.AreasRow roof = Areas(data, "Atelier", 4).Single();
+            Assert.Equal("S", roof.OrientationString);
+            Assert.Equal(11.31, Math.Round(roof.Inclination, 2));
+            Assert.Equal(20396078, Math.Round(roof.BruttoArea), 0);
+        }
+
+        [Fact]
+        public void ImportFromTheRunningHostAsksForTheExport()
+        {
+            string export = Path.Combine(_temp, "export.xml");
+            GeometryDataSet data = Import(Drawing, export);
+
+            Assert.True(File.Exists(export));
+            Assert.Equal(2, data.RoomBooks.Count);
+        }
+
+        [Fact]
+        public void WithoutActivationOnlyTheFirstBuildingIsImportedAsDemoProject()
+        {
+            Assert.False(_globals.isActivated);
+            GeometryDataSet data = Import(Drawing, Drawing);
+
+            Assert.Equal("Haus", data.Buildings.Cast<GeometryDataSet.BuildingsRow>().Single().Name);
+            Assert.DoesNotContain(data.RoomBooks.Cast<GeometryDataSet.RoomBooksRow>(), r => r.Name == "Garage");
+            Assert.Equal(10, data.Projects[0].ProjectType);
+        }
+
+        [Fact]
+        public void RoomsGetTheirSetAndSlabsTheirOwnCadID()
+        {
+            Environment.SetEnvironmentVariable(CADHost.Host.DrawingSetting, Drawing);
+            ARCHlineReader reader = new ARCHlineReader(_dir, Drawing, _globals);
+            Assert.True(reader.ReadData());
+            GeometryDataSet data = reader.EnergyProject.SaveToDataSet();
+
+            foreach (GeometryDataSet.RoomBooksRow room in data.RoomBooks)
+            {
+                GeometryDataSet.SetsRow set = data.Sets.Cast<GeometryDataSet.SetsRow>().Single(s => s.SetID == room.SetID);
+                Assert.Equal("Raum", set.Name);
+                Assert.Equal(0, set.SetType);
+            }
+
+            Geometry.Building house = (Geometry.Building)reader.EnergyProject.Buildings[0];
+            int[] slabIDs = house.Slabs.Cast<Geometry.Slab>().Select(s => s.CadID).ToArray();
+            Assert.Equal(3, slabIDs.Length);
+            Assert.Equal(slabIDs.Length, slabIDs.Distinct().Count());
+        }
+
+        [Fact]
+        public void WithoutRunningHostTheReaderIsNotConnected()
+        {
+            Environment.SetEnvironmentVariable(CADHost.Host.DrawingSetting, null);
+            ARCHlineReader reader = new ARCHlineReader(_dir, Path.Combine(_temp, "missing.xml"), _globals);
+
+            Assert.False(reader.IsConnectedToARCHline);
+        }
+
+        [Fact]
+        public void ExportWithoutRoomsGivesADataSetWithoutRooms()
+        {
+            XmlDocument doc = new XmlDocument();
+            doc.Load(Drawing);
+            XmlNode rooms = doc.SelectSingleNode("/ARCHlineXP/Roombooks");
+            rooms.RemoveAll();
+            string file = Path.Combine(_temp, "norooms.xml");
+            doc.Save(file);
+
+            GeometryDataSet data = Import(file, file);
+
+            Assert.Equal(0, data.RoomBooks.Count);
+            Assert.Equal(0, data.Areas.Count);
+        }
+    }
+}
