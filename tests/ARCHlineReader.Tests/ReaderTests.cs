@@ -121,6 +121,30 @@ namespace ARCHlineReader.Tests
         }
 
         [Fact]
+        public void ChosenBuildingsOnlyAreImported()
+        {
+            _globals.AppSettings.ALReader_ChooseBuildings = true;
+            string[] listed = null;
+            System.Windows.Forms.Timer timer = new System.Windows.Forms.Timer { Interval = 100 };
+            timer.Tick += (sender, e) =>
+            {
+                BuildingChooseDlg dlg = System.Windows.Forms.Application.OpenForms.OfType<BuildingChooseDlg>().FirstOrDefault();
+                if (dlg == null)
+                    return;
+                timer.Stop();
+                listed = dlg.clbBuildings.Items.Cast<object>().Select(b => b.ToString()).ToArray();
+                dlg.Close();
+            };
+            timer.Start();
+
+            GeometryDataSet data = Import(Drawing, Drawing);
+
+            Assert.Equal(new[] { "Haus" }, listed);
+            Assert.Equal(0, data.Buildings.Count);
+            Assert.Equal(0, data.RoomBooks.Count);
+        }
+
+        [Fact]
         public void WithoutRunningHostTheReaderIsNotConnected()
         {
             Environment.SetEnvironmentVariable(CADHost.Host.DrawingSetting, null);
