@@ -13,6 +13,7 @@ namespace ARCHlineReader.Tests
         private readonly string _dir = AppDomain.CurrentDomain.BaseDirectory;
         private readonly NorriRio.Globals _globals = new NorriRio.Globals();
         private readonly string _temp = Path.Combine(Path.GetTempPath(), "ReaderTests" + Guid.NewGuid().ToString("N"));
+        private readonly System.Collections.Generic.List<string> _progress = new System.Collections.Generic.List<string>();
 
         public ReaderTests()
         {
@@ -33,6 +34,7 @@ namespace ARCHlineReader.Tests
             Environment.SetEnvironmentVariable(CADHost.Host.DrawingSetting, hostDrawing);
             ARCHlineReader reader = new ARCHlineReader(_dir, file, _globals);
             Assert.True(reader.IsConnectedToARCHline);
+            reader.ProgressEvent += (sender, e) => _progress.Add(e.pos + "/" + e.max + " " + e.progressText);
             Assert.True(reader.ReadData());
             return reader.EnergyProject.SaveToDataSet();
         }
@@ -49,6 +51,7 @@ namespace ARCHlineReader.Tests
 
             Assert.Equal(new[] { "Wohnen", "Atelier" }, data.RoomBooks.Cast<GeometryDataSet.RoomBooksRow>().Select(r => r.Name).ToArray());
             Assert.Equal(90, data.Projects[0].NorthDirection);
+            Assert.Equal(new[] { "1/6 Reading ProjectData", "2/6 Reading Data", "3/6 Reading Data", "4/6 Reading Data", "5/6 Reading Data", "6/6 Converting Data" }, _progress.ToArray());
 
             // walls: areas in mm², orientation from the north direction (north along +y)
             GeometryDataSet.AreasRow[] wallsA = Areas(data, "Wohnen", 1);
