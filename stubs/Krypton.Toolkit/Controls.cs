@@ -11,14 +11,22 @@ namespace ComponentFactory.Krypton.Toolkit
     public class KryptonForm : Form
     {
         private readonly ToolStrip _buttonStrip = new ToolStrip { GripStyle = ToolStripGripStyle.Hidden, Dock = DockStyle.Top };
+        private readonly ToolStripLabel _caption = new ToolStripLabel();
 
         public KryptonForm()
         {
+            _buttonStrip.Items.Add(_caption);
             ButtonSpecs = new ButtonSpecCollection(_buttonStrip);
         }
 
-        /// <summary>Buttons of the caption bar; they show in a strip along the top of the form.</summary>
+        /// <summary>Buttons of the caption bar; they show beside the form's text in a strip along the top of the form.</summary>
         public ButtonSpecCollection ButtonSpecs { get; }
+
+        protected override void OnTextChanged(EventArgs e)
+        {
+            _caption.Text = Text;
+            base.OnTextChanged(e);
+        }
 
         protected override void OnLoad(EventArgs e)
         {

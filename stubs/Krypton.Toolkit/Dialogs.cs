@@ -79,7 +79,7 @@ namespace ComponentFactory.Krypton.Toolkit
                     break;
             }
             using (Form dialog = DialogBuilder.Create(text, caption, IconOf(icon), null, results, captions))
-                return dialog.ShowDialog();
+                return dialog.ShowDialog(Form.ActiveForm);
         }
 
         private static Icon IconOf(MessageBoxIcon icon)
@@ -104,7 +104,7 @@ namespace ComponentFactory.Krypton.Toolkit
             GlobalStrings s = KryptonManager.Strings;
             using (Form dialog = DialogBuilder.Create(prompt, caption, null, input,
                 new[] { DialogResult.OK, DialogResult.Cancel }, new[] { s.OK, s.Cancel }))
-                return dialog.ShowDialog() == DialogResult.OK ? input.Text : string.Empty;
+                return dialog.ShowDialog(Form.ActiveForm) == DialogResult.OK ? input.Text : string.Empty;
         }
     }
 
