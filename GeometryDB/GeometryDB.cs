@@ -225,7 +225,8 @@ namespace GeometryDB
                 if (row.AreaTypeID != SlabType || row.NeighborRoomID >= 0)
                     continue;
                 row.AreaTypeID = RoofType;
-                row.SetID = _data.AddSet(row.Name, RoofType);
+                DataRow set = _data.Sets.Rows.Find(row.SetID);
+                row.SetID = _data.AddSet(!row.IsNull("Name") ? row.Name : set != null ? (string)set["Name"] : "", RoofType);
             }
         }
 

@@ -350,5 +350,15 @@ namespace Globals
             get { return (bool)this["UI_ShowAllAreas3D"]; }
             set { this["UI_ShowAllAreas3D"] = value; }
         }
+
+        /// <summary>
+        /// Saves the settings. Every value is set again first: Mono writes a setting that still holds its default as empty.
+        /// </summary>
+        public override void Save()
+        {
+            foreach (SettingsProperty property in Properties)
+                this[property.Name] = this[property.Name];
+            base.Save();
+        }
     }
 }

@@ -121,7 +121,14 @@ namespace NorriRio
                                 currencyManager1.SuspendBinding();
                                 if (_globals.AppSettings.ShowDeletedElementsInList == false)
                                     {
-                                    myRow.Visible = false;
+                                    try
+                                        {
+                                        myRow.Visible = false;
+                                        }
+                                    catch (InvalidOperationException)
+                                        {
+                                        // Mono keeps the row of the binding position visible, even with binding suspended
+                                        }
                                     }
                                 else
                                     {

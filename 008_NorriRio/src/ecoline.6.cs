@@ -277,6 +277,7 @@ namespace NorriRio
             if (geoDatabase == null || geoData.Projects.Count == 0)
                 geoDatabase = new GeometryDB.GeometryDB(geoData, _globals);
             _alreadyAddedMappings = null;
+            UpdateAreaNames(true);
             UpdateActualMappingsTable();
             dgvMappings.DataSource = ActualMappingSource;
             EnableGeoDataEvents();
@@ -333,9 +334,9 @@ namespace NorriRio
         }
 
         /// <summary>
-        /// Names the areas by the naming convention of the settings (AreaNamingDlg)
+        /// Names the areas (or only those without a name) by the naming convention of the settings (AreaNamingDlg)
         /// </summary>
-        private void UpdateAreaNames()
+        private void UpdateAreaNames(bool onlyUnnamed = false)
         {
             if (geoData == null)
                 return;
@@ -343,6 +344,8 @@ namespace NorriRio
             string divider = _globals.AppSettings.App_AreaNameDivider;
             foreach (GeometryDataSet.AreasRow area in geoData.Areas)
             {
+                if (onlyUnnamed && !area.IsNull("Name"))
+                    continue;
                 GeometryDataSet.RoomBooksRow room = area.RoomBooksRow;
                 GeometryDataSet.RoomBooksRow neighbour = area.NeighborRoomID == -1 ? null : area.RoomBooksRowByNeighborRoomBooks_Areas;
                 List<string> parts = new List<string>();

@@ -327,25 +327,25 @@ namespace NorriRio
                     switch (row.AreaTypeID)
                     {
                         case 1:
-                            MapUValues(row, XML_Schemas.TFlaechenTyp.UK_Boden, xsOut);
+                            MapUValues(row, XML_Schemas.TFlaechenTyp.Aussenwand, xsOut);
                             break;
                         case 8:
-                            MapUValues(row, XML_Schemas.TFlaechenTyp.UK_Steildach, xsOut);
+                            MapUValues(row, XML_Schemas.TFlaechenTyp.Innenwand, xsOut);
                             break;
                         case 4:
-                            MapUValues(row, XML_Schemas.TFlaechenTyp.Flachdach_Aussenkuehl, xsOut);
+                            MapUValues(row, XML_Schemas.TFlaechenTyp.UK_Steildach, xsOut);
                             break;
                         case 2:
                             if (row.NeighborRoomID == -1)
                                 MapUValues(row, XML_Schemas.TFlaechenTyp.Flachdach_Aussenkuehl, xsOut);
                             else
-                                MapUValues(row, XML_Schemas.TFlaechenTyp.Innenwand, xsOut);
-                            break;
-                        case 3: // ceilings between same type rooms have to be an internal floor
-                            if (row.NeighborRoomID == -1)
                                 MapUValues(row, XML_Schemas.TFlaechenTyp.Geschoßdecke, xsOut);
+                            break;
+                        case 3: // floors between rooms are an internal floor, the others lie on the ground
+                            if (row.NeighborRoomID == -1)
+                                MapUValues(row, XML_Schemas.TFlaechenTyp.UK_Boden, xsOut);
                             else
-                                MapUValues(row, XML_Schemas.TFlaechenTyp.Innenwand, xsOut);
+                                MapUValues(row, XML_Schemas.TFlaechenTyp.Geschoßdecke, xsOut);
                             break;
 
                     }
@@ -354,8 +354,8 @@ namespace NorriRio
             foreach (GeometryDB.GeometryDataSet.OpeningsRow row in geoData.Openings)
                 if (String.IsNullOrEmpty(row.EnergyParam2))
                 {
-                    if (row.AreaTypeID == 6) // = Oberlicht
-                        MapUValues(row, XML_Schemas.TFlaechenTyp.Dachfenster, xsOut);
+                    if (row.AreaTypeID == 6) // door
+                        MapUValues(row, XML_Schemas.TFlaechenTyp.Aussentuer, xsOut);
                     else
                         MapUValues(row, XML_Schemas.TFlaechenTyp.Fenster, xsOut);
                 }
@@ -368,7 +368,7 @@ namespace NorriRio
                 return;
             }
 
-            for (int i = 1; i < xsOut.Bauteile.Length; i++)
+            for (int i = 0; i < xsOut.Bauteile.Length; i++)
             {
                 XML_Schemas.BauteildatenAusgabeBauteil bt = xsOut.Bauteile[i];
                 if (bt.FlaechenTyp == areaType)

@@ -1,0 +1,297 @@
+using System;
+using System.Collections.Generic;
+using System.Data;
+using System.IO;
+using System.IO.Compression;
+using System.Linq;
+using System.Windows.Forms;
+using ComponentFactory.Krypton.Toolkit;
+using GeometryDB;
+using Xunit;
+
+namespace NorriRio.Tests
+{
+    public class MainWindowTests
+    {
+        const string WallXml = "<ECTClasslib><ECTConstructions><Item><Name>AW 30</Name><CounstructionType>EXTERNAL_WALL</CounstructionType>" +
+            "<Addons><Physics><u>0.28</u></Physics></Addons></Item></ECTConstructions></ECTClasslib>";
+        const string WindowXml = "<ECTClasslib><ECTWindowDoors><Item><Name>Window 1</Name><WindowDoorType>EXTERNALWINDOW</WindowDoorType>" +
+            "<Addons><Physics><u>1.1</u></Physics><Body><Width>1.2</Width><Height>1.4</Height></Body></Addons></Item></ECTWindowDoors></ECTClasslib>";
+
+        static string TempFile(string ext)
+        {
+            return Path.Combine(Path.GetTempPath(), "NorriRioTest" + Guid.NewGuid().ToString("N") + ext);
+        }
+
+        /// <summary>A window with the building the assistant draws by default (one room, four outer walls).</summary>
+        static ecoline WindowWithAssistantBuilding(Ui ui)
+        {
+            ecoline win = Ui.NewWindow();
+            ui.Answer = f => f is BuildingAForm || f is OIBSettings ? DialogResult.OK : DialogResult.No;
+            Ui.Command(win, "cmdStartBuildingAssistant_Execute");
+            return win;
+        }
+
+        static GeometryDataSet Data(ecoline win)
+        {
+            return Ui.Get<GeometryDataSet>(win, "geoData");
+        }
+
+        static List<GeometryDataSet.AreasRow> Walls(ecoline win)
+        {
+            return Data(win).Areas.Cast<GeometryDataSet.AreasRow>().Where(a => a.AreaTypeID == 1).ToList();
+        }
+
+        [Fact]
+        public void StartShowsTheSplashAndAsksForActivationItsLoadButtonFreesTheWindow()
+        {
+            using (Ui ui = new Ui())
+            {
+                ecoline win = Ui.NewWindow();
+                Assert.Contains(ui.Seen, s => s.StartsWith(Properties.Resources.Str_DemoMode));
+                Splash splash = Application.OpenForms.OfType<Splash>().Single();
+                Assert.True(splash.btImport.Enabled && splash.btLoad.Enabled && splash.btExit.Enabled && splash.btBuildingAssistent.Enabled);
+                Assert.False(Ui.Get<KryptonHeader>(win, "hdToolBar").Enabled);
+                Assert.StartsWith(Properties.Resources.Str_LicensedFor, Ui.Get<ToolStripStatusLabel>(win, "lLicense").Text);
+
+                ui.Answer = f => DialogResult.Cancel;   // the open dialog
+                splash.btLoad.PerformClick();
+                Application.DoEvents();
+                Assert.True(splash.IsDisposed);
+                Assert.True(Ui.Get<KryptonHeader>(win, "hdToolBar").Enabled);
+
+                Ui.Command(win, "cmdExit_Execute");
+                Assert.True(win.IsDisposed);
+            }
+        }
+
+        [Fact]
+        public void BuildingAssistantMakesANewProjectShownInTheGridsWithDefaultUValues()
+        {
+            using (Ui ui = new Ui())
+            {
+                ecoline win = WindowWithAssistantBuilding(ui);
+                GeometryDataSet data = Data(win);
+                Assert.Equal(1, data.RoomBooks.Count);
+                Assert.True(Ui.Get<KryptonCommand>(win, "cmdEditAssistantBuilding").Enabled);
+                Assert.Equal(1, Ui.Get<DataGridView>(win, "dgvRooms").RowCount);
+                // the OIB dialog was answered with its defaults: outer walls get the default U-value of outer walls
+                Assert.Equal("Einfamilienhaus", data.Projects[0].BuildingType);
+                Assert.All(Walls(win), w => Assert.NotEqual("", w.UValue));
+                Assert.Equal(Walls(win).Count, Ui.Get<DataGridView>(win, "dgvAreas").Rows.Cast<DataGridViewRow>()
+                    .Count(r => ((GeometryDataSet.AreasRow)((DataRowView)r.DataBoundItem).Row).AreaTypeID == 1));
+                Assert.True(Ui.Get<bool>(win, "projectChanged"));
+            }
+        }
+
+        [Fact]
+        public void SavedProjectIsGzipOfTheDataSetAndReopensWithItsRooms()
+        {
+            string file = TempFile(".ecp");
+            using (Ui ui = new Ui())
+            {
+                ecoline win = WindowWithAssistantBuilding(ui);
+                string room = Data(win).RoomBooks[0].Name;
+                Assert.True((bool)Ui.Call(win, "SaveEcolineProject", file));
+                Assert.False(Ui.Get<bool>(win, "projectChanged"));
+                using (GZipStream zip = new GZipStream(File.OpenRead(file), CompressionMode.Decompress))
+                {
+                    DataSet plain = new DataSet();
+                    plain.ReadXml(zip, XmlReadMode.ReadSchema);
+                    Assert.NotNull(plain.Tables["ActualMappings"]);
+                }
+
+                ecoline other = Ui.NewWindow();
+                Ui.Call(other, "OpenEcolineProject", file);
+                DataGridView rooms = Ui.Get<DataGridView>(other, "dgvRooms");
+                Assert.Equal(room, rooms.Rows[0].Cells[0].Value);
+                Assert.Equal(file, Ui.Get<ToolStripStatusLabel>(other, "lProjectPath").Text);
+                Assert.True(Ui.Get<KryptonCommand>(other, "cmdEditAssistantBuilding").Enabled);
+            }
+            File.Delete(file);
+        }
+
+        [Fact]
+        public void ChangedProjectAsksBeforeItIsReplacedAndCancelKeepsIt()
+        {
+            using (Ui ui = new Ui())
+            {
+                ecoline win = WindowWithAssistantBuilding(ui);
+                ui.Answer = f => DialogResult.Cancel;
+                Assert.False((bool)Ui.Call(win, "AskForSave"));
+                Assert.Contains(ui.Seen, s => s.StartsWith(Properties.Resources.Title_SaveQuestion));
+                // "Yes", then cancelling the file dialog, keeps the project: nothing was saved
+                ui.Answer = f => f.GetType().Name.Contains("MessageBox") ? DialogResult.Yes : DialogResult.Cancel;
+                Assert.False((bool)Ui.Call(win, "AskForSave"));
+            }
+        }
+
+        [Fact]
+        public void WallPartDroppedOnASetIsMappedOntoAllWallsOfTheSetAndTheSavedMappingsApplyToAnotherProject()
+        {
+            string mappings = TempFile(".xml");
+            using (Ui ui = new Ui())
+            {
+                ecoline win = WindowWithAssistantBuilding(ui);
+                GeometryDataSet data = Data(win);
+                GeometryDataSet.AreasRow wall = Walls(win)[0];
+                GeometryDataSet.SetsRow set = data.Sets.Cast<GeometryDataSet.SetsRow>().Single(s => s.SetID == wall.SetID);
+                List<GeometryDataSet.AreasRow> inSet = Walls(win).Where(w => w.SetID == set.SetID).ToList();
+
+                Ui.Call(win, "ApplyMapping", data.Sets.NameColumn, set.Name, set.SetType, (int)PrimitiveType.Wall_Ext, WallXml, true, false);
+
+                Assert.All(inSet, w => Assert.Equal("AW 30", w.EnergyParam1));
+                Assert.All(inSet, w => Assert.Equal("0.28", w.UValue));
+                Assert.All(inSet, w => Assert.Equal("AW 30", w.GeoPropertiesRow.BuildingPartsRow.Name));
+                Assert.Equal(1, data.BuildingParts.Count);
+                DataTable actual = Ui.Get<DataTable>(win, "ActualMappingsTable");
+                Assert.Contains(actual.Rows.Cast<DataRow>(), r => (int)r["Type"] == 1 && (string)r["Name"] == "AW 30");
+
+                Ui.Call(win, "SaveMappings", mappings);
+
+                ecoline other = WindowWithAssistantBuilding(ui);
+                Ui.Call(other, "LoadMappings", mappings);
+                Assert.All(Walls(other).Where(w => w.SetID == Data(other).Sets.Cast<GeometryDataSet.SetsRow>().Single(s => s.Name == set.Name && s.SetType == set.SetType).SetID),
+                    w => Assert.Equal("AW 30", w.EnergyParam1));
+            }
+            File.Delete(mappings);
+        }
+
+        [Fact]
+        public void OpeningAddedByTheDialogLiesOnTheWallWithItsPartSetAndPreviewAndLeavesNoLooseGeometry()
+        {
+            using (Ui ui = new Ui())
+            {
+                ecoline win = WindowWithAssistantBuilding(ui);
+                GeometryDataSet data = Data(win);
+                GeometryDataSet.AreasRow wall = Walls(win).OrderByDescending(w => w.Length).First();
+                Ui.Set(win, "dragdropType", PrimitiveType.Window);
+                int openings = data.Openings.Count;
+
+                ui.Answer = f => DialogResult.OK;
+                // adding openings is behind the licence feature ADD_WALLS: call what the drop runs behind the check
+                Ui.Call(win, "AddNewOpenings", WindowXml, new List<DataRow> { wall });
+
+                GeometryDataSet.OpeningsRow opening = data.Openings[data.Openings.Count - 1];
+                Assert.Equal(openings + 1, data.Openings.Count);
+                Assert.Equal(wall.AreaID, opening.AreaID);
+                Assert.Equal(5, opening.AreaTypeID);
+                Assert.Equal("Window 1", opening.EnergyParam1);
+                Assert.Equal(1200, opening.Length, 3);
+                Assert.Equal(1400, opening.Height, 3);
+                Assert.False(string.IsNullOrEmpty(opening.GeoPropertiesRow.Image2D));
+                Assert.Equal("Window 1", data.Sets.Cast<GeometryDataSet.SetsRow>().Single(s => s.SetID == opening.SetID).Name);
+                Assert.All(data.GeoProperties.Cast<GeometryDataSet.GeoPropertiesRow>(),
+                    g => Assert.True(g.GetAreasRows().Length + g.GetOpeningsRows().Length + g.GetRoomBooksRows().Length > 0));
+            }
+        }
+
+        [Fact]
+        public void AreaIsMarkedDeletedRestoredAndFinallyDeleted()
+        {
+            using (Ui ui = new Ui())
+            {
+                ecoline win = WindowWithAssistantBuilding(ui);
+                GeometryDataSet data = Data(win);
+                KryptonDataGridView dgvAreas = Ui.Get<KryptonDataGridView>(win, "dgvAreas");
+                dgvAreas.ClearSelection();
+                dgvAreas.Rows[0].Selected = true;
+                GeometryDataSet.AreasRow area = (GeometryDataSet.AreasRow)((DataRowView)dgvAreas.Rows[0].DataBoundItem).Row;
+                int count = data.Areas.Count;
+
+                Ui.Call(win, "ElementDelResOperations", dgvAreas, true, false);
+                Assert.True(area.GeoPropertiesRow.Deleted);
+                Ui.Call(win, "ElementDelResOperations", dgvAreas, false, false);
+                Assert.False(area.GeoPropertiesRow.Deleted);
+
+                ui.Answer = f => DialogResult.No;
+                Ui.Call(win, "ElementDelResOperations", dgvAreas, true, true);
+                Assert.Equal(count, data.Areas.Count);
+                ui.Answer = f => DialogResult.Yes;
+                Ui.Call(win, "ElementDelResOperations", dgvAreas, true, true);
+                Assert.Equal(count - 1, data.Areas.Count);
+            }
+        }
+
+        [Fact]
+        public void AreasAreRenamedByTheNamingConvention()
+        {
+            using (Ui ui = new Ui())
+            {
+                ecoline win = WindowWithAssistantBuilding(ui);
+                Globals globals = Ui.Get<Globals>(win, "_globals");
+                globals.AppSettings.App_AreaNameTag = "15";       // room, type
+                globals.AppSettings.App_AreaNameDivider = "-";
+                globals.AppSettings.App_AreaNameOW = "AW";
+                Ui.Call(win, "UpdateAreaNames", false);
+                string room = Data(win).RoomBooks[0].Name;
+                Assert.All(Walls(win), w => Assert.Equal(room + "-AW", w.Name));
+                globals.AppSettings.Reload();
+            }
+        }
+
+        [Fact]
+        public void TinyAreasAreMarkedAndEmptyAreasDeletedAfterAnImport()
+        {
+            using (Ui ui = new Ui())
+            {
+                ecoline win = WindowWithAssistantBuilding(ui);
+                GeometryDataSet data = Data(win);
+                List<GeometryDataSet.AreasRow> walls = Walls(win);
+                walls[0].BruttoArea = 0.05e6;     // 0.05 m², below the setting of 0.1 m²
+                walls[1].BruttoArea = 0.001;      // nothing
+                Ui.Call(win, "DeleteAreasSmallerThan");
+                Assert.True(walls[0].GeoPropertiesRow.Deleted);
+                Assert.Equal(DataRowState.Detached, walls[1].RowState);
+                Assert.False(walls[2].GeoPropertiesRow.Deleted);
+            }
+        }
+
+        [Fact]
+        public void ExportAndPdfShowTheLicenceMessageAndWriteTheirFilesBehindTheCheck()
+        {
+            string export = TempFile(".xml"), pdf = TempFile(".pdf");
+            using (Ui ui = new Ui())
+            {
+                ecoline win = WindowWithAssistantBuilding(ui);
+                ui.Seen.Clear();
+                Ui.Command(win, "cmdExportToEcotech_Execute");
+                Ui.Command(win, "cmdPrintAreaListPDF_Execute");
+                Assert.Equal(2, ui.Seen.Count(s => s.Contains(Properties.Resources.Msg_DemoFileFormat) || s.Contains(Properties.Resources.Msg_NotActivated)));
+
+                // behind the check: what the commands run
+                GeometryDataSet data = Data(win);
+                Globals globals = Ui.Get<Globals>(win, "_globals");
+                Ui.Call(win, "Generate2DPreviewImages", 320, 200, false);
+                Assert.All(Walls(win), w => Assert.False(string.IsNullOrEmpty(w.GeoPropertiesRow.Image2D)));
+                new EcotechWriter.EcotechWriter(export, globals).WriteProject(data);
+                Assert.True(new FileInfo(export).Length > 0);
+                new PDFWriter(Application.StartupPath, pdf, globals).Write(data, true);
+                Assert.True(new FileInfo(pdf).Length > 0);
+            }
+            File.Delete(export);
+            File.Delete(pdf);
+        }
+
+        [Fact]
+        public void ReopenedProjectWithAnEmptyMappingListShowsItsOwnMappings()
+        {
+            string file = TempFile(".ecp");
+            using (Ui ui = new Ui())
+            {
+                ecoline win = WindowWithAssistantBuilding(ui);
+                Ui.Get<DataTable>(win, "ActualMappingsTable").Rows.Clear();
+                Ui.Call(win, "SaveEcolineProject", file);
+
+                ecoline other = WindowWithAssistantBuilding(ui);
+                GeometryDataSet data = Data(other);
+                Ui.Call(other, "ApplyMapping", data.Areas.UniqueIDColumn, Walls(other)[0].UniqueID, -1, (int)PrimitiveType.Wall_Ext, WallXml, true, false);
+                Ui.Call(other, "OpenEcolineProject", file);
+                DataTable actual = Ui.Get<DataTable>(other, "ActualMappingsTable");
+                Assert.DoesNotContain(actual.Rows.Cast<DataRow>(), r => (string)r["Name"] == "AW 30");
+                Assert.Contains(actual.Rows.Cast<DataRow>(), r => (int)r["Type"] == 1 && (string)r["Name"] == Properties.Resources.Str_NoMapping);
+            }
+            File.Delete(file);
+        }
+    }
+}
