@@ -66,6 +66,34 @@ namespace NorriRio.Tests
         }
 
         [Fact]
+        public void ImportFromTheCadHostFillsTheGridsAfterTheOibDialog()
+        {
+            // the CAD host stand-in runs while CADHOST_DRAWING names a drawing export
+            Environment.SetEnvironmentVariable("CADHOST_DRAWING", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TwoRooms.xml"));
+            try
+            {
+                using (Ui ui = new Ui())
+                {
+                    ecoline win = Ui.NewWindow();
+                    ui.Answer = f => f is OIBSettings ? DialogResult.OK : DialogResult.No;
+                    Ui.Command(win, "cmdImportFromARCHline_Execute");
+
+                    Assert.Contains(ui.Seen, s => s.StartsWith("Project settings"));
+                    GeometryDataSet data = Data(win);
+                    Assert.Equal(new[] { "Wohnen", "Atelier" }, data.RoomBooks.Cast<GeometryDataSet.RoomBooksRow>().Select(r => r.Name).ToArray());
+                    Assert.Equal(2, Ui.Get<DataGridView>(win, "dgvRooms").RowCount);
+                    Assert.Equal("Normal", data.Projects[0].ConstructionType);
+                    Assert.Equal(Properties.Resources.Msg_ProjectNotSaved, Ui.Get<ToolStripStatusLabel>(win, "lProjectPath").Text);
+                    Assert.False(Ui.Get<KryptonCommand>(win, "cmdEditAssistantBuilding").Enabled);
+                }
+            }
+            finally
+            {
+                Environment.SetEnvironmentVariable("CADHOST_DRAWING", null);
+            }
+        }
+
+        [Fact]
         public void BuildingAssistantMakesANewProjectShownInTheGridsWithDefaultUValues()
         {
             using (Ui ui = new Ui())
