@@ -80,10 +80,16 @@ namespace ComponentFactory.Krypton.Ribbon
                 if (_shownIndex == _selectedIndex)
                     e.Graphics.DrawRectangle(SystemPens.Highlight, 1, 1, imageArea.Width - 3, imageArea.Height - 3);
             }
-            ControlPaint.DrawScrollButton(e.Graphics, Width - ScrollWidth, 0, ScrollWidth, Height / 2, ScrollButton.Up,
-                _shownIndex > 0 ? ButtonState.Normal : ButtonState.Inactive);
-            ControlPaint.DrawScrollButton(e.Graphics, Width - ScrollWidth, Height / 2, ScrollWidth, Height - Height / 2, ScrollButton.Down,
-                _shownIndex < Count - 1 ? ButtonState.Normal : ButtonState.Inactive);
+            DrawScrollButton(e.Graphics, new Rectangle(Width - ScrollWidth, 0, ScrollWidth, Height / 2), true, _shownIndex > 0);
+            DrawScrollButton(e.Graphics, new Rectangle(Width - ScrollWidth, Height / 2, ScrollWidth, Height - Height / 2), false, _shownIndex < Count - 1);
+        }
+
+        private static void DrawScrollButton(Graphics graphics, Rectangle bounds, bool up, bool enabled)
+        {
+            ControlPaint.DrawButton(graphics, bounds, enabled ? ButtonState.Normal : ButtonState.Inactive);
+            int x = bounds.Left + bounds.Width / 2, y = bounds.Top + bounds.Height / 2, d = up ? -2 : 2;
+            graphics.FillPolygon(enabled ? SystemBrushes.ControlText : SystemBrushes.GrayText,
+                new[] { new Point(x - 4, y - d), new Point(x + 4, y - d), new Point(x, y + d) });
         }
     }
 }

@@ -118,7 +118,7 @@ namespace ComponentFactory.Krypton.Toolkit
             {
                 Text = caption ?? string.Empty,
                 FormBorderStyle = FormBorderStyle.FixedDialog,
-                StartPosition = FormStartPosition.CenterParent,
+                StartPosition = Form.ActiveForm == null ? FormStartPosition.CenterScreen : FormStartPosition.CenterParent,
                 MinimizeBox = false,
                 MaximizeBox = false,
                 ShowInTaskbar = false
