@@ -202,6 +202,7 @@ namespace NorriRio
             this.cbPitchRoof.Checked = (count == this._Shape.RoofAngles.Count-1);
 
             switchThroughOnly = false;
+            DrawRoof();
         }
 
         private void nudEdgeIndex_ValueChanged(object sender, EventArgs e)
@@ -234,6 +235,8 @@ namespace NorriRio
             }
 
             List<RoofPlane> planes = this._roof.GetRoofPlanes(false);
+            if (planes == null)
+                return;
 
             int num = 1;
             foreach (RoofPlane rp in planes)
