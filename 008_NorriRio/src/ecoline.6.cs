@@ -456,6 +456,14 @@ namespace NorriRio
             Draw3D(_globals.AppSettings.AutoZoomRotate3D);
         }
 
+        /// <summary>
+        /// Selection changes of a grid on a page that isn't shown come from new data, not from the user: they change no filter
+        /// </summary>
+        private static bool OnScreen(Control page, object sender)
+        {
+            return sender == null || page.Visible;
+        }
+
         private void cellOverview_SelectedPageChanged(object sender, EventArgs e)
         {
             if (cellOverview.SelectedIndex == 1)
@@ -466,7 +474,7 @@ namespace NorriRio
 
         private void dgvZones_SelectionChanged(object sender, EventArgs e)
         {
-            if (!startupFinished || geoData == null)
+            if (!startupFinished || geoData == null || !OnScreen(pageZones, sender))
                 return;
             activeTopLevel = DataGrids.Zones;
             SetRoomFilter("ZoneID IN " + IdList(SelectedIds(dgvZones, "ZoneID")));
@@ -474,7 +482,7 @@ namespace NorriRio
 
         private void dgvFloors_SelectionChanged(object sender, EventArgs e)
         {
-            if (!startupFinished || geoData == null)
+            if (!startupFinished || geoData == null || !OnScreen(pageFloors, sender))
                 return;
             activeTopLevel = DataGrids.Floors;
             SetRoomFilter("FloorID IN " + IdList(SelectedIds(dgvFloors, "FloorID")));
@@ -482,7 +490,7 @@ namespace NorriRio
 
         private void dgvRooms_SelectionChanged(object sender, EventArgs e)
         {
-            if (!startupFinished || geoData == null)
+            if (!startupFinished || geoData == null || !OnScreen(pageRooms, sender))
                 return;
             activeSubLevel = DataGrids.Rooms;
             string rooms = "RoomBookID IN " + IdList(SelectedIds(dgvRooms, "RoomBookID"));
@@ -491,7 +499,7 @@ namespace NorriRio
 
         private void dgvSets_SelectionChanged(object sender, EventArgs e)
         {
-            if (!startupFinished || geoData == null)
+            if (!startupFinished || geoData == null || !OnScreen(pageSets, sender))
                 return;
             activeSubLevel = DataGrids.Sets;
             string sets = "SetID IN " + IdList(SelectedIds(dgvSets, "SetID"));
@@ -500,7 +508,7 @@ namespace NorriRio
 
         private void dgvMappings_SelectionChanged(object sender, EventArgs e)
         {
-            if (!startupFinished || geoData == null)
+            if (!startupFinished || geoData == null || !OnScreen(pageMappings, sender))
                 return;
             activeSubLevel = DataGrids.Mappings;
             List<string> parts = new List<string>();

@@ -81,7 +81,13 @@ namespace NorriRio.Tests
                     Assert.Contains(ui.Seen, s => s.StartsWith("Project settings"));
                     GeometryDataSet data = Data(win);
                     Assert.Equal(new[] { "Wohnen", "Atelier" }, data.RoomBooks.Cast<GeometryDataSet.RoomBooksRow>().Select(r => r.Name).ToArray());
-                    Assert.Equal(2, Ui.Get<DataGridView>(win, "dgvRooms").RowCount);
+                    DataGridView rooms = Ui.Get<DataGridView>(win, "dgvRooms");
+                    Assert.Equal(2, rooms.RowCount);
+                    // the areas list follows the selected rooms
+                    List<int> selected = rooms.SelectedRows.Cast<DataGridViewRow>().Select(r => (int)((DataRowView)r.DataBoundItem)["RoomBookID"]).ToList();
+                    DataGridView areas = Ui.Get<DataGridView>(win, "dgvAreas");
+                    Assert.NotEqual(0, areas.RowCount);
+                    Assert.All(areas.Rows.Cast<DataGridViewRow>(), r => Assert.Contains((int)((DataRowView)r.DataBoundItem)["RoomBookID"], selected));
                     Assert.Equal("Normal", data.Projects[0].ConstructionType);
                     Assert.Equal(Properties.Resources.Msg_ProjectNotSaved, Ui.Get<ToolStripStatusLabel>(win, "lProjectPath").Text);
                     Assert.False(Ui.Get<KryptonCommand>(win, "cmdEditAssistantBuilding").Enabled);
