@@ -323,7 +323,6 @@ namespace NorriRio
         {
             roomUpdateActive = true;
             // copy values of room into controls
-            this._shapeChanged = false;
             tbRoomName.Text = _bAssistant.GetRoomName(Convert.ToInt32(nudActualRoom.Value), Convert.ToInt32(nudActualFloor.Value));
             this.cbZone.Text = _bAssistant.GetRoomZoneName(Convert.ToInt32(nudActualRoom.Value), Convert.ToInt32(nudActualFloor.Value));
             this._actualShape = _bAssistant.GetRoomShape(Convert.ToInt32(nudActualRoom.Value), Convert.ToInt32(nudActualFloor.Value));
@@ -348,6 +347,7 @@ namespace NorriRio
             this.cbMirrorHorizontal.Checked = this._actualShape.MirrorHorizontal;
             this.nudRotateRoom.Value = Convert.ToDecimal(this._actualShape.Rotate);
             this.selectFloorShape.SelectedIndex = (int)_actualShapeKind;
+            this._shapeChanged = false;
             this.cbZoneHasRoof.Checked = this._actualShape.HasRoof;
 
             this.btZoneEditRoof.Enabled = this.cbZoneHasRoof.Checked;
@@ -408,7 +408,7 @@ namespace NorriRio
                 }
                 foo.CreatePolygon();
                 decimal roomHeight = (bool)cbZoneOwnZoneHeight.Checked ? nudZoneHeight.Value : numValFloorHeight.Value;
-                _bAssistant.AddRoom(foo, floorID, cbZone.Text, NorriRio.Properties.Resources.Str_Room + " " + floorID.ToString() + "/" + (nudActualRoom.Maximum + 1).ToString(), _actualShape.OffsetComplete, Convert.ToDouble(roomHeight * 1000), Convert.ToInt32(nudActualRoom.Value), Convert.ToInt32(nudActualFloor.Value), !geometryOnly);
+                _bAssistant.AddRoom(foo, floorID, cbZone.Text, NorriRio.Properties.Resources.Str_Room + " " + floorID.ToString() + "/" + (nudActualRoom.Maximum + 1).ToString(), Convert.ToDouble(nudOffsetZ.Value * 1000), Convert.ToDouble(roomHeight * 1000), Convert.ToInt32(nudActualRoom.Value), Convert.ToInt32(nudActualFloor.Value), !geometryOnly);
             }
             else
             {
@@ -533,8 +533,8 @@ namespace NorriRio
             _bAssistant.DeleteFloor(Convert.ToInt32(nudActualFloor.Value));
             nudActualFloor.Maximum = _bAssistant.GetFloorCount();
             lNumFloors.Text = "/" + _bAssistant.GetFloorCount().ToString();
-            numValFloorHeight_ValueChanged(null, null);
             nudActualFloor_ValueChanged(null, null);
+            numValFloorHeight_ValueChanged(null, null);
             SendEcoDBEvent(new EcoDBEventArgs(EcoDBEvent.GeoDataChanged));
         }
 

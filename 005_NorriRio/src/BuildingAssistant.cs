@@ -315,6 +315,7 @@ namespace NorriRio
             {
                 Shape cShape = new Shape(ShapeKind.Rectangle);
                 cShape.Polygon = shape.Polygon.Clone();
+                cShape.Length1 = shape.Length1;
                 cShape.Polygon.Translate(-shape.OffsetX, -shape.OffsetY);
                 AddArea(roomID, cShape, new Point3D(shape.OffsetX, shape.OffsetY, roomTop), (int)Orientation.down, 0, -1, savedData);
             }
