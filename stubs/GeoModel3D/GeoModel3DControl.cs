@@ -16,24 +16,13 @@ namespace GeoModel3D
         private static readonly double Elevation = Math.PI / 6;
         private const double ZoomStep = 1.25;
         private readonly List<Face> _triangles = new List<Face>();
+        /// <summary>Magnification; 1 shows the whole model.</summary>
         private double _zoom = 1;
 
         public GeoModel3DControl()
         {
             SetStyle(ControlStyles.ResizeRedraw | ControlStyles.OptimizedDoubleBuffer | ControlStyles.AllPaintingInWmPaint, true);
             BackColor = Color.White;
-        }
-
-        /// <summary>Number of triangles kept.</summary>
-        public int TriangleCount
-        {
-            get { return _triangles.Count; }
-        }
-
-        /// <summary>Magnification; 1 shows the whole model.</summary>
-        public double Zoom
-        {
-            get { return _zoom; }
         }
 
         public void Clear()
@@ -43,8 +32,8 @@ namespace GeoModel3D
         }
 
         /// <summary>
-        /// Adds triangles (each 3 points, as triangulation gives them) in one colour with an opacity from 0 to 1;
-        /// tag is the element they belong to.
+        /// Adds triangles (each 3 points, as triangulation gives them) in one colour with an opacity from 0 to 1.
+        /// The element they belong to (tag) is not needed here: this view does not pick elements.
         /// </summary>
         public void AddTriangles(IEnumerable triangles, Color color, double opacity, object tag)
         {
@@ -52,7 +41,7 @@ namespace GeoModel3D
                 return;
             Color shade = Color.FromArgb((int)Math.Round(Math.Max(0, Math.Min(1, opacity)) * 255), color);
             foreach (IEnumerable<Point3D> triangle in triangles)
-                _triangles.Add(new Face { Points = triangle.ToArray(), Color = shade, Tag = tag });
+                _triangles.Add(new Face { Points = triangle.ToArray(), Color = shade });
             Invalidate();
         }
 
@@ -116,7 +105,6 @@ namespace GeoModel3D
         {
             public Point3D[] Points;
             public Color Color;
-            public object Tag;
         }
     }
 }

@@ -79,11 +79,6 @@ namespace ComponentFactory.Krypton.Docking
             return Encoding.UTF8.GetBytes(layout.ToString());
         }
 
-        public void SaveConfigToFile(string filename)
-        {
-            File.WriteAllBytes(filename, SaveConfigToArray());
-        }
-
         /// <summary>Puts each page named in the layout into its cell, with its visibility, and selects the cell's page.</summary>
         public void LoadConfigFromArray(byte[] buffer)
         {

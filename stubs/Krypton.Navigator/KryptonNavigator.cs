@@ -138,15 +138,15 @@ namespace ComponentFactory.Krypton.Navigator
             bool headerMode = _navigatorMode == NavigatorMode.HeaderGroup || _navigatorMode == NavigatorMode.HeaderGroupTab;
             _header.Visible = headerMode && Header.HeaderVisiblePrimary;
             _heading.Text = _selectedPage == null ? string.Empty : TextOf(_selectedPage, Header.HeaderValuesPrimary.MapHeading);
-            _heading.Image = _selectedPage?.ImageSmall;
             _close.Visible = _selectedPage != null && Button.CloseButtonDisplay != ButtonDisplay.Hide
                 && Button.CloseButtonAction != CloseButtonAction.None;
 
             _bar.Items.Clear();
             foreach (KryptonPage page in visiblePages)
             {
+                // Pages have no images here, so a bar that maps no text shows the title.
                 string text = TextOf(page, Bar.BarMapText);
-                ToolStripButton tab = new ToolStripButton(text.Length == 0 && page.ImageSmall == null ? TextOf(page, MapKryptonPageText.TextTitle) : text, page.ImageSmall);
+                ToolStripButton tab = new ToolStripButton(text.Length == 0 ? TextOf(page, MapKryptonPageText.TextTitle) : text);
                 tab.Checked = page == _selectedPage;
                 tab.Click += (sender, e) => SelectedPage = page;
                 _bar.Items.Add(tab);

@@ -28,10 +28,6 @@ namespace ComponentFactory.Krypton.Navigator
             set { _textTitle = value ?? string.Empty; Navigator?.RefreshView(); }
         }
 
-        public Image ImageSmall { get; set; }
-
-        public string ToolTipTitle { get; set; }
-
         public Size AutoHiddenSlideSize { get; set; }
 
         public int Flags { get; set; }

@@ -50,12 +50,6 @@ namespace ComponentFactory.Krypton.Toolkit
             set { _text = value ?? string.Empty; ShowText(); }
         }
 
-        public string ToolTipTitle
-        {
-            get { return _item.ToolTipText; }
-            set { _item.ToolTipText = value; }
-        }
-
         public Image Image
         {
             get { return _item.Image; }
@@ -177,14 +171,12 @@ namespace ComponentFactory.Krypton.Toolkit
     {
         public string Text { get; set; } = string.Empty;
 
-        public Image Image { get; set; }
-
         public KryptonCommand KryptonCommand { get; set; }
 
         internal override void AddTo(ToolStripItemCollection target, IList<KryptonContextMenuItemBase> siblings)
         {
             string text = KryptonCommand != null && !string.IsNullOrEmpty(KryptonCommand.Text) ? KryptonCommand.Text : Text;
-            ToolStripMenuItem menuItem = new ToolStripMenuItem(text, Image);
+            ToolStripMenuItem menuItem = new ToolStripMenuItem(text);
             menuItem.Enabled = KryptonCommand == null || KryptonCommand.Enabled;
             menuItem.Click += (sender, e) => KryptonCommand?.PerformExecute();
             target.Add(menuItem);

@@ -39,8 +39,6 @@ namespace ComponentFactory.Krypton.Toolkit
 
     public class KryptonPanel : Panel, ISupportInitialize
     {
-        public PaletteNode StateCommon { get; } = new PaletteNode();
-
         void ISupportInitialize.BeginInit()
         {
         }
