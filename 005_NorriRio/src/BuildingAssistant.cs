@@ -639,7 +639,7 @@ namespace NorriRio
             aRow.Height = shape.Area / aRow.Length;
             aRow.Width = width;
 
-            aRow.Orientation = CalculateOrientation((int)orientation);
+            aRow.Orientation = CalculateOrientation(Math.Round(orientation));
             if (inclination == 180)
                 aRow.OrientationString = Properties.Resources.Str_OrientationDown;
             else
