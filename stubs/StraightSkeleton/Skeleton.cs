@@ -54,7 +54,7 @@ namespace straightskeleton
         public class Face
         {
             public Edge edge;
-            /// <summary>One loop of Point3d: the edge's start and end, then up over the skeleton back to the start</summary>
+            /// <summary>One loop of Point3d: the edge's start and end, then up over the skeleton back to the start (none for an edge without length)</summary>
             public LoopL points;
         }
     }
@@ -110,7 +110,7 @@ namespace straightskeleton
             double side = area > 0 ? 1 : -1;      // interior left of the edges (counter-clockwise) or right
             _tol = 1e-9 * Math.Max(scale, 1);
 
-            WEdge[] wedges = new WEdge[n];
+            List<WEdge> wedges = new List<WEdge>();     // edges without length get no face
             for (int i = 0; i < n; i++)
             {
                 Edge e = edges[i];
@@ -118,14 +118,14 @@ namespace straightskeleton
                     throw new ArgumentException("edge " + i + " has no roof slope");
                 double len = Math.Sqrt(Math.Pow(e.end.x - e.start.x, 2) + Math.Pow(e.end.y - e.start.y, 2));
                 if (len <= _tol)
-                    throw new ArgumentException("edge " + i + " has no length");
+                    continue;
                 WEdge w = new WEdge { face = i, ax = e.start.x, ay = e.start.y };
                 w.ux = (e.end.x - e.start.x) / len;
                 w.uy = (e.end.y - e.start.y) / len;
                 w.nx = -w.uy * side;
                 w.ny = w.ux * side;
                 w.speed = Math.Tan(e.machine.angle);
-                wedges[i] = w;
+                wedges.Add(w);
                 double cos = Math.Cos(e.machine.angle), sin = Math.Sin(e.machine.angle);
                 e.linearForm = new LinearForm3D(-w.nx * cos, -w.ny * cos, sin, (w.nx * w.ax + w.ny * w.ay) * cos);
             }
@@ -134,9 +134,11 @@ namespace straightskeleton
             for (int i = 0; i < n; i++)
                 _arcs[i] = new List<Point3d[]>();
 
+            if (wedges.Count < 3)
+                throw new ArgumentException("an outline needs three edges");
             List<WVertex> first = new List<WVertex>();
-            for (int i = 0; i < n; i++)
-                first.Add(NewVertex(edges[i].start.x, edges[i].start.y, 0, wedges[(i + n - 1) % n], wedges[i]));
+            for (int i = 0; i < wedges.Count; i++)
+                first.Add(NewVertex(wedges[i].ax, wedges[i].ay, 0, wedges[(i + wedges.Count - 1) % wedges.Count], wedges[i]));
             List<List<WVertex>> loops = new List<List<WVertex>> { first };
 
             for (int guard = 0; loops.Count > 0; guard++)
@@ -161,7 +163,8 @@ namespace straightskeleton
             for (int i = 0; i < n; i++)
             {
                 Output.Face face = new Output.Face { edge = edges[i], points = new LoopL() };
-                face.points.add(Chain(edges[i], _arcs[i]));
+                if (wedges.Exists(w => w.face == i))
+                    face.points.add(Chain(edges[i], _arcs[i]));
                 faces.put(edges[i], face);
             }
             output = new Output { faces = faces };
