@@ -1,6 +1,8 @@
 // Stand-in for the drawing-canvas library (namespaces Canvas and Canvas.DrawTools) that FreeFormDraw and
 // DrawingCanvas use: a model of layers holding lines, and a control that draws them. Only the members they call.
+using System;
 using System.Collections.Generic;
+using System.Linq;
 using System.Drawing;
 using System.Windows.Forms;
 
@@ -61,9 +63,23 @@ namespace Canvas
 
         public ICanvasLayer ActiveLayer { get; set; }
 
+        /// <summary>Center of the lines of all layers (the origin while there are none)</summary>
         public UnitPoint CenterPoint
         {
-            get { return new UnitPoint(0, 0); }
+            get
+            {
+                double minX = double.MaxValue, minY = double.MaxValue, maxX = double.MinValue, maxY = double.MinValue;
+                foreach (ICanvasLayer layer in _layers)
+                    foreach (DrawTools.Line line in layer.Objects.OfType<DrawTools.Line>())
+                        foreach (UnitPoint p in new[] { line.P1, line.P2 })
+                        {
+                            minX = Math.Min(minX, p.X);
+                            minY = Math.Min(minY, p.Y);
+                            maxX = Math.Max(maxX, p.X);
+                            maxY = Math.Max(maxY, p.Y);
+                        }
+                return minX > maxX ? new UnitPoint(0, 0) : new UnitPoint((minX + maxX) / 2, (minY + maxY) / 2);
+            }
         }
 
         public void AddDrawTool(string key, object tool)
