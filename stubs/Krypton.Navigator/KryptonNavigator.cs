@@ -4,7 +4,6 @@
 using System;
 using System.Collections.ObjectModel;
 using System.ComponentModel;
-using System.Drawing;
 using System.Linq;
 using System.Windows.Forms;
 using ComponentFactory.Krypton.Toolkit;
@@ -141,7 +140,11 @@ namespace ComponentFactory.Krypton.Navigator
             _close.Visible = _selectedPage != null && Button.CloseButtonDisplay != ButtonDisplay.Hide
                 && Button.CloseButtonAction != CloseButtonAction.None;
 
+            ToolStripItem[] oldTabs = new ToolStripItem[_bar.Items.Count];
+            _bar.Items.CopyTo(oldTabs, 0);
             _bar.Items.Clear();
+            foreach (ToolStripItem oldTab in oldTabs)
+                oldTab.Dispose();
             foreach (KryptonPage page in visiblePages)
             {
                 // Pages have no images here, so a bar that maps no text shows the title.
