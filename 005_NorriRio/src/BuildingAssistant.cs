@@ -300,7 +300,7 @@ namespace NorriRio
 
         private void BuildRoomAreas(Shape shape, GeometryDataSet.RoomBooksRow rRow, double roomBase, double roomTop, bool addTop, List<SavedRoomData> savedData = null)
         {
-            int i, j, roomID = rRow.RoomBookID;
+            int i, j, ringStart = 0, roomID = rRow.RoomBookID;
             ClipperPolygon polygon = shape.Polygon;
 
             if (savedData == null)
@@ -332,14 +332,15 @@ namespace NorriRio
                     double orientation = _geo.DirectionOfLine(p3, pn3) - 90;
                     if (orientation < 0)
                         orientation += 360;
-                    AddArea(roomID, r, p3, orientation, 90, j, savedData);
+                    AddArea(roomID, r, p3, orientation, 90, ringStart + j, savedData);
                     p3 = pn3;
                 }
                 Rectangle r2 = new Rectangle(_geo.LengthOfLine(p3, o3), roomTop - roomBase);
                 double orientation2 = _geo.DirectionOfLine(p3, o3) - 90;
                 if (orientation2 < 0)
                     orientation2 += 360;
-                AddArea(roomID, r2, p3, orientation2, 90, polygon.PolyPoly[i].Count, savedData);
+                AddArea(roomID, r2, p3, orientation2, 90, ringStart + polygon.PolyPoly[i].Count, savedData);
+                ringStart += polygon.PolyPoly[i].Count;
             }
 
             if (!addTop)              

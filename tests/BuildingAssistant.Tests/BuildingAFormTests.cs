@@ -7,6 +7,9 @@ using GeometryDB;
 using NorriRio;
 using Xunit;
 
+// the forms and the resource readers Mono loads for them are not made for several threads at once
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
 namespace BuildingAssistant.Tests
 {
     /// <summary>

@@ -87,5 +87,28 @@ namespace BuildingAssistant.Tests
             Assert.All(gables, g => Assert.Equal(8 * ridge / 2 / 1000, g.BruttoArea / 1e6, 3));
             Assert.Equal((80e6 * 2800 + 8000 * ridge / 2 * 10000) / 1e9, room.BruttoVolume / 1e9, 3);
         }
+        [Fact]
+        public void OpeningStaysOnItsWallWhenACourtyardRoomIsRebuilt()
+        {
+            Shape courtyard = new Shape(ShapeKind.OForm) { Length1 = 10000, Height1 = 8000, Length2 = 3000, Height2 = 3000, Length3 = 3000, Height3 = 3000 };
+            GeometryDataSet.RoomBooksRow room = DrawRoom(courtyard, 3000);
+            Assert.Equal(Enumerable.Range(1, 8), Areas(room, 1).Select(w => w.ShapeEdgeIndex).OrderBy(i => i));
+            GeometryDataSet.AreasRow wall = Areas(room, 1).Single(w => w.ShapeEdgeIndex == 2);
+            GeometryDataSet.GeoPropertiesRow geo = _data.GeoProperties.NewGeoPropertiesRow();
+            geo.Polygon = new Clipper.ClipperPolygon().ToXML();
+            _data.GeoProperties.AddGeoPropertiesRow(geo);
+            GeometryDataSet.OpeningsRow window = _data.Openings.NewOpeningsRow();
+            window.AreaID = wall.AreaID;
+            window.AreaTypeID = 5;
+            window.GeoPropertyID = geo.GeoPropertyID;
+            _data.Openings.AddOpeningsRow(window);
+
+            _assistant.SetRoomName(1, 1, "Courtyard");
+            _assistant.UpdateAllRooms();
+
+            GeometryDataSet.AreasRow carrier = _data.Areas.Cast<GeometryDataSet.AreasRow>().Single(a => a.AreaID == window.AreaID);
+            Assert.Equal(2, carrier.ShapeEdgeIndex);
+            Assert.Equal("10000,0,0", carrier.GeoPropertiesRow.ReferencePoint);
+        }
     }
 }
