@@ -10,8 +10,8 @@ namespace NorriRio
 {
     /// <summary>
     /// Asks the update server for the newest version. The server is the address named by the
-    /// setting "UpdateServer" in the program's .config file (a local file or a loopback address);
-    /// its answer's first line is the newest version number.
+    /// setting "UpdateServer" in the program's .config file (a file beside the program, a file URI or
+    /// a loopback address); its answer's first line is the newest version number.
     /// </summary>
     public class UpdateCheck : Form
     {
@@ -46,7 +46,12 @@ namespace NorriRio
             Version current = Assembly.GetExecutingAssembly().GetName().Version;
             try
             {
-                WebRequest request = WebRequest.Create(ConfigurationManager.AppSettings["UpdateServer"]);
+                // a relative file name is read beside the program
+                string setting = ConfigurationManager.AppSettings["UpdateServer"] ?? "";
+                Uri server;
+                if (!Uri.TryCreate(setting, UriKind.Absolute, out server))
+                    server = new Uri(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, setting));
+                WebRequest request = WebRequest.Create(server);
                 request.Timeout = 5000;
                 string answer;
                 using (WebResponse response = request.GetResponse())

@@ -100,6 +100,118 @@ namespace NorriRio.Tests
         }
 
         [Fact]
+        public void StartChecksTheUpdateServerWhenSetAndRestoresTheAutoSavedProject()
+        {
+            string update = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "update.txt");
+            using (Ui ui = new Ui())
+            {
+                ecoline win = WindowWithAssistantBuilding(ui);
+                Globals globals = Ui.Get<Globals>(win, "_globals");
+                globals.AppSettings.App_AutoSaveStep = 2;
+                globals.AutoSaveCounter = 0;
+                File.Delete(globals.AutoSaveFileName);
+                Ui.Call(win, "SetProjectChanged");
+                Assert.False(File.Exists(globals.AutoSaveFileName));
+                Ui.Call(win, "SetProjectChanged");
+                Assert.True(File.Exists(globals.AutoSaveFileName));
+
+                File.WriteAllText(update, "99.0\n");
+                ui.Seen.Clear();
+                ui.Answer = f => DialogResult.Yes;
+                ecoline next = Ui.NewWindow(g => g.AppSettings.App_StartUpdateCheckOnStart = true, true);
+                Assert.Contains(ui.Seen, s => s.StartsWith(Properties.Resources.Title_Update) && s.Contains("99.0"));
+                Assert.Contains(ui.Seen, s => s.Contains(Properties.Resources.Msg_AutoSaveFileFound));
+                Assert.Equal(Data(win).RoomBooks[0].Name, Data(next).RoomBooks[0].Name);
+                Assert.False(File.Exists(globals.AutoSaveFileName));
+
+                File.WriteAllText(update, "0.1\n");
+                ui.Seen.Clear();
+                Ui.NewWindow(g => g.AppSettings.App_StartUpdateCheckOnStart = true);
+                Assert.DoesNotContain(ui.Seen, s => s.StartsWith(Properties.Resources.Title_Update));
+            }
+            File.Delete(update);
+        }
+
+        [Fact]
+        public void RoomDraggedOntoAnotherZoneMovesThere()
+        {
+            using (Ui ui = new Ui())
+            {
+                ecoline win = WindowWithAssistantBuilding(ui);
+                GeometryDataSet data = Data(win);
+                int zone = data.AddZone("Unheated");
+                DataGridView zones = Ui.Get<DataGridView>(win, "dgvZones");
+                Application.DoEvents();
+                int index = zones.Rows.Cast<DataGridViewRow>().Single(r => (int)((DataRowView)r.DataBoundItem)["ZoneID"] == zone).Index;
+                System.Drawing.Rectangle rect = zones.GetRowDisplayRectangle(index, false);
+                System.Drawing.Point p = zones.PointToScreen(new System.Drawing.Point(rect.X + rect.Width / 2, rect.Y + rect.Height / 2));
+                GeometryDataSet.RoomBooksRow room = data.RoomBooks[0];
+                Ui.Call(win, "dgvZones_DragDrop", zones, new DragEventArgs(new DataObject(room), 0, p.X, p.Y, DragDropEffects.Move, DragDropEffects.Move));
+                Assert.Equal(zone, room.ZoneID);
+            }
+        }
+
+        [Fact]
+        public void AreaTypeFilterAndTwoDViewFollowTheSelection()
+        {
+            using (Ui ui = new Ui())
+            {
+                ecoline win = WindowWithAssistantBuilding(ui);
+                DataGridView areas = Ui.Get<DataGridView>(win, "dgvAreas");
+                int all = areas.RowCount;
+                Ui.Call(win, "outerWallsVisible_Click", Ui.Get<ToolStripButton>(win, "btShowOuterWallsOnly"), EventArgs.Empty);
+                Assert.Equal(Walls(win).Count, areas.RowCount);
+                Assert.All(areas.Rows.Cast<DataGridViewRow>(), r => Assert.Equal(1, (int)((DataRowView)r.DataBoundItem)["AreaTypeID"]));
+                Ui.Call(win, "allAreasVisible_Click", Ui.Get<ToolStripButton>(win, "btShowAllAreas"), EventArgs.Empty);
+                Assert.Equal(all, areas.RowCount);
+
+                Ui.Get<ComponentFactory.Krypton.Navigator.KryptonPage>(win, "pageGraphics2D").Select();
+                Ui.Call(win, "viewChange_Click", win, EventArgs.Empty);
+                areas.ClearSelection();
+                areas.Rows[0].Selected = true;
+                Application.DoEvents();
+                Assert.NotNull(Ui.Get<Panel>(win, "graphPanel").BackgroundImage);
+            }
+        }
+
+        [Fact]
+        public void EditedOpeningTakesTheDialogsSizes()
+        {
+            using (Ui ui = new Ui())
+            {
+                ecoline win = WindowWithAssistantBuilding(ui);
+                GeometryDataSet data = Data(win);
+                Ui.Set(win, "dragdropType", PrimitiveType.Window);
+                ui.Answer = f => DialogResult.OK;
+                Ui.Call(win, "AddNewOpenings", WindowXml, new List<DataRow> { Walls(win).OrderByDescending(w => w.Length).First() });
+                GeometryDataSet.OpeningsRow opening = data.Openings[data.Openings.Count - 1];
+
+                ui.Answer = f => { ((NumericUpDown)Ui.All(f).First(c => c.Name == "nudWidth")).Value = 2.0m; return DialogResult.OK; };
+                Ui.Call(win, "EditOpening", opening);
+                Assert.Equal(2000, opening.Length, 3);
+                Assert.Equal(2000 * 1400, opening.BruttoArea, 0);
+                Assert.Equal(2000, new Clipper.ClipperPolygon(opening.GeoPropertiesRow.Polygon).ToGraphicsPath().GetBounds().Width, 0);
+            }
+        }
+
+        [Fact]
+        public void WindowMenuHidesAPageAndResetBringsItBack()
+        {
+            using (Ui ui = new Ui())
+            {
+                ecoline win = Ui.NewWindow();
+                var page = Ui.Get<ComponentFactory.Krypton.Navigator.KryptonPage>(win, "pageSets");
+                KryptonContextMenuCheckBox item = Ui.Get<KryptonContextMenu>(win, "cmWindow").Items.OfType<KryptonContextMenuCheckBox>().Single(i => i.Tag.Equals(page.UniqueName));
+                item.Checked = false;
+                Ui.Call(win, "SwitchPage", item, EventArgs.Empty);
+                Assert.False(page.Visible);
+                Ui.Call(win, "miResetLayoutToDefault_Click", null, EventArgs.Empty);
+                Assert.True(page.Visible);
+                Assert.True(item.Checked);
+            }
+        }
+
+        [Fact]
         public void BuildingAssistantMakesANewProjectShownInTheGridsWithDefaultUValues()
         {
             using (Ui ui = new Ui())

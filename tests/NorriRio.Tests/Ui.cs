@@ -64,11 +64,13 @@ namespace NorriRio.Tests
             }
         }
 
-        public static ecoline NewWindow()
+        public static ecoline NewWindow(Action<Globals> settings = null, bool keepAutoSave = false)
         {
             Globals globals = new Globals();
-            if (System.IO.File.Exists(globals.AutoSaveFileName))
+            if (System.IO.File.Exists(globals.AutoSaveFileName) && !keepAutoSave)
                 System.IO.File.Delete(globals.AutoSaveFileName);
+            if (settings != null)
+                settings(globals);
             ecoline win = new ecoline(globals);
             win.Show();
             Application.DoEvents();
