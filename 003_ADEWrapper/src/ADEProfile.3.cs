@@ -70,20 +70,11 @@ namespace ADEWrapper
 
         public ADEProfile BoolOperation(ADEProfile profile2, ProfileBoolOpType opType)
         {
-            if (opType == ProfileBoolOpType.BoolSlice)
-            {
-                //the pieces of this profile inside and outside of profile2
-                ADEProfile slices = BoolOperation(profile2, ProfileBoolOpType.BoolIntersect);
-                slices.Combine(BoolOperation(profile2, ProfileBoolOpType.BoolDif));
-                return slices;
-            }
-
             ClipperLib.ClipType clipType = ClipperLib.ClipType.ctIntersection;
             switch (opType)
             {
                 case ProfileBoolOpType.BoolDif: clipType = ClipperLib.ClipType.ctDifference; break;
                 case ProfileBoolOpType.BoolUnion: clipType = ClipperLib.ClipType.ctUnion; break;
-                case ProfileBoolOpType.BoolXor: clipType = ClipperLib.ClipType.ctXor; break;
             }
 
             ClipperLib.Clipper c = new ClipperLib.Clipper();

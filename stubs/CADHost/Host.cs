@@ -26,8 +26,6 @@ namespace CADHost
             _drawingFile = drawingFile;
         }
 
-        public string DrawingFile { get { return _drawingFile; } }
-
         // what the host was asked to show or draw, oldest first
         public static IList<string> Requests { get { return _requests; } }
 

@@ -39,8 +39,7 @@ namespace Clipper
     {
         ctIntersection = Lib.ClipType.ctIntersection,
         ctUnion = Lib.ClipType.ctUnion,
-        ctDifference = Lib.ClipType.ctDifference,
-        ctXor = Lib.ClipType.ctXor
+        ctDifference = Lib.ClipType.ctDifference
     }
 
     public enum PolyType

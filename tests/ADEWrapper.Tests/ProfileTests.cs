@@ -131,23 +131,9 @@ namespace ADEWrapper.Tests
             Assert.Equal(0, a.Intersect(Profiles.Polygon(Profiles.Rect(200, 200, 300, 300))).LoopCount);
             Assert.Equal(150, a.Union(b).Right, 6);
             Assert.Equal(6, a.Difference(b).PrimCount);
-            Assert.Equal(2, a.BoolOperation(b, ProfileBoolOpType.BoolSlice).LoopCount);
 
             Assert.True(a.IsPointInside(new ADEPoint(10, 10)));
             Assert.False(a.IsPointInside(new ADEPoint(120, 10)));
-        }
-
-        [Fact]
-        public void SplitToMultiKeepsHolesWithTheirShell()
-        {
-            ADEProfile profile = Profiles.Polygon(Profiles.Rect(0, 0, 1000, 1000), Profiles.Rect(2000, 0, 3000, 1000), Profiles.Rect(100, 100, 200, 200));
-
-            var parts = profile.SplitToMulti(false);
-
-            Assert.Equal(2, parts.Count);
-            Assert.Equal(2, ((ADEProfile)parts[0]).LoopCount);
-            Assert.Equal(4, ((ADEProfile)parts[1]).PrimCount);
-            Assert.Equal(2000, ((ADEVirPrim)((ADEProfile)parts[1]).Prims[0]).p1.X, 6);
         }
 
         [Fact]

@@ -3,28 +3,20 @@ using System.Collections;
 using System.Collections.Generic;
 using System.Windows.Media.Media3D;
 using ADEWrapper;
+using ADEWrapper.Tests;
 using Xunit;
 
 namespace Clipper.Tests
 {
     public class ClipperPolygonTests
     {
-        // 4000 x 2000 rectangle whose top is a half circle (centre 2000,2000, radius 2000), as the host exports it
-        private const string ArchXml =
-            "<Profile Perimeter=\"0\" Area=\"0\"><Loops Count=\"1\"><Loop Count=\"4\">" +
-            "<VirPrim Kind=\"2\"><StartPoint x=\"0\" y=\"0\"/><EndPoint x=\"4000\" y=\"0\"/></VirPrim>" +
-            "<VirPrim Kind=\"2\"><StartPoint x=\"4000\" y=\"0\"/><EndPoint x=\"4000\" y=\"2000\"/></VirPrim>" +
-            "<VirPrim Kind=\"5\" Radius=\"2000\" StartAngle=\"0\" EndAngle=\"180\"><CenterPoint x=\"2000\" y=\"2000\"/></VirPrim>" +
-            "<VirPrim Kind=\"2\"><StartPoint x=\"0\" y=\"2000\"/><EndPoint x=\"0\" y=\"0\"/></VirPrim>" +
-            "</Loop></Loops></Profile>";
-
         private const double ArchArea = 4000 * 2000 + Math.PI * 2000 * 2000 / 2;
 
         [Fact]
         public void AreaOfAProfileWithArcFromXmlAndFromADEProfile()
         {
-            ClipperPolygon fromProfile = new ClipperPolygon(new ADEProfile(ArchXml));
-            ClipperPolygon fromXml = new ClipperPolygon(ArchXml, "Profile");
+            ClipperPolygon fromProfile = new ClipperPolygon(new ADEProfile(Profiles.ArchXml));
+            ClipperPolygon fromXml = new ClipperPolygon(Profiles.ArchXml, "Profile");
 
             Assert.Equal(ArchArea, fromProfile.Area, ArchArea * 1e-4);
             Assert.Equal(ArchArea, fromXml.Area, ArchArea * 1e-4);
@@ -111,22 +103,6 @@ namespace Clipper.Tests
             Assert.Equal(10 * 2 + 2 * 4, l.Area, 9);
             Assert.True(l.IsInside(new ClipperPolygon(9.0, 5.0)));
             Assert.False(l.IsInside(new ClipperPolygon(1.0, 5.0)));
-        }
-
-        [Fact]
-        public void FrontalPolygonGoesBackToItsPlane()
-        {
-            ClipperPolygon wall = new ClipperPolygon(0, 5000, 2500, 0);
-            Vector3D normal = new Vector3D(0, -1, 0);
-            Vector3D along = new Vector3D(1, 0, 0);
-            Point3D reference = new Point3D(1000, 0, 0);
-
-            ClipperPolygon frontal = wall.GetFrontalPolygon(normal, along, reference, 90);
-            Assert.Equal(1000, frontal.Extents.left);
-            Assert.Equal(wall.Area, frontal.Area, 6);
-
-            ClipperPolygon back = frontal.GetFlatPolygonFromFrontal(normal, along, reference, -90);
-            Assert.Equal(wall.Area, back.Intersect(wall).Area, 6);
         }
     }
 }

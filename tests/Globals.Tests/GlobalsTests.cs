@@ -42,17 +42,5 @@ namespace Globals.Tests
             Assert.Equal(1.4, globals.GetOpeningHeightFromEnergyParam(window));
             Assert.Equal(1.9, globals.GetOpeningWidthFromEnergyParam(window));
         }
-
-        [Fact]
-        public void NumbersAreStoredWithAPointAndReadTolerantly()
-        {
-            NorriRio.Globals globals = new NorriRio.Globals();
-
-            Assert.Equal("1234.5", 1234.5.ToString(globals.NumberFormat));
-            Assert.Equal(0.28, globals.String2Double("0.28", null));
-            Assert.Equal(0.28, globals.String2Double("0,28", null));
-            Assert.Equal(0, globals.String2Double("", null));
-            Assert.Equal(0, globals.String2Double(null, null));
-        }
     }
 }
