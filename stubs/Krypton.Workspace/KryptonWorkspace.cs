@@ -209,9 +209,8 @@ namespace ComponentFactory.Krypton.Workspace
             KryptonPage page = ((KryptonWorkspaceCell)sender).SelectedPage;
             if (page == _activePage)
                 return;
-            KryptonPage oldPage = _activePage;
             _activePage = page;
-            ActivePageChanged?.Invoke(this, new ActivePageChangedEventArgs(oldPage, page));
+            ActivePageChanged?.Invoke(this, new ActivePageChangedEventArgs(page));
         }
 
         protected override void OnLayout(LayoutEventArgs levent)
@@ -336,13 +335,10 @@ namespace ComponentFactory.Krypton.Workspace
 
     public class ActivePageChangedEventArgs : EventArgs
     {
-        public ActivePageChangedEventArgs(KryptonPage oldPage, KryptonPage newPage)
+        public ActivePageChangedEventArgs(KryptonPage newPage)
         {
-            OldPage = oldPage;
             NewPage = newPage;
         }
-
-        public KryptonPage OldPage { get; }
 
         public KryptonPage NewPage { get; }
     }
