@@ -86,8 +86,6 @@ namespace ComponentFactory.Krypton.Workspace
 
         protected override void InsertItem(int index, Component item)
         {
-            if (!(item is KryptonWorkspaceSequence) && !(item is KryptonWorkspaceCell))
-                throw new ArgumentException("Only sequences and cells can be children of a sequence.");
             base.InsertItem(index, item);
             if (item is KryptonWorkspaceSequence)
                 ((KryptonWorkspaceSequence)item).ParentSequence = _owner;
