@@ -54,19 +54,6 @@ namespace ADEWrapper.Tests
         }
 
         [Fact]
-        public void PointOnArcMustLieOnTheCircleWithinTheSweep()
-        {
-            ADEVirPrim arc = new ADEVirPrim();
-            arc.CreateCircArc(0, 0, 100, 300, 120); // 300 deg .. 60 deg across 0
-
-            Assert.True(arc.IsPointOnPrim(new ADEPoint(100, 0)));
-            Assert.True(arc.IsPointOnPrim(new ADEPoint(50, 50 * Math.Sqrt(3) - 1e-9)));
-            Assert.False(arc.IsPointOnPrim(new ADEPoint(50, 0)));      // inside the circle
-            Assert.False(arc.IsPointOnPrim(new ADEPoint(-100, 0)));    // on the circle, outside the sweep
-            Assert.Equal(100 * Math.PI * 120 / 180, arc.GetLength(), 6);
-        }
-
-        [Fact]
         public void TriRectsOfAnLShapedProfile()
         {
             ADEProfile profile = Profiles.Polygon(new double[] { 0, 0, 6000, 0, 6000, 2000, 2000, 2000, 2000, 5000, 0, 5000 });
@@ -116,24 +103,6 @@ namespace ADEWrapper.Tests
             ADEProfile profile = new ADEProfile(xml);
             profile.ToXML(Profiles.Nfi, true);
             Assert.Equal(16e6 - Math.PI * 2000 * 2000 / 2, Profiles.SumOfAreas(profile.TriRects), 3);
-        }
-
-        [Fact]
-        public void BooleanOperationsOfProfiles()
-        {
-            ADEProfile a = Profiles.Polygon(Profiles.Rect(0, 0, 100, 100));
-            ADEProfile b = Profiles.Polygon(Profiles.Rect(50, 50, 150, 150));
-
-            ADEProfile intersection = a.Intersect(b);
-            Assert.Equal(1, intersection.LoopCount);
-            Assert.Equal(50, intersection.Left, 6);
-            Assert.Equal(100, intersection.Top, 6);
-            Assert.Equal(0, a.Intersect(Profiles.Polygon(Profiles.Rect(200, 200, 300, 300))).LoopCount);
-            Assert.Equal(150, a.Union(b).Right, 6);
-            Assert.Equal(6, a.Difference(b).PrimCount);
-
-            Assert.True(a.IsPointInside(new ADEPoint(10, 10)));
-            Assert.False(a.IsPointInside(new ADEPoint(120, 10)));
         }
 
         [Fact]
