@@ -212,6 +212,55 @@ namespace NorriRio.Tests
         }
 
         [Fact]
+        public void MappingIsRemovedFromTheFocusedAreaAndMarkedAreasAreDeletedForGood()
+        {
+            using (Ui ui = new Ui())
+            {
+                ecoline win = WindowWithAssistantBuilding(ui);
+                GeometryDataSet data = Data(win);
+                KryptonDataGridView areas = Ui.Get<KryptonDataGridView>(win, "dgvAreas");
+                GeometryDataSet.AreasRow wall = (GeometryDataSet.AreasRow)((DataRowView)areas.Rows[0].DataBoundItem).Row;
+                Ui.Call(win, "ApplyMapping", data.Areas.UniqueIDColumn, wall.UniqueID, -1, wall.AreaTypeID, WallXml, true, false);
+                Assert.Equal("AW 30", wall.EnergyParam1);
+
+                areas.Focus();
+                areas.ClearSelection();
+                areas.Rows[0].Selected = true;
+                Application.DoEvents();
+                Ui.Command(win, "cmdDeleteMapping_Execute");
+                Assert.Equal("", wall.EnergyParam1);
+                Assert.True(wall.GeoPropertiesRow.IsBuildingPartIDNull());
+                Assert.DoesNotContain(Ui.Get<DataTable>(win, "ActualMappingsTable").Rows.Cast<DataRow>(), r => (string)r["Name"] == "AW 30");
+
+                int count = data.Areas.Count;
+                wall.GeoPropertiesRow.Deleted = true;
+                Ui.Command(win, "cmdDeleteAllAsDeletedMarked_Execute");
+                Assert.Equal(count - 1, data.Areas.Count);
+            }
+        }
+
+        [Fact]
+        public void NewWindowPartOfTheEditorIsStoredInTheProjectAndTheCatalogueFolder()
+        {
+            using (Ui ui = new Ui())
+            {
+                ecoline win = WindowWithAssistantBuilding(ui);
+                ui.Answer = f =>
+                {
+                    foreach (string[] field in new[] { new[] { "tbName", "Window A" }, new[] { "tbWidth", "1.2" }, new[] { "tbHeight", "1.4" }, new[] { "tbU", "1.1" }, new[] { "tbG", "0.6" } })
+                        Ui.All(f).First(c => c.Name == field[0]).Text = field[1];
+                    return DialogResult.OK;
+                };
+                Ui.Command(win, "btECONewWindow_Click");
+                GeometryDataSet.BuildingPartsRow part = Data(win).BuildingParts.Cast<GeometryDataSet.BuildingPartsRow>().Single();
+                Assert.Equal("Window A", part.Name);
+                Assert.Equal(PrimitiveType.Window, Ui.Get<Globals>(win, "_globals").GetDragDropTypeFromXML(part.XML));
+                Assert.True(File.Exists(Path.Combine(Ui.Get<string>(win, "_ecoBuildingspartPath"), "Window A.xml")));
+                Assert.True(Ui.Get<bool>(win, "projectChanged"));
+            }
+        }
+
+        [Fact]
         public void BuildingAssistantMakesANewProjectShownInTheGridsWithDefaultUValues()
         {
             using (Ui ui = new Ui())

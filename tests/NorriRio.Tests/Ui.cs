@@ -37,21 +37,33 @@ namespace NorriRio.Tests
             _timer.Tick += (s, e) =>
             {
                 foreach (Form f in Application.OpenForms.Cast<Form>().ToList())
-                    if (f.Modal && f.Visible && !f.IsDisposed)
+                    if (f.Modal && f.Visible && !f.IsDisposed && !_answered.Contains(f))
                     {
-                        Seen.Add(f.Text + ": " + string.Join(" ", All(f).Select(c => c.Text)));
-                        DialogResult r = Answer(f);
-                        Control ok = All(f).FirstOrDefault(c => c.Name == "btOK" || c.Name == "btOk");
-                        Button b = All(f).OfType<Button>().FirstOrDefault(x => x.DialogResult == r);
-                        if (r == DialogResult.OK && ok is Button)
-                            ((Button)ok).PerformClick();
-                        else if (b != null)
-                            b.PerformClick();
-                        else
-                            f.DialogResult = r;
+                        // answered after this tick, so that a dialog the answer opens is answered too
+                        _answered.Add(f);
+                        Form dialog = f;
+                        f.BeginInvoke(new Action(() => Click(dialog)));
                     }
             };
             _timer.Start();
+        }
+
+        private readonly HashSet<Form> _answered = new HashSet<Form>();
+
+        private void Click(Form f)
+        {
+            Seen.Add(f.Text + ": " + string.Join(" ", All(f).Select(c => c.Text)));
+            DialogResult r = Answer(f);
+            Control ok = All(f).FirstOrDefault(c => c.Name == "btOK" || c.Name == "btOk");
+            Button b = All(f).OfType<Button>().FirstOrDefault(x => x.DialogResult == r);
+            if (r == DialogResult.OK && ok is Button)
+                ((Button)ok).PerformClick();
+            else if (b != null)
+                b.PerformClick();
+            else
+                f.DialogResult = r;
+            if (f.Visible)
+                _answered.Remove(f);
         }
 
         public static IEnumerable<Control> All(Control root)
