@@ -450,6 +450,7 @@ namespace NorriRio
             switch (e.eventType)
             {
                 case EcoDBEvent.AppSettingsChanged:
+                case EcoDBEvent.GeoDataChanged: // the building assistant changed the building
                     Redraw3DForBA();
                     break;
                 case EcoDBEvent.SetRoomBook:

@@ -91,6 +91,14 @@ namespace NorriRio.Tests
                     Assert.Equal("Normal", data.Projects[0].ConstructionType);
                     Assert.Equal(Properties.Resources.Msg_ProjectNotSaved, Ui.Get<ToolStripStatusLabel>(win, "lProjectPath").Text);
                     Assert.False(Ui.Get<KryptonCommand>(win, "cmdEditAssistantBuilding").Enabled);
+
+                    // show the selected area in the CAD host
+                    areas.Focus();
+                    areas.ClearSelection();
+                    areas.Rows[0].Selected = true;
+                    Application.DoEvents();
+                    Ui.Command(win, "cmdShowInARCHline_Execute");
+                    Assert.Equal("show " + ((DataRowView)areas.Rows[0].DataBoundItem)["CadID"] + " zoom", CADHost.Host.Requests.Last());
                 }
             }
             finally
@@ -257,6 +265,27 @@ namespace NorriRio.Tests
                 Assert.Equal(PrimitiveType.Window, Ui.Get<Globals>(win, "_globals").GetDragDropTypeFromXML(part.XML));
                 Assert.True(File.Exists(Path.Combine(Ui.Get<string>(win, "_ecoBuildingspartPath"), "Window A.xml")));
                 Assert.True(Ui.Get<bool>(win, "projectChanged"));
+            }
+        }
+
+        [Fact]
+        public void ActivationIsRefusedByTheLicenceServer()
+        {
+            using (Ui ui = new Ui())
+            {
+                ecoline win = Ui.NewWindow();
+                string licence = Ui.Get<ToolStripStatusLabel>(win, "lLicense").Text;
+                ui.Answer = f =>
+                {
+                    foreach (TextBox key in Ui.All(f).OfType<TextBox>())
+                        key.Text = "1234-5678";
+                    return DialogResult.OK;
+                };
+                ui.Seen.Clear();
+                Ui.Command(win, "cmdActivation_Execute");
+                Assert.True(ui.Seen.Count >= 2);
+                Assert.False(Ui.Get<Globals>(win, "_globals").isActivated);
+                Assert.Equal(licence, Ui.Get<ToolStripStatusLabel>(win, "lLicense").Text);
             }
         }
 
