@@ -285,7 +285,7 @@ namespace NorriRio
         }
 
         /// <summary>
-        /// Every edit of the data marks the project as changed (and counts for the auto-save)
+        /// An edit of the saved data marks the project as changed
         /// </summary>
         private void EnableGeoDataEvents()
         {
@@ -298,7 +298,8 @@ namespace NorriRio
 
         private void geoData_ColumnChanged(object sender, DataColumnChangeEventArgs e)
         {
-            if (startupFinished && !rowUpdateActive && e.Row.RowState != DataRowState.Detached)
+            // the change counts once for the auto-save: a command changes many columns
+            if (startupFinished && !rowUpdateActive && !projectChanged && e.Row.RowState != DataRowState.Detached)
                 SetProjectChanged();
         }
 

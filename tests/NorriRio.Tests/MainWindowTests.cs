@@ -62,6 +62,7 @@ namespace NorriRio.Tests
 
                 Ui.Command(win, "cmdExit_Execute");
                 Assert.True(win.IsDisposed);
+                Assert.Contains("<KP", File.ReadAllText(Path.Combine(new Globals().UserDataPath, "layout.xml")));
             }
         }
 
