@@ -301,8 +301,17 @@ namespace NorriRio.Tests
                 Assert.True(Ui.Get<KryptonCommand>(win, "cmdEditAssistantBuilding").Enabled);
                 Assert.Equal(1, Ui.Get<DataGridView>(win, "dgvRooms").RowCount);
                 // the OIB dialog was answered with its defaults: outer walls get the default U-value of outer walls
-                Assert.Equal("Einfamilienhaus", data.Projects[0].BuildingType);
-                Assert.All(Walls(win), w => Assert.NotEqual("", w.UValue));
+                GeometryDataSet.ProjectsRow project = data.Projects[0];
+                Assert.Equal(new[] { "2000", "Einfamilienhaus", "Normal", "Wien", "Keine" },
+                    new[] { project.BuildingYear, project.BuildingType, project.ConstructionType, project.Province, project.Provision });
+                XML_Schemas.BauteildatenEingabe input = new XML_Schemas.BauteildatenEingabe();
+                input.Defaultwertparameter = new XML_Schemas.BauteildatenEingabeDefaultwertparameter
+                {
+                    Baujahr = 2000, Bauweise = XML_Schemas.TBauteilDatenBauweise.ECT_BAUWEISE_NORMAL, Gebaeudeart = XML_Schemas.TBauteilDatenGebaeudeart.Einfamilienhaus,
+                    Bundesland = XML_Schemas.TBundesland.Wien, Foerderung = XML_Schemas.TBauteilDatenFoerderung.Keine_Foerderung
+                };
+                object outerWall = new EPBDBauteildaten.EPBDBauteildatenC().rechnen(input).Bauteile.Single(b => b.FlaechenTyp == XML_Schemas.TFlaechenTyp.Aussenwand).Item;
+                Assert.All(Walls(win), w => Assert.Equal(((XML_Schemas.TBauteilDaten)outerWall).UWert.ToString(System.Globalization.CultureInfo.InvariantCulture), w.UValue));
                 Assert.Equal(Walls(win).Count, Ui.Get<DataGridView>(win, "dgvAreas").Rows.Cast<DataGridViewRow>()
                     .Count(r => ((GeometryDataSet.AreasRow)((DataRowView)r.DataBoundItem).Row).AreaTypeID == 1));
                 Assert.True(Ui.Get<bool>(win, "projectChanged"));
