@@ -90,8 +90,6 @@ namespace NorriRio.Properties
         public static string Msg_NoUpdate { get { return "The installed version {0} is up to date."; } }
         public static string Msg_UpdateServerUnreachable { get { return "The update server could not be reached."; } }
         public static string Title_About { get { return "About"; } }
-        public static string Title_Mappings { get { return "Building part mappings"; } }
-        public static string Msg_ColumnsToShow { get { return "Columns"; } }
 
         public static Bitmap door_small { get { return Image("door_small", 16, Color.SaddleBrown); } }
         public static Bitmap window_small { get { return Image("window_small", 16, Color.LightSkyBlue); } }
