@@ -67,15 +67,22 @@ namespace NorriRio
 
         private void UpdateActualMappingsTable()
         {
-            ActualMappingsTable.Rows.Clear();
-            _alreadyAddedMappings = new List<string>();
+            // rows of mappings still in use stay (the mapping grid's drops hold them)
+            List<DataRow> used = new List<DataRow>();
             if (geoData != null)
             {
                 foreach (GeometryDataSet.AreasRow row in geoData.Areas)
-                    AddActualMapping(row.AreaTypeID, MappingName(row));
+                    used.Add(row);
                 foreach (GeometryDataSet.OpeningsRow row in geoData.Openings)
-                    AddActualMapping(row.AreaTypeID, MappingName(row));
+                    used.Add(row);
             }
+            List<string> keys = used.ConvertAll(row => row["AreaTypeID"] + "|" + MappingName(row));
+            for (int i = ActualMappingsTable.Rows.Count - 1; i >= 0; i--)
+                if (!keys.Contains(ActualMappingsTable.Rows[i]["Type"] + "|" + ActualMappingsTable.Rows[i]["Name"]))
+                    ActualMappingsTable.Rows.RemoveAt(i);
+            _alreadyAddedMappings = null;
+            foreach (DataRow row in used)
+                AddActualMapping((int)row["AreaTypeID"], MappingName(row));
             if (ActualMappingSource.DataSource != ActualMappingsTable)
                 ActualMappingSource.DataSource = ActualMappingsTable;
         }

@@ -291,6 +291,23 @@ namespace NorriRio.Tests
         }
 
         [Fact]
+        public void PartDroppedOnTwoRowsOfTheMappingListMapsTheAreasOfBoth()
+        {
+            using (Ui ui = new Ui())
+            {
+                ecoline win = WindowWithAssistantBuilding(ui);
+                DataGridView mappings = Ui.Get<DataGridView>(win, "dgvMappings");
+                mappings.ClearSelection();
+                foreach (DataGridViewRow row in mappings.Rows)
+                    row.Selected = new[] { 1, 3 }.Contains((int)((DataRowView)row.DataBoundItem)["Type"]);
+                Assert.Equal(2, mappings.SelectedRows.Count);
+                Ui.Set(win, "dragdropType", PrimitiveType.Wall_Ext);
+                Ui.Call(win, "dgvMappings_DragDrop", mappings, new DragEventArgs(new DataObject(WallXml), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy));
+                Assert.All(Data(win).Areas.Cast<GeometryDataSet.AreasRow>().Where(a => a.AreaTypeID == 1 || a.AreaTypeID == 3), a => Assert.Equal("AW 30", a.EnergyParam1));
+            }
+        }
+
+        [Fact]
         public void BuildingAssistantMakesANewProjectShownInTheGridsWithDefaultUValues()
         {
             using (Ui ui = new Ui())
