@@ -92,6 +92,10 @@ namespace NorriRio.Tests
                     Assert.Equal("Normal", data.Projects[0].ConstructionType);
                     Assert.Equal(Properties.Resources.Msg_ProjectNotSaved, Ui.Get<ToolStripStatusLabel>(win, "lProjectPath").Text);
                     Assert.False(Ui.Get<KryptonCommand>(win, "cmdEditAssistantBuilding").Enabled);
+                    // the project menu offers the buildings; the first one filters the floors
+                    var buildings = Ui.Get<KryptonContextMenu>(win, "cmProject").Items.OfType<KryptonContextMenuRadioButton>().ToList();
+                    Assert.Equal(data.Buildings.Count, buildings.Count);
+                    Assert.Equal("BuildingID=" + data.Buildings[0].BuildingID, data.BindingSourceFloors.Filter);
 
                     // show the selected area in the CAD host
                     areas.Focus();
