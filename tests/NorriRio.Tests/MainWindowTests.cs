@@ -336,6 +336,15 @@ namespace NorriRio.Tests
                 Assert.Equal(Walls(win).Count, Ui.Get<DataGridView>(win, "dgvAreas").Rows.Cast<DataGridViewRow>()
                     .Count(r => ((GeometryDataSet.AreasRow)((DataRowView)r.DataBoundItem).Row).AreaTypeID == 1));
                 Assert.True(Ui.Get<bool>(win, "projectChanged"));
+
+                // editing the building again, then cancelling the assistant, brings the project back
+                int areas = data.Areas.Count;
+                ui.Answer = f => f is BuildingAForm ? DialogResult.Cancel : DialogResult.No;
+                Ui.Command(win, "cmdEditAssistantBuilding_Execute");
+                Assert.Contains(ui.Seen, s => s.StartsWith("Building assistant"));
+                Assert.NotSame(data, Data(win));
+                Assert.Equal(areas, Data(win).Areas.Count);
+                Assert.Equal(Properties.Resources.Msg_ProjectNotSaved, Ui.Get<ToolStripStatusLabel>(win, "lProjectPath").Text);
             }
         }
 
