@@ -28,7 +28,7 @@ namespace NorriRio
             host.AutoSize = false;
             _popup.Padding = Padding.Empty;
             _popup.Items.Add(host);
-            _grid.CellMouseClick += new DataGridViewCellMouseEventHandler(grid_CellMouseClick);
+            _grid.ColumnHeaderMouseClick += new DataGridViewCellMouseEventHandler(grid_CellMouseClick);
         }
 
         private void grid_CellMouseClick(object sender, DataGridViewCellMouseEventArgs e)
@@ -40,7 +40,7 @@ namespace NorriRio
             foreach (DataGridViewColumn column in _grid.Columns)
                 _list.Items.Add(column.HeaderText, column.Visible);
             _filling = false;
-            _list.Height = _list.ItemHeight * (_list.Items.Count + 1);
+            _list.Height = (_list.Font.Height + 4) * _list.Items.Count + 4;
             _list.Width = 200;
             _popup.Items[0].Size = _list.Size;
             Rectangle header = _grid.GetCellDisplayRectangle(e.ColumnIndex, -1, false);
