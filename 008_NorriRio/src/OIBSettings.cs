@@ -1,3 +1,4 @@
+using Globals;
 using System;
 using System.Windows.Forms;
 
@@ -16,8 +17,7 @@ namespace NorriRio
             {
                 cbCountry.Items.Add(country);
             }
-            if (cbCountry.Items.Count > 0)
-                cbCountry.SelectedIndex = 0;
+            cbCountry.SelectedIndex = 0;
             tbBuildingYear.Text = _globals.AppSettings.EcoTech_LU_BuildingYear;
             cbBuildingType.Text = _globals.AppSettings.EcoTech_LU_BuildingType;
             cbConstructionType.Text = _globals.AppSettings.EcoTech_LU_ConstructionType;

@@ -15,13 +15,11 @@ namespace NorriRio
     /// </summary>
     public class UpdateCheck : Form
     {
-        private readonly bool _startup;
         private readonly Globals _globals;
         private readonly Label lMessage = new Label();
 
         public UpdateCheck(bool startup, Globals globs)
         {
-            _startup = startup;
             _globals = globs;
             Text = Properties.Resources.Title_Update;
             FormBorderStyle = FormBorderStyle.FixedDialog;
