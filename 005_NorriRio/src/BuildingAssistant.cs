@@ -453,6 +453,8 @@ namespace NorriRio
             rRow.Name = name;
             rRow.BruttoVolume = shape.Area * height;
             rRow.BruttoArea = shape.Area;
+            rRow.Length = shape.Length1;
+            rRow.Width = shape.Area / shape.Length1;
             rRow.GeoPropertiesRow.Profile = shape.ToXML(_globals.NumberFormat);
             rRow.GeoPropertiesRow.Color = color.ToArgb();
             rRow.ZoneID = _geoData.GetZoneIDByName(zoneName);

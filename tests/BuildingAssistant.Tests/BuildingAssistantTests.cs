@@ -42,6 +42,7 @@ namespace BuildingAssistant.Tests
             Assert.Equal(2800, room.Height);
             Assert.Equal(80e6, room.BruttoArea, 0);
             Assert.Equal(80e6 * 2800, room.BruttoVolume, 0);
+            Assert.Equal(8000, room.Width, 6);
             List<GeometryDataSet.AreasRow> walls = Areas(room, 1);
             Assert.Equal(new[] { 22.4e6, 22.4e6, 28e6, 28e6 }, walls.Select(w => System.Math.Round(w.BruttoArea)).OrderBy(a => a));
             Assert.All(walls, w => Assert.Equal(2800, w.Height, 6));
