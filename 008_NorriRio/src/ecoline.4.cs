@@ -400,8 +400,8 @@ namespace NorriRio
                         }
                     if (dia.ShowDialog() == DialogResult.OK)
                         {
-                        SaveEcolineProject( dia.FileName );
                         lProjectPath.Text = dia.FileName;
+                        SaveEcolineProject( dia.FileName );
                         projectSaveFileName = dia.FileName;
                         }
                     }
