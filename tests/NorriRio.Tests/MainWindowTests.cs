@@ -199,8 +199,16 @@ namespace NorriRio.Tests
                 Ui.Call(win, "AddNewOpenings", WindowXml, new List<DataRow> { Walls(win).OrderByDescending(w => w.Length).First() });
                 GeometryDataSet.OpeningsRow opening = data.Openings[data.Openings.Count - 1];
 
-                ui.Answer = f => { ((NumericUpDown)Ui.All(f).First(c => c.Name == "nudWidth")).Value = 2.0m; return DialogResult.OK; };
+                bool warned = true;
+                ui.Answer = f =>
+                {
+                    // the warning shows only for an opening that leaves the area
+                    warned = Ui.All(f).First(c => c.Name == "lOpeningDoesntFit").Visible;
+                    ((NumericUpDown)Ui.All(f).First(c => c.Name == "nudWidth")).Value = 2.0m;
+                    return DialogResult.OK;
+                };
                 Ui.Call(win, "EditOpening", opening);
+                Assert.False(warned);
                 Assert.Equal(2000, opening.Length, 3);
                 Assert.Equal(2000 * 1400, opening.BruttoArea, 0);
                 Assert.Equal(2000, new Clipper.ClipperPolygon(opening.GeoPropertiesRow.Polygon).ToGraphicsPath().GetBounds().Width, 0);
