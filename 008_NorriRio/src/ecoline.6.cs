@@ -273,6 +273,13 @@ namespace NorriRio
         {
             projectChanged = false;
             Text = ecoCaption + " - " + lProjectPath.Text;
+            if (_globals.AutoSaveFileName.Equals(projectSaveFileName))
+            {
+                // a project restored from the auto-save file has no file of its own yet
+                projectSaveFileName = null;
+                lProjectPath.Text = Resources.Msg_ProjectNotSaved;
+                SetProjectChanged();
+            }
         }
 
         /// <summary>

@@ -136,6 +136,9 @@ namespace NorriRio.Tests
                 Assert.Contains(ui.Seen, s => s.Contains(Properties.Resources.Msg_AutoSaveFileFound));
                 Assert.Equal(Data(win).RoomBooks[0].Name, Data(next).RoomBooks[0].Name);
                 Assert.False(File.Exists(globals.AutoSaveFileName));
+                // the restored project is not saved: it has no file of its own, so saving asks for one
+                Assert.True(Ui.Get<bool>(next, "projectChanged"));
+                Assert.True(string.IsNullOrEmpty(Ui.Get<string>(next, "projectSaveFileName")));
 
                 File.WriteAllText(update, "0.1\n");
                 ui.Seen.Clear();
