@@ -488,10 +488,10 @@ namespace NorriRio
             if (dlg.ShowDialog() == DialogResult.OK)
             {
                 Draw3D(false);
+                UpdateAreaNames();
+                rowUpdateActive = false;
                 HighlightEnergyVals(dgvAreas, new DataGridViewBindingCompleteEventArgs(ListChangedType.Reset));
                 HighlightEnergyVals(dgvOpenings, new DataGridViewBindingCompleteEventArgs(ListChangedType.Reset));
-
-                UpdateAreaNames();
             }
             rowUpdateActive = false;
         }

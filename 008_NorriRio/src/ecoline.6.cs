@@ -757,7 +757,7 @@ namespace NorriRio
 
         private void UpdateCountLabel()
         {
-            string text = dgvAreas.RowCount + " / " + dgvOpenings.RowCount;
+            string text = dgvAreas.Rows.GetRowCount(DataGridViewElementStates.Visible) + " / " + dgvOpenings.Rows.GetRowCount(DataGridViewElementStates.Visible);
             if (lAreasCount.Text != text)
                 lAreasCount.Text = text;
         }
