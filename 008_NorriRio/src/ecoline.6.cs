@@ -288,6 +288,8 @@ namespace NorriRio
         private void ManageNewDataSet()
         {
             projectSaveFileName = null;
+            projectChanged = false;
+            Text = ecoCaption;
             if (geoDatabase == null || geoData.Projects.Count == 0)
                 geoDatabase = new GeometryDB.GeometryDB(geoData, _globals);
             _alreadyAddedMappings = null;
