@@ -13,6 +13,10 @@ namespace NorriRio
             Text = Properties.Resources.Title_About;
             FormBorderStyle = FormBorderStyle.FixedDialog;
             StartPosition = FormStartPosition.CenterParent;
+            // shown without an owner, Mono would not centre it on the main window
+            foreach (Form form in Application.OpenForms)
+                if (form is ecoline)
+                    Owner = form;
             MinimizeBox = MaximizeBox = false;
             ClientSize = new Size(320, 110);
             Label lVersion = new Label();
