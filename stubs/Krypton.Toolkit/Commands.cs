@@ -28,7 +28,8 @@ namespace ComponentFactory.Krypton.Toolkit
 
     public class ButtonSpecAny : Component
     {
-        private readonly ToolStripButton _item = new ToolStripButton { Alignment = ToolStripItemAlignment.Right };
+        // a tooltip only from ToolTipTitle: one from the text would cover the first item of the button's menu
+        private readonly ToolStripButton _item = new ToolStripButton { Alignment = ToolStripItemAlignment.Right, AutoToolTip = false };
         private string _text = string.Empty;
         private KryptonCommand _command;
 
@@ -54,6 +55,12 @@ namespace ComponentFactory.Krypton.Toolkit
         {
             get { return _item.Image; }
             set { _item.Image = value; }
+        }
+
+        public string ToolTipTitle
+        {
+            get { return _item.ToolTipText; }
+            set { _item.ToolTipText = value; }
         }
 
         public bool Visible
