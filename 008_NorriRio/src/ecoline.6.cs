@@ -134,6 +134,10 @@ namespace NorriRio
         /// </summary>
         private void ApplyMapping(DataColumn mapColumn, object mapValue, int mapType, int targetType, string xml, bool storeMapping = false, bool addOpenings = false)
         {
+            // the drop ends the drag: the rows lose the colours dgv_DragOver gave them
+            foreach (DataGridView dgv in new DataGridView[] { dgvZones, dgvFloors, dgvRooms, dgvSets, dgvMappings })
+                foreach (DataGridViewRow row in dgv.Rows)
+                    row.DefaultCellStyle.BackColor = Color.Empty;
             if (addOpenings)
             {
                 List<DataRow> walls = new List<DataRow>();
