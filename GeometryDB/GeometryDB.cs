@@ -183,7 +183,8 @@ namespace GeometryDB
             if (part.AreaTypeID == WallType)
             {
                 part.AreaTypeID = InnerWallType;
-                part.SetID = _data.AddSet(part.Name, InnerWallType);
+                DataRow set = _data.Sets.Rows.Find(part.SetID);
+                part.SetID = _data.AddSet(!part.IsNull("Name") ? part.Name : set != null ? (string)set["Name"] : "", InnerWallType);
             }
         }
 

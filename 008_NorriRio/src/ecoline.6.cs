@@ -553,7 +553,10 @@ namespace NorriRio
             View2DPath = new GraphicsPath();
             foreach (DataGridViewRow row in dgvAreas.SelectedRows)
             {
-                GeometryDataSet.AreasRow area = (row.DataBoundItem as DataRowView).Row as GeometryDataSet.AreasRow;
+                DataRowView view = row.DataBoundItem as DataRowView;
+                if (view == null)
+                    continue;
+                GeometryDataSet.AreasRow area = view.Row as GeometryDataSet.AreasRow;
                 if (area.GeoPropertiesRow != null && !area.GeoPropertiesRow.IsNull("Polygon"))
                     View2DPath.AddPath(new Clipper.ClipperPolygon(area.GeoPropertiesRow.Polygon).ToGraphicsPath(), false);
             }

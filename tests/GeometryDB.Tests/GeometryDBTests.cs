@@ -99,6 +99,23 @@ namespace GeometryDB.Tests
         }
 
         [Fact]
+        public void SharedWallOfUnnamedAreasBecomesAnInnerWallOfBothRoomsInTheSetOfItsName()
+        {
+            // the building assistant's areas have no name, only a set
+            GeometryDataSet data = TwoEmptyRooms();
+            GeometryDataSet.AreasRow eastA = AddFace(data, data.RoomBooks[0].RoomBookID, 1, "1,0,0", "0,1,0", "4000,0,0", 0, 3000, 2500, 0);
+            GeometryDataSet.AreasRow westB = AddFace(data, data.RoomBooks[1].RoomBookID, 1, "-1,0,0", "0,-1,0", "4000,3000,0", 0, 3000, 2500, 0);
+            eastA["Name"] = System.DBNull.Value;
+            westB["Name"] = System.DBNull.Value;
+
+            new GeometryDB(data, new NorriRio.Globals()).ManageConnections(1);
+
+            Assert.All(new[] { eastA, westB }, w => Assert.Equal(8, w.AreaTypeID));
+            Assert.All(new[] { eastA, westB }, w => Assert.Equal("N1", w.SetsRow.Name));
+            Assert.All(new[] { eastA, westB }, w => Assert.Equal(8, w.SetsRow.SetType));
+        }
+
+        [Fact]
         public void SplitMultipleAreasMakesOneAreaPerPart()
         {
             GeometryDataSet data = TwoEmptyRooms();

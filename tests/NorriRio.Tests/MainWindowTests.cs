@@ -360,6 +360,30 @@ namespace NorriRio.Tests
         }
 
         [Fact]
+        public void CopiedAssistantRoomWithARoofArrivesWithTheSharedWallAsAnInnerWallOfBothRooms()
+        {
+            using (Ui ui = new Ui())
+            {
+                ecoline win = Ui.NewWindow();
+                ui.Answer = f =>
+                {
+                    if (!(f is BuildingAForm))
+                        return f is OIBSettings ? DialogResult.OK : DialogResult.No;
+                    Ui.Get<KryptonCommand>(f, "cmdCopyRoom").PerformExecute();
+                    Ui.Get<KryptonCheckBox>(f, "cbZoneHasRoof").Checked = true;
+                    return DialogResult.OK;
+                };
+                Ui.Command(win, "cmdStartBuildingAssistant_Execute");
+
+                GeometryDataSet data = Data(win);
+                Assert.Equal(2, Ui.Get<DataGridView>(win, "dgvRooms").RowCount);
+                List<GeometryDataSet.AreasRow> inner = data.Areas.Cast<GeometryDataSet.AreasRow>().Where(a => a.AreaTypeID == 8).ToList();
+                Assert.Equal(data.RoomBooks.Cast<GeometryDataSet.RoomBooksRow>().Select(r => r.RoomBookID).OrderBy(i => i), inner.Select(a => a.RoomBookID).OrderBy(i => i));
+                Assert.All(inner, a => Assert.NotEqual(a.RoomBookID, a.NeighborRoomID));
+            }
+        }
+
+        [Fact]
         public void SavedProjectIsGzipOfTheDataSetAndReopensWithItsRooms()
         {
             string file = TempFile(".ecp");
