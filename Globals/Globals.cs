@@ -247,14 +247,15 @@ namespace NorriRio
         }
 
         /// <summary>
-        /// An arrow pointing north (+y), 1000 wide, its tip on the y axis right of x = -1000..0
+        /// An arrow pointing along +x (north direction 0: the angle of north from +x), 1000 wide, x = -1000..1000,
+        /// its base in the middle at (-1000, 0), the point the previews turn it about by the north direction
         /// </summary>
         public GraphicsPath GetNorthArrow()
         {
             GraphicsPath arrow = new GraphicsPath();
             arrow.AddPolygon(new PointF[] {
-                new PointF(-500, 2000), new PointF(0, 1000), new PointF(-350, 1000), new PointF(-350, 0),
-                new PointF(-650, 0), new PointF(-650, 1000), new PointF(-1000, 1000) });
+                new PointF(1000, 0), new PointF(0, -500), new PointF(0, -150), new PointF(-1000, -150),
+                new PointF(-1000, 150), new PointF(0, 150), new PointF(0, 500) });
             return arrow;
         }
         #endregion

@@ -1,8 +1,10 @@
 using System.Collections.Generic;
 using System.Drawing;
+using System.Drawing.Drawing2D;
 using System.Linq;
 using GeometryDB;
 using NorriRio;
+using System.Windows.Media.Media3D;
 using Xunit;
 
 namespace BuildingAssistant.Tests
@@ -54,6 +56,25 @@ namespace BuildingAssistant.Tests
             Assert.Equal(0, ceiling.Inclination);
             Assert.Equal("0,0,2800", ceiling.GeoPropertiesRow.ReferencePoint);
             Assert.Empty(Areas(room, 4));
+        }
+
+        [Fact]
+        public void NorthArrowOfThePreviewsPointsWhereTheWallLabelledNFaces()
+        {
+            foreach (double north in new[] { 0.0, 90.0 })
+            {
+                _data.Projects[0].NorthDirection = north;
+                GeometryDataSet.RoomBooksRow room = DrawRoom(new Shape(ShapeKind.Rectangle) { Length1 = 10000, Height1 = 8000 }, 2800);
+                Vector3D normal = Vector3D.Parse(Areas(room, 1).Single(w => w.OrientationString == "N").GeoPropertiesRow.NormalVector);
+                // the arrow turned about the point the plan and roof previews turn it about
+                GraphicsPath arrow = new NorriRio.Globals().GetNorthArrow();
+                PointF centre = new PointF(-arrow.GetBounds().Width / 2, 0);
+                Matrix turn = new Matrix();
+                turn.RotateAt((float)north, centre);
+                arrow.Transform(turn);
+                PointF tip = arrow.PathPoints.OrderBy(p => System.Math.Pow(p.X - centre.X, 2) + System.Math.Pow(p.Y - centre.Y, 2)).Last();
+                Assert.Equal(System.Math.Atan2(normal.Y, normal.X), System.Math.Atan2(tip.Y - centre.Y, tip.X - centre.X), 3);
+            }
         }
 
         [Fact]
