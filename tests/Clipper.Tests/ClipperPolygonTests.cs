@@ -1,6 +1,7 @@
 using System;
 using System.Collections;
 using System.Collections.Generic;
+using System.Linq;
 using System.Windows.Media.Media3D;
 using ADEWrapper;
 using ADEWrapper.Tests;
@@ -103,6 +104,18 @@ namespace Clipper.Tests
             Assert.Equal(10 * 2 + 2 * 4, l.Area, 9);
             Assert.True(l.IsInside(new ClipperPolygon(9.0, 5.0)));
             Assert.False(l.IsInside(new ClipperPolygon(1.0, 5.0)));
+        }
+
+        [Fact]
+        public void MirroredShapeOfHalfUnitsKeepsItsBounds()
+        {
+            // an L room 10 x 7.5 with legs 4 and 3.5, mirrored horizontally
+            ClipperPolygon l = new ClipperPolygon(0, 10, 3.5, 0).Union(new ClipperPolygon(0, 4, 7.5, 0));
+            l.Mirror(false);
+            List<IntPoint> points = l.PolyPoly.SelectMany(p => p).ToList();
+            Assert.Equal(0, points.Min(p => p.Y) / (double)l.Resolution, 9);
+            Assert.Equal(7.5, points.Max(p => p.Y) / (double)l.Resolution, 9);
+            Assert.True(l.IsInside(new ClipperPolygon(9.0, 5.0)));
         }
     }
 }

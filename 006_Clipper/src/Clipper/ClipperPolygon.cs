@@ -480,8 +480,11 @@ namespace Clipper
 
         public void Mirror(bool xAxis)
         {
-            double tX = xAxis ? Extents.left + (Extents.right - Extents.left) / 2 : 0;
-            double tY = !xAxis ? Extents.bottom + (Extents.top - Extents.bottom) / 2 : 0;
+            Clipper c = new Clipper();
+            c.AddPolygons(_polyPoly, PolyType.ptSubject);
+            IntRect bounds = c.GetBounds();
+            double tX = xAxis ? (bounds.left + bounds.right) / 2.0 / _resolution : 0;
+            double tY = !xAxis ? (bounds.bottom + bounds.top) / 2.0 / _resolution : 0;
             Translate(-tX, -tY);
             long fX = xAxis ? -1 : 1;
             long fY = !xAxis ? -1 : 1;
