@@ -211,6 +211,7 @@ namespace NorriRio.Tests
                     return DialogResult.OK;
                 };
                 Ui.Call(win, "EditOpening", opening);
+                Assert.Contains(ui.Seen, s => s.StartsWith("Edit opening: "));
                 Assert.False(warned);
                 Assert.Equal(2000, opening.Length, 3);
                 Assert.Equal(2000 * 1400, opening.BruttoArea, 0);
