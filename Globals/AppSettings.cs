@@ -65,9 +65,10 @@ namespace Globals
 
         [UserScopedSetting]
         [DefaultSettingValue("_")]
+        [SettingsSerializeAs(SettingsSerializeAs.Xml)]    // Mono trims a String setting when it reads it back; the default, not XML, reads as null
         public string App_AreaNameDivider
         {
-            get { return (string)this["App_AreaNameDivider"]; }
+            get { return (string)this["App_AreaNameDivider"] ?? "_"; }
             set { this["App_AreaNameDivider"] = value; }
         }
 

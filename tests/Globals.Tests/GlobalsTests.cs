@@ -42,5 +42,26 @@ namespace Globals.Tests
             Assert.Equal(1.4, globals.GetOpeningHeightFromEnergyParam(window));
             Assert.Equal(1.9, globals.GetOpeningWidthFromEnergyParam(window));
         }
+
+        [Fact]
+        public void AreaNameDividerComesBackAfterARestartWithItsSpaces()
+        {
+            NorriRio.Globals globals = new NorriRio.Globals();
+            try
+            {
+                foreach (string divider in new[] { " - ", " " })
+                {
+                    globals.AppSettings.App_AreaNameDivider = divider;
+                    globals.AppSettings.Save();
+                    Assert.Equal(divider, new NorriRio.Globals().AppSettings.App_AreaNameDivider);
+                }
+            }
+            finally
+            {
+                globals.AppSettings.Reset();
+            }
+            Assert.Equal("_", globals.AppSettings.App_AreaNameDivider);
+            Assert.Equal("_", new NorriRio.Globals().AppSettings.App_AreaNameDivider);
+        }
     }
 }
