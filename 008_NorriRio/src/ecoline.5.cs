@@ -488,8 +488,8 @@ namespace NorriRio
             if (dlg.ShowDialog() == DialogResult.OK)
             {
                 Draw3D(false);
-                UpdateAreaNames();
                 rowUpdateActive = false;
+                UpdateAreaNames();
                 HighlightEnergyVals(dgvAreas, new DataGridViewBindingCompleteEventArgs(ListChangedType.Reset));
                 HighlightEnergyVals(dgvOpenings, new DataGridViewBindingCompleteEventArgs(ListChangedType.Reset));
             }

@@ -397,8 +397,9 @@ namespace NorriRio
                     if (!String.IsNullOrEmpty(part))
                         parts.Add(part);
                 }
-                if (parts.Count > 0)
-                    area.Name = String.Join(divider, parts.ToArray());
+                string name = String.Join(divider, parts.ToArray());
+                if (parts.Count > 0 && !name.Equals(area["Name"]))
+                    area.Name = name;
             }
         }
 

@@ -531,6 +531,35 @@ namespace NorriRio.Tests
         }
 
         [Fact]
+        public void AreasRenamedByNewSettingsMakeTheSavedProjectChanged()
+        {
+            string file = TempFile(".ecp");
+            using (Ui ui = new Ui())
+            {
+                ecoline win = WindowWithAssistantBuilding(ui);
+                Globals globals = Ui.Get<Globals>(win, "_globals");
+                string tag = globals.AppSettings.App_AreaNameTag;
+                try
+                {
+                    Ui.Call(win, "SaveEcolineProject", file);
+                    ui.Answer = f => DialogResult.OK;
+                    Ui.Command(win, "cmdAppSettings_Execute");
+                    Assert.False(Ui.Get<bool>(win, "projectChanged"));     // the same names
+                    globals.AppSettings.App_AreaNameTag = tag == "15" ? "51" : "15";
+                    Ui.Command(win, "cmdAppSettings_Execute");
+                    Assert.True(Ui.Get<bool>(win, "projectChanged"));
+                    Assert.EndsWith("*", win.Text);
+                }
+                finally
+                {
+                    globals.AppSettings.App_AreaNameTag = tag;
+                    globals.AppSettings.Save();
+                }
+            }
+            File.Delete(file);
+        }
+
+        [Fact]
         public void TinyAreasAreMarkedAndEmptyAreasDeletedAfterAnImport()
         {
             using (Ui ui = new Ui())
