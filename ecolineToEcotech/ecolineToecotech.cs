@@ -101,7 +101,8 @@ namespace ecolineToEcotech
             foreach (XmlElement xArea in xDoc.SelectNodes("/EnergyXML/Walls/Wall|/EnergyXML/Slabs/Slab|/EnergyXML/Roofs/Roof"))
             {
                 ECTGeometry geo;
-                if (!roomGeometries.TryGetValue(xArea.GetAttribute("RoomID"), out geo))
+                // an area between two rooms stands in both, under one UniqueID: the first of them holds both rooms
+                if (!roomGeometries.TryGetValue(xArea.GetAttribute("RoomID"), out geo) || areas.ContainsKey(xArea.GetAttribute("UniqueID")))
                     continue;
                 ECTGeometryArea area = new ECTGeometryArea();
                 area.Name = xArea.GetAttribute("Name");

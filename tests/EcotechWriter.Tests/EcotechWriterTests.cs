@@ -47,6 +47,12 @@ namespace EcotechWriter.Tests
             geo.BuildingParts.AddBuildingPartsRow(partRow);
             geo.Areas[0].GeoPropertiesRow.BuildingPartsRow = partRow;
             TestProject.AddArea(geo, 102, -1, 1, "Removed wall", 2000, 2500, 90).GeoPropertiesRow.Deleted = true;
+            // a shared wall and a slab between storeys stand in both their rooms under one UniqueID
+            TestProject.AddArea(geo, 102, 101, 8, "Inner wall", 3000, 2500, 90);
+            TestProject.AddRoom(geo, 104, "Bedroom", 0);
+            geo.RoomBooks[geo.RoomBooks.Count - 1].FloorID = TestProject.AddFloor(geo, 2, 2750.5).FloorID;
+            TestProject.AddArea(geo, 101, 104, 2, "Slab", 5000, 4000, 0).UValue = "0.8";
+            TestProject.AddArea(geo, 104, 101, 3, "Slab", 5000, 4000, 180).UValue = "0.8";
 
             WriteProject(geo);
 
@@ -55,7 +61,7 @@ namespace EcotechWriter.Tests
             Assert.Equal("Test house", lib.ECTProjectData.Name);
             ECTGeometry house = Assert.Single(lib.ECTGeometries);
             Assert.Equal("House", house.Name);
-            Assert.Equal(new[] { ECTGeometryUnit.ECTGEOMETRYUNIT_AUSSEN_UNIQUEID, "101", "102" }, house.ECTGeometryUnits.Select(u => u.UniqueID));
+            Assert.Equal(new[] { ECTGeometryUnit.ECTGEOMETRYUNIT_AUSSEN_UNIQUEID, "101", "102", "104" }, house.ECTGeometryUnits.Select(u => u.UniqueID));
             ECTGeometryUnit kitchen = house.ECTGeometryUnits[1];
             Assert.Equal("Kitchen", kitchen.Name);
             Assert.True(kitchen.Heated);
@@ -63,9 +69,13 @@ namespace EcotechWriter.Tests
             Assert.Equal(2.5, kitchen.RoomHeight, 3);
             Assert.Equal(50, kitchen.Volumes.Single().Volume, 3);
             ECTZone zone = Assert.Single(lib.ECTZones);
-            Assert.Equal(new[] { "101", "102" }, zone.AssignedECTGeometryUnits.Select(u => u.ECTGeometryUnitUniqueId));
+            Assert.Equal(new[] { "101", "102", "104" }, zone.AssignedECTGeometryUnits.Select(u => u.ECTGeometryUnitUniqueId));
 
-            Assert.Equal(new[] { "Outer wall", "Inner wall", "Roof" }, house.ECTGeometryAreas.Select(a => a.Name));
+            Assert.Equal(new[] { "Outer wall", "Inner wall", "Slab", "Roof" }, house.ECTGeometryAreas.Select(a => a.UniqueID));
+            ECTGeometryArea slab = house.ECTGeometryAreas[2];
+            Assert.Equal(new[] { "101", "104" }, new[] { slab.ECTGeometryUnit1UniqueID, slab.ECTGeometryUnit2UniqueID });
+            Assert.Equal(ENUMConstructionType.INTERMEDIATE_FLOOR_NO_HEATFLOW, slab.Construction.CounstructionType);
+            Assert.Equal(20, slab.BruttoArea.Single().Area, 3);
             ECTGeometryArea wall = house.ECTGeometryAreas[0];
             Assert.Equal(10, wall.BruttoArea.Single().Area, 3);
             Assert.Equal(4, wall.BoundingDim1, 3);
@@ -77,8 +87,8 @@ namespace EcotechWriter.Tests
             Assert.Equal("102", inner.ECTGeometryUnit2UniqueID);
             Assert.Equal(ENUMConstructionType.INTERNAL_WALL, inner.Construction.CounstructionType);
             Assert.Equal(1.5, inner.Construction.Addons.Physics.u, 3);
-            Assert.Equal(30, house.ECTGeometryAreas[2].Pitch, 3);
-            Assert.Equal(15, house.ECTGeometryAreas[2].BruttoArea.Single().Area, 3);
+            Assert.Equal(30, house.ECTGeometryAreas[3].Pitch, 3);
+            Assert.Equal(15, house.ECTGeometryAreas[3].BruttoArea.Single().Area, 3);
 
             ECTWindowDoor window = Assert.Single(wall.WindowsDoors).WindowDoor;
             Assert.Equal("Window 1", window.Name);

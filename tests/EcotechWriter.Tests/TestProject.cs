@@ -29,13 +29,7 @@ namespace EcotechWriter.Tests
             bld.BaseHeight = 0;
             bld.ProjectID = prj.ProjectID;
             geo.Buildings.AddBuildingsRow(bld);
-            GeometryDataSet.FloorsRow floor = geo.Floors.NewFloorsRow();
-            floor.Name = "Ground floor";
-            floor.Index = 1;
-            floor.Elevation = 0;
-            floor.Height = 2750.5;
-            floor.BuildingID = bld.BuildingID;
-            geo.Floors.AddFloorsRow(floor);
+            AddFloor(geo, 1, 0);
             AddRoom(geo, 101, "Kitchen", 0);
             AddRoom(geo, 102, "Bath", 0);
 
@@ -75,6 +69,18 @@ namespace EcotechWriter.Tests
             zone.Import = import;
             geo.Zones.Rows.Add(zone);
             return zone;
+        }
+
+        public static GeometryDataSet.FloorsRow AddFloor(GeometryDataSet geo, int index, double elevation)
+        {
+            GeometryDataSet.FloorsRow floor = geo.Floors.NewFloorsRow();
+            floor.Name = "Floor " + index;
+            floor.Index = index;
+            floor.Elevation = elevation;
+            floor.Height = 2750.5;
+            floor.BuildingID = geo.Buildings[0].BuildingID;
+            geo.Floors.AddFloorsRow(floor);
+            return floor;
         }
 
         public static void AddRoom(GeometryDataSet geo, int cadID, string name, int zoneID)
