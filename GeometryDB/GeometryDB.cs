@@ -183,8 +183,7 @@ namespace GeometryDB
             if (part.AreaTypeID == WallType)
             {
                 part.AreaTypeID = InnerWallType;
-                DataRow set = _data.Sets.Rows.Find(part.SetID);
-                part.SetID = _data.AddSet(!part.IsNull("Name") ? part.Name : set != null ? (string)set["Name"] : "", InnerWallType);
+                part.SetID = _data.AddSet(NameOrSetName(part), InnerWallType);
             }
         }
 
@@ -226,9 +225,17 @@ namespace GeometryDB
                 if (row.AreaTypeID != SlabType || row.NeighborRoomID >= 0)
                     continue;
                 row.AreaTypeID = RoofType;
-                DataRow set = _data.Sets.Rows.Find(row.SetID);
-                row.SetID = _data.AddSet(!row.IsNull("Name") ? row.Name : set != null ? (string)set["Name"] : "", RoofType);
+                row.SetID = _data.AddSet(NameOrSetName(row), RoofType);
             }
+        }
+
+        /// <summary>
+        /// The area's name, else the name of its set (the building assistant's areas have none)
+        /// </summary>
+        private string NameOrSetName(GeometryDataSet.AreasRow row)
+        {
+            DataRow set = _data.Sets.Rows.Find(row.SetID);
+            return !row.IsNull("Name") ? row.Name : set != null ? (string)set["Name"] : "";
         }
 
         /// <summary>

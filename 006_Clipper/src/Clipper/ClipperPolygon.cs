@@ -480,9 +480,7 @@ namespace Clipper
 
         public void Mirror(bool xAxis)
         {
-            Clipper c = new Clipper();
-            c.AddPolygons(_polyPoly, PolyType.ptSubject);
-            IntRect bounds = c.GetBounds();
+            IntRect bounds = Bounds();
             double tX = xAxis ? (bounds.left + bounds.right) / 2.0 / _resolution : 0;
             double tY = !xAxis ? (bounds.bottom + bounds.top) / 2.0 / _resolution : 0;
             Translate(-tX, -tY);
@@ -540,13 +538,19 @@ namespace Clipper
             return this.Intersect(otherPoly).PolyCount > 0;
         }
 
+        // the bounds of the points, not scaled to units
+        private IntRect Bounds()
+        {
+            Clipper c = new Clipper();
+            c.AddPolygons(_polyPoly, PolyType.ptSubject);
+            return c.GetBounds();
+        }
+
         public IntRect Extents
         {
             get
             {
-                Clipper c = new Clipper();
-                c.AddPolygons(_polyPoly, PolyType.ptSubject);
-                IntRect temp = c.GetBounds();
+                IntRect temp = Bounds();
                 //hack for bounding box in wrong orientation
                 long left = temp.left;
                 long right = temp.right;
