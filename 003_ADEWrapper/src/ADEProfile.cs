@@ -67,6 +67,7 @@ namespace ADEWrapper
         this._nPrims = 4;
         this._PrimsPerLoop = new ArrayList();
         this._Prims = new ArrayList();
+        this._TriRects = new ArrayList();
         this._PrimsPerLoop.Add(4);
 
         double x1;
@@ -527,10 +528,11 @@ namespace ADEWrapper
 
   ArrayList prims;
   ArrayList newPrims;
-  int i, j, k;
+  int i, j, k, m;
   profile = this.Clone();
 
   k = 0;
+  m = 0;
   for (i=0; i<this._nLoops;i++){
    prims = new ArrayList();
    for (j=0; j < (int)this._PrimsPerLoop[i]; j++) {
@@ -543,10 +545,10 @@ namespace ADEWrapper
     //remove from profile and add these ones
 
     for (j=0; j < (int)this._PrimsPerLoop[i]; j++)
-     profile._Prims.RemoveAt(k);
+     profile._Prims.RemoveAt(m);
 
     for (j = newPrims.Count ; j >0; j--)
-     profile._Prims.Insert(k,newPrims[j-1]);
+     profile._Prims.Insert(m,newPrims[j-1]);
 
     profile._PrimsPerLoop[i] = newPrims.Count;
 
@@ -555,6 +557,7 @@ namespace ADEWrapper
     profile._TriRects.Clear(); //force this to be calculated
    }
    k = (int)this._PrimsPerLoop[i]+ k;
+   m = (int)profile._PrimsPerLoop[i]+ m;
   }
   return profile;
  }
