@@ -12,7 +12,7 @@ namespace ARCHlineReader
         public int CompareTo(object o)
         {
             if (o is WallPart)
-                return (int)Math.Round(this.startPosition - ((WallPart)o).startPosition, 0);
+                return this.startPosition.CompareTo(((WallPart)o).startPosition);
             else
                 return 0;
         }
