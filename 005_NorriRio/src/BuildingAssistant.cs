@@ -689,7 +689,7 @@ namespace NorriRio
                             oRow.AreaID = aRow.AreaID;
                             Point3D refP3d = refPoint;
                             ClipperPolygon newPolygon = new ClipperPolygon(oRow.GeoPropertiesRow.Polygon);
-                            oRow.GeoPropertiesRow.ReferencePoint = refP3d.ToString();
+                            oRow.GeoPropertiesRow.ReferencePoint = refP3d.ToString(_globals.NumberFormat);
                             
                             ArrayList triango = new ArrayList();
                             triango = newPolygon.Triangulate(nVector, tVector, new Point3D(refP3d.X + nVector.X, refP3d.Y + nVector.Y, refP3d.Z + nVector.Z));
