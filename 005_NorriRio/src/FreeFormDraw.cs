@@ -97,14 +97,14 @@ namespace NorriRio
                 for (int i = 1; i < poly.PolyPoly[j].Count; i++)
                 {
                     IntPoint actual = (IntPoint)poly.PolyPoly[j][i];
-                    line = new Line(new UnitPoint(prev.X / mul, prev.Y / mul),
-                         new UnitPoint(actual.X / mul, actual.Y / mul), 1, _drawColor);
+                    line = new Line(new UnitPoint((double)prev.X / mul, (double)prev.Y / mul),
+                         new UnitPoint((double)actual.X / mul, (double)actual.Y / mul), 1, _drawColor);
                     line.UseLayerColor = false;
                     model.AddObject(layer, line);
                     prev = actual;
                 }
-                line = new Line(new UnitPoint(prev.X / mul, prev.Y / mul),
-                    new UnitPoint(first.X / mul, first.Y / mul), 1, _drawColor);
+                line = new Line(new UnitPoint((double)prev.X / mul, (double)prev.Y / mul),
+                    new UnitPoint((double)first.X / mul, (double)first.Y / mul), 1, _drawColor);
                 line.UseLayerColor = false;
                 model.AddObject(layer, line);
             }
@@ -122,7 +122,7 @@ namespace NorriRio
                 if (obj is Line)
                 {
                     Line l = (Line)obj;
-                    lp.Add(new IntPoint((long)l.P1.X * mul, (long)l.P1.Y * mul));
+                    lp.Add(new IntPoint((long)(l.P1.X * mul), (long)(l.P1.Y * mul)));
                 }
             }
             res.PolyPoly.Add(lp);
