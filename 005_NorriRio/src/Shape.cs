@@ -61,6 +61,8 @@ namespace NorriRio
     public Shape Clone()
     {
       var s = (Shape)this.MemberwiseClone();
+      s.RoofAngles = new List<double>(RoofAngles);
+      s.Polygon = Polygon.Clone();
       s.CreatePolygon();
       return s;
     }
@@ -93,6 +95,9 @@ namespace NorriRio
           break;
         case ShapeKind.UForm:
           Polygon = CreateUForm(Length1, Height1, Length2, Height2, Length3, Height3);
+          break;
+        case ShapeKind.Trapez:
+          Polygon = CreateTrapez(Length1, Height1, Length2);
           break;
         case ShapeKind.FreeForm:
           break;
@@ -183,7 +188,8 @@ namespace NorriRio
       Polygon = new ClipperPolygon(RSI.SelectSingleNode("CPolygons").OuterXml);
       
       this.Kind = (ShapeKind)kind;
-      this.CreatePolygon();
+      if (Kind != ShapeKind.IsoTriangle && Kind != ShapeKind.RightTriangle)
+        this.CreatePolygon();
       if (_Area == 0)
       {
         _Area = Polygon.Area;
@@ -250,6 +256,18 @@ namespace NorriRio
 
       poly.Translate(refPoint.X, refPoint.Y);
 
+      return poly;
+    }
+
+    private ClipperPolygon CreateTrapez(double length, double height, double length1)
+    {
+      var poly = new ClipperPolygon();
+      List<IntPoint> points = new List<IntPoint>();
+      points.Add(new IntPoint(0, 0));
+      points.Add(poly.IntPointFromDouble(length, 0));
+      points.Add(poly.IntPointFromDouble((length + length1) / 2, height));
+      points.Add(poly.IntPointFromDouble((length - length1) / 2, height));
+      poly.PolyPoly.Add(points);
       return poly;
     }
 
@@ -436,6 +454,7 @@ namespace NorriRio
       this.Height1 = h;
       this.Length2 = l1;
       this._Area = (l+l1)/2 * h ;
+      this.CreatePolygon();
     }
   }
   #endregion
@@ -464,7 +483,7 @@ namespace NorriRio
       this.Length2 = l2;
       this.Height1 = h1;
       this.Height2 = h2;
-      this._Area = l1 * h2 - (l1 - l2) * (h1 - h2);
+      this._Area = l1 * h1 - (l1 - l2) * (h1 - h2);
       this.Polygon = CreateLForm(l1, h1, l2, h2);
       for (int i = 0; i < EdgeCount(0); i++)
       {
