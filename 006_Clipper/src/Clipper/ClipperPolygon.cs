@@ -683,7 +683,7 @@ namespace Clipper
             }
             for (int i = 1; i < _polyPoly.Count; i++)
             {
-                if (!Clipper.Orientation(_polyPoly[i]))
+                if (Clipper.Orientation(_polyPoly[i]) == Clipper.Orientation(_polyPoly[0]))
                 {
                     if (Math.Abs(Clipper.Area(_polyPoly[i])) > 1)
                     {
@@ -778,7 +778,7 @@ namespace Clipper
         {
             for (int i = _polyPoly.Count - 1; i >= 0; i--)
             {
-                if (Math.Abs(Clipper.Area(_polyPoly[i])) < minArea * _resolution)
+                if (Math.Abs(Clipper.Area(_polyPoly[i])) < minArea * _resolution * _resolution)
                 {
                     _polyPoly.RemoveAt(i);
                 }
