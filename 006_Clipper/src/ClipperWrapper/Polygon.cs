@@ -53,7 +53,11 @@ namespace ClipperWrapper
             this.StartAngle = s;
             this.EndAngle = e;
             this.Radius = r;
-            this.Length = 2*Math.PI*Radius*(EndAngle - StartAngle)/360;
+            this.StartPoint = new PolyPoint(c.X + r*Math.Cos(s*Math.PI/180), c.Y + r*Math.Sin(s*Math.PI/180));
+            this.EndPoint = new PolyPoint(c.X + r*Math.Cos(e*Math.PI/180), c.Y + r*Math.Sin(e*Math.PI/180));
+            double sweep = EndAngle - StartAngle;
+            if (sweep < 0) sweep += 360;
+            this.Length = 2*Math.PI*Radius*sweep/360;
         }
     }
 
