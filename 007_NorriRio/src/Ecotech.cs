@@ -81,6 +81,12 @@ namespace NorriRio
             { Directory.CreateDirectory(_ecoBuildingspartPath); }
 
             _ectSession = new ECTBuildingpartsGUI.ECTBuildingpartsSession(_globals.AppExePath + @"\DATA\", _ecoBuildingspartPath, _globals.AppExePath + @"\DATA\textures\");
+            if (BTCatalogueCntrl == null)
+            {
+                BTCatalogueCntrl = new ECTBuildingpartsGUI.BTCatalogueCntrl();
+                BTCatalogueCntrl.BTSelected += new ECTBuildingpartsGUI.BTCatalogueCntrl.BTSelectedEventHandler(BTCatalogueCntrl_BtSelected);
+                BTCatalogueCntrl.BTChanged += new ECTBuildingpartsGUI.BTCatalogueCntrl.BTChangedEventHandler(BTCatalogueCntrl_BTChanged);
+            }
             BTCatalogueCntrl.Init(_ectSession);
         }
 
@@ -542,7 +548,7 @@ namespace NorriRio
         private void MapUValues(DataRow row, XML_Schemas.TFlaechenTyp areaType, XML_Schemas.BauteildatenAusgabe xsOut, GeometryDataSet geoData)
         {
             if (!string.IsNullOrWhiteSpace(row[geoData.Areas.EnergyParam1Column.ColumnName].ToString())) { return; }
-            for (int i = 1; i < xsOut.Bauteile.Length; i++)
+            for (int i = 0; i < xsOut.Bauteile.Length; i++)
             {
                 XML_Schemas.BauteildatenAusgabeBauteil bt = xsOut.Bauteile[i];
                 if (bt.FlaechenTyp == areaType)
