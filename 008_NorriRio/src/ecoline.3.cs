@@ -324,7 +324,10 @@ namespace NorriRio
       bool addOpenings = (e.KeyState & _addKey) == _addKey &&
   (dragdropType == PrimitiveType.DOOR || dragdropType == PrimitiveType.OPENING);
 
-      string param = e.Data.GetData(typeof(string)).ToString();
+      object paramData = e.Data.GetData(typeof(string));
+      if (paramData == null)
+        return;
+      string param = paramData.ToString();
 
       if (dgvZones.SelectedRows.Count > 1)
       {
@@ -394,6 +397,7 @@ namespace NorriRio
       catch
       {
         _globals.SendOptionalTraceMsg("DragDrop Info was no String: " + e.Data.ToString());
+        rowUpdateActive = false;
         return;
       }
       bool addOpenings = (e.KeyState & _addKey) == _addKey &&
@@ -413,7 +417,10 @@ namespace NorriRio
       {
         dragdropRow = GetDropTargetRow(dgvSets, e) as GeometryDataSet.SetsRow;
         if (dragdropRow == null)
+        {
+          rowUpdateActive = false;
           return;
+        }
         GeometryDataSet.SetsRow set = (GeometryDataSet.SetsRow)dragdropRow;
         ApplyMapping(geoData.Sets.NameColumn,
           set.Name, set.SetType,
@@ -433,6 +440,7 @@ namespace NorriRio
       catch
       {
         _globals.SendOptionalTraceMsg("DragDrop Info was no String: " + e.Data.ToString());
+        rowUpdateActive = false;
         return;
       }
 
@@ -450,7 +458,10 @@ namespace NorriRio
       {
         dragdropRow = GetDropTargetRow(dgvMappings, e);
         if (dragdropRow == null)
+        {
+          rowUpdateActive = false;
           return;
+        }
         ApplyMapping(ActualMappingsTable.Columns["Name"],
           dragdropRow["Name"], int.Parse(dragdropRow["Type"].ToString()),
           (int)dragdropType, param);

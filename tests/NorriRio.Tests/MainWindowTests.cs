@@ -320,6 +320,13 @@ namespace NorriRio.Tests
                 Ui.Set(win, "dragdropType", PrimitiveType.Wall_Ext);
                 Ui.Call(win, "dgvMappings_DragDrop", mappings, new DragEventArgs(new DataObject(WallXml), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy));
                 Assert.All(Data(win).Areas.Cast<GeometryDataSet.AreasRow>().Where(a => a.AreaTypeID == 1 || a.AreaTypeID == 3), a => Assert.Equal("AW 30", a.EnergyParam1));
+
+                // dropped beside the rows: nothing is mapped and later edits still count as changes
+                mappings.ClearSelection();
+                Ui.Call(win, "SetProjectSaved");
+                Ui.Call(win, "dgvMappings_DragDrop", mappings, new DragEventArgs(new DataObject(WallXml), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy));
+                Data(win).Areas[0].Name += "1";
+                Assert.True(Ui.Get<bool>(win, "projectChanged"));
             }
         }
 
