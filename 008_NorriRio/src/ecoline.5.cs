@@ -52,7 +52,11 @@ namespace NorriRio
             btMinimize.Image = Resources.ButtonFormMinimize;
             btMaximize.Image = Resources.ButtonFormMaximize;
 
-            hdToolBar.Values.Image.Dispose();
+            if (hdToolBar.Values.Image != null)
+            {
+                hdToolBar.Values.Image.Dispose();
+                hdToolBar.Values.Image = null;
+            }
 
             kmEcoline.GlobalStrings.Abort = Resources.Bt_Abort;
             kmEcoline.GlobalStrings.Cancel = Resources.Bt_Cancel;
