@@ -1,589 +1,507 @@
-Option Strict Off
+Option Strict On
+
 Option Explicit On
 
-#Region " ECTGeometryArea "
+Imports System.Xml.Serialization
+Imports System.Xml
+Imports System.IO
+Imports System.ComponentModel
 
-<Serializable()> _
-<ComClass(ECTGeometryArea.ClassId, ECTGeometryArea.InterfaceId, ECTGeometryArea.EventsId)> _
-Public Class ECTGeometryArea
+''' <summary>
+''' Same COM and XML requirements as ECTProjectData; the GUIDs must stay fixed once registered.
+''' </summary>
+<Serializable(), _
+Microsoft.VisualBasic.ComClass(ECTClasslib.ClassId, ECTClasslib.InterfaceId, ECTClasslib.EventsId)> _
+Public Class ECTClasslib
 
-#Region "Class Methods"
-	''' <summary>
-	''' These GUIDs identify the COM class, interface and events interface to COM clients. Changing
-	''' them breaks clients that were registered against the old values.
-	''' </summary>
-	Public Const ClassId As String = "C477576D-FBE7-4B1A-9CBD-5B2502F26F25"
-	Public Const InterfaceId As String = "10E042AA-F4D4-44FC-9E6C-94E8F2C94BBA"
-	Public Const EventsId As String = "1EAE0323-55D9-4A58-ACA7-8F9D456CF615"
-#End Region
+#Region "ClassData"
+	Public Const ClassId As String = "4B30347E-F2F5-49C5-8BB6-303371FE126F"
+	Public Const InterfaceId As String = "1A02411B-EEC8-4CCC-B245-71625B28901F"
+	Public Const EventsId As String = "EBF3DAD8-6026-40C3-9B55-C9FFC7338D3A"
 
+#End Region 'ClassData
 
-	Public Property Name() As String
-		Get
-			Name = nameField
-		End Get
-		Set(ByVal value As String)
-			nameField = value
-		End Set
-	End Property
+#Region "Variables"
+	Private eCTMaterialsField() As ECTMaterial
+	Private eCTWindowDoorsField() As ECTWindowDoor
+	Private eCTConstructionsField() As ECTConstruction
+	Private eCTConstructionsResField() As ECTConstructionRes
+	Private eCTGeometriesField() As ECTGeometry
+	Private eCTZonesField() As ECTZone
+	Private eCTProjectDataField As ECTProjectData
+	Private schemaVersionField As ENUMSchemaVersion
+#End Region 'Variables
 
-	Public Property UniqueID() As String
-		Get
-			UniqueID = uniqueIDField
-		End Get
-		Set(ByVal value As String)
-			uniqueIDField = value
-		End Set
-	End Property
-
-	Public Property ECTConstructionUniqueID() As String
-		Get
-			ECTConstructionUniqueID = eCTConstructionUniqueIDField
-		End Get
-		Set(ByVal value As String)
-			eCTConstructionUniqueIDField = value
-		End Set
-	End Property
-
-	Public Property ECTGeometryUnit1UniqueID() As String
-		Get
-			ECTGeometryUnit1UniqueID = eCTGeometryUnit1UniqueIDField
-		End Get
-		Set(ByVal value As String)
-			eCTGeometryUnit1UniqueIDField = value
-		End Set
-	End Property
-
-	Public Property ECTGeometryUnit2UniqueID() As String
-		Get
-			ECTGeometryUnit2UniqueID = eCTGeometryUnit2UniqueIDField
-		End Get
-		Set(ByVal value As String)
-			eCTGeometryUnit2UniqueIDField = value
-		End Set
-	End Property
+#Region "Properties"
 
 	''' <summary>
-	''' Each array is written as a wrapper element holding one "Item" child per entry. Renaming the
-	''' element or the item name makes existing files load with the array missing.
+	''' Each entry is written as an element named Item, so renaming it breaks reading existing
+	''' files. Nothing entries are not written.
 	''' </summary>
-	<System.Xml.Serialization.XmlArrayAttribute(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> _
 	<System.Xml.Serialization.XmlArrayItemAttribute("Item", Form:=System.Xml.Schema.XmlSchemaForm.Unqualified, IsNullable:=False)> _
-	Public Property BruttoArea() As ECTGeometryShape()
+	<System.Xml.Serialization.XmlArrayAttribute()> _
+	Public Property ECTMaterials() As ECTMaterial()
 		Get
-			BruttoArea = bruttoAreaField
+			Return Me.eCTMaterialsField
 		End Get
-		Set(ByVal value As ECTGeometryShape())
-			bruttoAreaField = value
+		Set(ByVal value As ECTMaterial())
+			Me.eCTMaterialsField = value
 		End Set
 	End Property
 
-	<System.Xml.Serialization.XmlArrayAttribute(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> _
 	<System.Xml.Serialization.XmlArrayItemAttribute("Item", Form:=System.Xml.Schema.XmlSchemaForm.Unqualified, IsNullable:=False)> _
-	Public Property WindowsDoors() As ECTGeometryAreaWindowDoor()
+	<System.Xml.Serialization.XmlArrayAttribute()> _
+	Public Property ECTWindowDoors() As ECTWindowDoor()
 		Get
-			WindowsDoors = windowsDoorsField
+			Return Me.eCTWindowDoorsField
 		End Get
-		Set(ByVal value As ECTGeometryAreaWindowDoor())
-			windowsDoorsField = value
+		Set(ByVal value As ECTWindowDoor())
+			Me.eCTWindowDoorsField = value
 		End Set
 	End Property
 
-	Public Property PerimeterToGround() As Single
-		Get
-			PerimeterToGround = perimeterToGroundField
-		End Get
-		Set(ByVal value As Single)
-			perimeterToGroundField = value
-		End Set
-	End Property
-
-	Public Property Orientation() As Single
-		Get
-			Orientation = orientationField
-		End Get
-		Set(ByVal value As Single)
-			orientationField = value
-		End Set
-	End Property
-
-	Public Property Pitch() As Single
-		Get
-			Pitch = pitchField
-		End Get
-		Set(ByVal value As Single)
-			pitchField = value
-		End Set
-	End Property
-
-	Public Property BoundingDim1() As Single
-		Get
-			BoundingDim1 = boundingDim1Field
-		End Get
-		Set(ByVal value As Single)
-			boundingDim1Field = value
-		End Set
-	End Property
-
-	Public Property BoundingDim2() As Single
-		Get
-			BoundingDim2 = boundingDim2Field
-		End Get
-		Set(ByVal value As Single)
-			boundingDim2Field = value
-		End Set
-	End Property
-
-	<System.Xml.Serialization.XmlArrayAttribute(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> _
 	<System.Xml.Serialization.XmlArrayItemAttribute("Item", Form:=System.Xml.Schema.XmlSchemaForm.Unqualified, IsNullable:=False)> _
-	Public Property GenericParameters() As ECTGeometryGenericParameter()
+	<System.Xml.Serialization.XmlArrayAttribute()> _
+	Public Property ECTConstructions() As ECTConstruction()
 		Get
-			GenericParameters = genericParametersField
+			Return Me.eCTConstructionsField
 		End Get
-		Set(ByVal value As ECTGeometryGenericParameter())
-			genericParametersField = value
+		Set(ByVal value As ECTConstruction())
+			Me.eCTConstructionsField = value
 		End Set
 	End Property
+
+	<System.Xml.Serialization.XmlArrayItemAttribute("Item", Form:=System.Xml.Schema.XmlSchemaForm.Unqualified, IsNullable:=False)> _
+	<System.Xml.Serialization.XmlArrayAttribute()> _
+	Public Property ECTConstructionsRes() As ECTConstructionRes()
+		Get
+			Return Me.eCTConstructionsResField
+		End Get
+		Set(ByVal value As ECTConstructionRes())
+			Me.eCTConstructionsResField = value
+		End Set
+	End Property
+
+	<System.Xml.Serialization.XmlArrayItemAttribute("Item", Form:=System.Xml.Schema.XmlSchemaForm.Unqualified, IsNullable:=False)> _
+	<System.Xml.Serialization.XmlArrayAttribute()> _
+	Public Property ECTGeometries() As ECTGeometry()
+		Get
+			Return Me.eCTGeometriesField
+		End Get
+		Set(ByVal value As ECTGeometry())
+			Me.eCTGeometriesField = value
+
+		End Set
+	End Property
+
+	<System.Xml.Serialization.XmlArrayItemAttribute("Item", Form:=System.Xml.Schema.XmlSchemaForm.Unqualified, IsNullable:=False)> _
+	<System.Xml.Serialization.XmlArrayAttribute()> _
+	Public Property ECTZones() As ECTZone()
+		Get
+			Return Me.eCTZonesField
+		End Get
+		Set(ByVal value As ECTZone())
+			Me.eCTZonesField = value
+		End Set
+	End Property
+
+	Public Property ECTProjectData() As ECTProjectData
+		Get
+			Return Me.eCTProjectDataField
+		End Get
+		Set(ByVal value As ECTProjectData)
+			Me.eCTProjectDataField = value
+		End Set
+	End Property
+
+	Public Property SchemaVersion() As ENUMSchemaVersion
+		Get
+			Return Me.schemaVersionField
+		End Get
+		Set(ByVal value As ENUMSchemaVersion)
+			Me.schemaVersionField = value
+		End Set
+	End Property
+
+
+#End Region 'Properties
+
+#Region "Serialization"
 
 	''' <summary>
-	''' XmlSerializer writes a Byte array as base64 text inside the element.
+	''' This cache is separate from the one in ECTProjectData, since each serializer is built for
+	''' one root type.
 	''' </summary>
-	Public Property ShapePicture() As Byte()
+	Private Shared ReadOnly Property Serializer() As XmlSerializer
 		Get
-			ShapePicture = shapePictureField
-		End Get
-		Set(ByVal value As Byte())
-			shapePictureField = value
-		End Set
-	End Property
-
-	''' <summary>
-	''' Built on first use and reused by every later Serialize and Deserialize call, because
-	''' creating an XmlSerializer for a type is costly.
-	''' </summary>
-	Private Shared ReadOnly Property Serializer() As System.Xml.Serialization.XmlSerializer
-		Get
-			If (sSerializer Is Nothing) Then
-				sSerializer = New System.Xml.Serialization.XmlSerializer(GetType(ECTGeometryArea))
+			If sSerializer Is Nothing Then
+				sSerializer = New XmlSerializer(GetType(ECTClasslib))
 			End If
 			Return sSerializer
 		End Get
 	End Property
+	Private Shared sSerializer As XmlSerializer
 
 	Public Overridable Function Serialize() As String
-		Dim ms As System.IO.MemoryStream = Nothing
-		Dim sr As System.IO.StreamReader = Nothing
+
+		Dim xml As String
+		Dim reader As StreamReader = Nothing
+		Dim stream As Stream = Nothing
 		Try
-			ms = New System.IO.MemoryStream
-			ECTGeometryArea.Serializer.Serialize(ms, Me)
-			' The serializer leaves the stream positioned at its end, so it must be rewound before
-			' reading, or ReadToEnd returns an empty string.
-			ms.Seek(0, System.IO.SeekOrigin.Begin)
-			sr = New System.IO.StreamReader(ms)
-			Return sr.ReadToEnd
+			'Serialize the object to a memory stream
+			stream = New MemoryStream
+			Serializer.Serialize(stream, Me)
+
+			'Reset the stream, and read the object out as an XML string
+			stream.Seek(0, System.IO.SeekOrigin.Begin)
+			reader = New StreamReader(stream)
+			xml = reader.ReadToEnd()
 		Finally
-			' Disposing the reader also closes the MemoryStream, so the second Dispose has no
-			' further effect.
-			If (Not sr Is Nothing) Then
-				sr.Dispose()
-			End If
-			If (Not ms Is Nothing) Then
-				ms.Dispose()
-			End If
+			If reader IsNot Nothing Then reader.Dispose()
+			If stream IsNot Nothing Then stream.Dispose()
 		End Try
+
+		Return xml
 	End Function
-	''' <summary>
-	''' obj and exception are reset first, so on failure obj is always Nothing and exception holds
-	''' the cause.
-	''' </summary>
-	Public Shared Function Deserialize(ByVal xml As String, ByRef obj As ECTGeometryArea, ByRef exception As Exception) As Boolean
-		exception = Nothing
+
+	Public Shared Function Deserialize(ByVal xml As String, ByRef obj As ECTClasslib, ByRef [exception] As Exception) As Boolean
+		[exception] = Nothing
 		obj = Nothing
 		Try
-			obj = ECTGeometryArea.Deserialize(xml)
+			obj = ECTClasslib.Deserialize(xml)
 			Return True
 		Catch ex As Exception
-			exception = ex
+			[exception] = ex
 			Return False
 		End Try
 	End Function
-		''' <summary>
-		''' Same as the three-argument form, but the cause of a failure is dropped and only False is
-		''' returned.
-		''' </summary>
-		Public Shared Function Deserialize(ByVal xml As String, ByRef obj As ECTGeometryArea) As Boolean
-				Dim exception As Exception = Nothing
-				Return ECTGeometryArea.Deserialize(xml, obj, exception)
-		End Function
-	''' <summary>
-	''' A Nothing xml makes StringReader throw, and malformed XML or XML for a different root
-	''' element makes the serializer throw. Either way the exception propagates to the caller.
-	''' </summary>
-	Public Shared Function Deserialize(ByVal xml As String) As ECTGeometryArea
-		Dim sr As System.IO.StringReader = Nothing
+
+	Public Shared Function Deserialize(ByVal xml As String, ByRef obj As ECTClasslib) As Boolean
+		Dim exception As Exception = Nothing
+		Return Deserialize(xml, obj, exception)
+
+
+	End Function
+
+	Public Shared Function Deserialize(ByVal xml As String) As ECTClasslib
+		Dim reader As StringReader = Nothing
 		Try
-			sr = New System.IO.StringReader(xml)
-			Return CType(ECTGeometryArea.Serializer.Deserialize(System.Xml.XmlReader.Create(sr)), ECTGeometryArea)
+			reader = New StringReader(xml)
+			Dim obj As ECTClasslib = DirectCast(Serializer.Deserialize(System.Xml.XmlReader.Create(reader)), ECTClasslib)
+			Return obj
 		Finally
-			If (Not sr Is Nothing) Then
-				sr.Dispose()
-			End If
+			If reader IsNot Nothing Then reader.Dispose()
 		End Try
+
 	End Function
-	Public Overridable Function SaveToFile(ByVal fileName As String, ByRef exception As Exception) As Boolean
-		exception = Nothing
+
+	Public Overridable Function SaveToFile(ByVal fileName As String, ByRef [exception] As Exception) As Boolean
+		[exception] = Nothing
 		Try
-			Me.SaveToFile(fileName)
+			SaveToFile(fileName)
 			Return True
 		Catch ex As Exception
-			exception = ex
+			[exception] = ex
 			Return False
 		End Try
 	End Function
-		''' <summary>
-		''' CreateText creates the file or overwrites an existing one, writing UTF-8. It fails if
-		''' the folder does not exist. WriteLine adds a line break after the XML.
-		''' </summary>
-		Public Overridable Sub SaveToFile(ByVal fileName As String)
-				Dim sw As System.IO.StreamWriter = Nothing
-				Try
-						Dim xml As String = Me.Serialize
-						Dim info As System.IO.FileInfo = New System.IO.FileInfo(fileName)
-						sw = info.CreateText
-						sw.WriteLine(xml)
-						sw.Close()
-				Finally
-						If (Not sw Is Nothing) Then
-								sw.Dispose()
+
+	Public Overridable Sub SaveToFile(ByVal fileName As String)
+
+		Dim writer As StreamWriter = Nothing
+		Try
+			Dim xml As String = Serialize()
+			Dim file As FileInfo = New FileInfo(fileName)
+			writer = file.CreateText
+			writer.WriteLine(xml)
+			writer.Close()
+		Finally
+			If writer IsNot Nothing Then
+				writer.Dispose()
+			End If
+
+		End Try
+	End Sub
+#End Region 'Serialization
+
+#Region "LoadFromFile"
+	Public Shared Function LoadFromFile(ByVal fileName As String, ByRef obj As ECTClasslib, ByRef [exception] As Exception) As Boolean
+		[exception] = Nothing
+		obj = Nothing
+		Try
+			obj = ECTClasslib.LoadFromFile(fileName)
+			Return True
+		Catch ex As Exception
+			[exception] = ex
+			Return False
+		End Try
+
+	End Function
+
+	Public Shared Function LoadFromFile(ByVal fileName As String, ByRef obj As ECTClasslib) As Boolean
+		Dim exception As Exception = Nothing
+		Return LoadFromFile(fileName, obj, exception)
+
+	End Function
+
+	Public Shared Function LoadFromFile(ByVal fileName As String) As ECTClasslib
+		Dim file As FileStream = Nothing
+		Dim reader As StreamReader = Nothing
+		Try
+			file = New FileStream(fileName, FileMode.Open, FileAccess.Read)
+			reader = New StreamReader(file)
+			Dim xml As String = reader.ReadToEnd()
+			reader.Close()
+			file.Close()
+			Return ECTClasslib.Deserialize(xml)
+		Finally
+			If file IsNot Nothing Then file.Dispose()
+			If reader IsNot Nothing Then reader.Dispose()
+
+		End Try
+	End Function
+#End Region 'LoadFromFile
+
+#Region "Methods"
+	''' <summary>
+	''' The copy shares the arrays and ECTProjectData with the original. Appends allocate a new
+	''' array and so affect only one object, but replacing an existing material or window/door
+	''' writes into the shared array and shows in both.
+	''' </summary>
+	Public Overridable Function Clone() As ECTClasslib
+		Return DirectCast(Me.MemberwiseClone(), ECTClasslib)
+	End Function
+
+	''' <summary>
+	''' Walks every geometry area and its window/door entries and overwrites Construction and
+	''' WindowDoor from the stored UniqueIDs, so the IDs are the source of truth. The Add methods
+	''' never touch these links; they change only here. Geometries or areas with Nothing or empty
+	''' lists are skipped.
+	''' </summary>
+	Public Sub SetReferences()
+		Dim x As Integer
+		Dim y As Integer
+		Dim z As Integer
+		Dim lClasslibUtils As ECTClasslibUtils
+		lClasslibUtils = New ECTClasslibUtils
+		If Me.ECTGeometries IsNot Nothing AndAlso Me.ECTGeometries.Length > 0 Then
+			For x = 0 To Me.ECTGeometries.Length - 1
+				If Me.ECTGeometries(x).ECTGeometryAreas IsNot Nothing AndAlso Me.ECTGeometries(x).ECTGeometryAreas.Length > 0 Then
+					For y = 0 To Me.ECTGeometries(x).ECTGeometryAreas.Length - 1
+						Me.ECTGeometries(x).ECTGeometryAreas(y).Construction = lClasslibUtils.FindECTConstructionByUniqueID(Me, Me.ECTGeometries(x).ECTGeometryAreas(y).ECTConstructionUniqueID)
+						If Me.ECTGeometries(x).ECTGeometryAreas(y).WindowsDoors IsNot Nothing AndAlso Me.ECTGeometries(x).ECTGeometryAreas(y).WindowsDoors.Length > 0 Then
+							For z = 0 To Me.ECTGeometries(x).ECTGeometryAreas(y).WindowsDoors.Length - 1
+								Me.ECTGeometries(x).ECTGeometryAreas(y).WindowsDoors(z).WindowDoor = lClasslibUtils.FindECTWindowDoorByUniqueID(Me, Me.ECTGeometries(x).ECTGeometryAreas(y).WindowsDoors(z).ECTWindowDoorUniqueID)
+							Next
 						End If
-				End Try
-		End Sub
-	Public Shared Function LoadFromFile(ByVal fileName As String, ByRef obj As ECTGeometryArea, ByRef exception As Exception) As Boolean
-		exception = Nothing
-		obj = Nothing
+					Next
+				End If
+			Next
+		End If
+	End Sub
+
+#End Region 'Methods
+
+#Region "added Helping methods"
+
+	''' <summary>
+	''' Any exception while building the text is returned as its message instead of being thrown. No
+	''' space comes before "SchemaVersion:", so it follows the version number directly. Me.GetType
+	''' makes a derived class report its own assembly.
+	''' </summary>
+	Public Function Version() As String
+		Dim myAsm As System.Reflection.Assembly
+		Dim strVersion As String = ""
+		Dim ex As Exception
+
+		myAsm = System.Reflection.Assembly.GetAssembly(Me.GetType)
 		Try
-			obj = ECTGeometryArea.LoadFromFile(fileName)
-			Return True
-		Catch ex As Exception
-			exception = ex
-			Return False
+			strVersion = "Name:" & myAsm.CodeBase & " Version :" & myAsm.GetName.Version.ToString & "SchemaVersion:" & CType(Me.SchemaVersion, System.Enum).ToString
+		Catch ex
+			strVersion = ex.Message
 		End Try
+
+		Version = strVersion
 	End Function
-		Public Shared Function LoadFromFile(ByVal fileName As String, ByRef obj As ECTGeometryArea) As Boolean
-				Dim exception As Exception = Nothing
-				Return ECTGeometryArea.LoadFromFile(fileName, obj, exception)
-		End Function
-	Public Shared Function LoadFromFile(ByVal fileName As String) As ECTGeometryArea
-		Dim fileStream As System.IO.FileStream = Nothing
-		Dim streamReader As System.IO.StreamReader = Nothing
-		Try
-			' FileMode.Open throws if the file does not exist. The file is opened read-only.
-			fileStream = New System.IO.FileStream(fileName, System.IO.FileMode.Open, System.IO.FileAccess.Read)
-			streamReader = New System.IO.StreamReader(fileStream)
-			Dim xml As String = streamReader.ReadToEnd
-			' The whole file is read and closed before parsing, so the file handle is released
-			' before any deserialization error is raised.
-			streamReader.Close()
-			fileStream.Close()
-			Return ECTGeometryArea.Deserialize(xml)
-		Finally
-			If (Not fileStream Is Nothing) Then
-				fileStream.Dispose()
+
+	''' <summary>
+	''' Merges by UniqueID: an unknown ID is appended, and a known ID is replaced only if the
+	''' incoming DateChanged is later, so equal timestamps keep the existing entry. Only the first
+	''' matching entry is checked.
+	''' </summary>
+	Public Sub AddECTMaterial(ByVal pMaterial As ECTMaterial)
+		Dim x As Integer
+		Dim y As Integer
+		Dim lIsAlreadyAdded As Boolean
+		Dim ArrMaterials() As ECTMaterial
+		Dim oMaterial As ECTMaterial
+
+		' A Nothing array starts with one slot and pMaterial is stored even if it is Nothing.
+		' Against an existing array, a Nothing pMaterial or a Nothing entry throws at the UniqueID
+		' comparison.
+		If Me.ECTMaterials Is Nothing Then
+			ReDim Me.ECTMaterials(0)
+			y = 0
+		Else
+			lIsAlreadyAdded = False
+			y = -1
+			For x = 0 To Me.ECTMaterials.Length - 1
+				oMaterial = Me.ECTMaterials(x)
+				If oMaterial.UniqueID = pMaterial.UniqueID Then
+					lIsAlreadyAdded = True
+					If oMaterial.DateChanged >= pMaterial.DateChanged Then
+						Exit Sub
+					Else
+						y = x
+						Exit For
+					End If
+				End If
+			Next
+			If lIsAlreadyAdded = False Then
+				' The array grows by one through a local copy that is written back through the
+				' property setter; y then points at the new last slot.
+				ArrMaterials = Me.ECTMaterials
+				ReDim Preserve ArrMaterials(UBound(Me.ECTMaterials) + 1)
+				Me.ECTMaterials = ArrMaterials
+				y = UBound(Me.ECTMaterials)
 			End If
-			If (Not streamReader Is Nothing) Then
-				streamReader.Dispose()
+		End If
+		If y <> -1 Then
+			Me.ECTMaterials(y) = pMaterial
+		End If
+	End Sub
+
+	''' <summary>
+	''' Appends without any UniqueID check, unlike materials and window/doors, so adding the same
+	''' library twice gives two entries for each construction. Geometries and zones behave the same
+	''' way.
+	''' </summary>
+	Public Sub AddECTConstruction(ByVal pECTConstruction As ECTConstruction)
+		Dim ArrConstruction() As ECTConstruction
+		If Me.ECTConstructions Is Nothing Then
+			ReDim Me.ECTConstructions(0)
+		Else
+			ArrConstruction = Me.ECTConstructions
+			ReDim Preserve ArrConstruction(UBound(Me.ECTConstructions) + 1)
+			Me.ECTConstructions = ArrConstruction
+		End If
+		Me.ECTConstructions(UBound(Me.ECTConstructions)) = pECTConstruction
+	End Sub
+	''' <summary>
+	''' Same newest-wins rule as AddECTMaterial, keyed on UniqueID and DateChanged.
+	''' </summary>
+	Public Sub AddECTWindowDoor(ByVal pECTWindowDoor As ECTWindowDoor)
+		Dim x As Integer
+		Dim y As Integer
+		Dim lIsAlreadyAdded As Boolean
+		Dim ArrDoors() As ECTWindowDoor
+		Dim oDoor As ECTWindowDoor
+		If Me.ECTWindowDoors Is Nothing Then
+			ReDim Me.ECTWindowDoors(0)
+			y = 0
+		Else
+			lIsAlreadyAdded = False
+			y = -1
+			For x = 0 To Me.ECTWindowDoors.Length - 1
+				oDoor = Me.ECTWindowDoors(x)
+				If oDoor.UniqueID = pECTWindowDoor.UniqueID Then
+					lIsAlreadyAdded = True
+					If oDoor.DateChanged >= pECTWindowDoor.DateChanged Then
+						Exit Sub
+					Else
+						y = x
+						Exit For
+					End If
+				End If
+			Next
+			If lIsAlreadyAdded = False Then
+				ArrDoors = Me.ECTWindowDoors
+				ReDim Preserve ArrDoors(UBound(Me.ECTWindowDoors) + 1)
+				Me.ECTWindowDoors = ArrDoors
+				y = UBound(Me.ECTWindowDoors)
 			End If
-		End Try
-	End Function
-	''' <summary>
-	''' MemberwiseClone makes a shallow copy. The clone shares the BruttoArea, WindowsDoors,
-	''' GenericParameters and ShapePicture arrays, their element objects, and the Construction
-	''' object with the original, so editing an element through one is seen through the other.
-	''' </summary>
-	Public Overridable Function Clone() As ECTGeometryArea
-		Return CType(Me.MemberwiseClone, ECTGeometryArea)
-	End Function
-
-	''' <summary>
-	''' Construction is not written to XML. After Deserialize or LoadFromFile it is Nothing until
-	''' the caller sets it again, and only ECTConstructionUniqueID survives a save and load.
-	''' </summary>
-	<System.Xml.Serialization.XmlIgnoreAttribute()> _
-	Public Property Construction() As ECTConstruction
-		Get
-			Return mVarConstruction
-		End Get
-		Set(ByVal value As ECTConstruction)
-			mVarConstruction = value
-		End Set
-	End Property
-
-	''' <summary>
-	''' Appends to the end, and a Nothing array becomes a one-element array. Each call copies the
-	''' whole array, so adding n items costs O(n²) copying. A Nothing argument is stored as given.
-	''' </summary>
-	Public Sub AddBruttoArea(ByVal pECTGeometryShape As ECTGeometryShape)
-		Dim myArray() As ECTGeometryShape
-		If BruttoArea Is Nothing Then
-			ReDim myArray(0)
-			BruttoArea = myArray
-		Else
-			myArray = BruttoArea
-			' ReDim Preserve allocates a new array and copies the old elements into it. After an
-			' Add on a clone, that clone holds its own array and the original keeps the old one,
-			' but both still point to the same element objects.
-			ReDim Preserve myArray(UBound(BruttoArea) + 1)
-			BruttoArea = myArray
 		End If
-		BruttoArea(UBound(BruttoArea)) = pECTGeometryShape
-	End Sub
-	Public Sub AddWindowDoor(ByVal pECTGeometryAreaWindowDoor As ECTGeometryAreaWindowDoor)
-		Dim myArray() As ECTGeometryAreaWindowDoor
-		If WindowsDoors Is Nothing Then
-			ReDim myArray(0)
-			WindowsDoors = myArray
-		Else
-			myArray = WindowsDoors
-			ReDim Preserve myArray(UBound(WindowsDoors) + 1)
-			WindowsDoors = myArray
+		If y <> -1 Then
+			Me.ECTWindowDoors(y) = pECTWindowDoor
 		End If
-		WindowsDoors(UBound(WindowsDoors)) = pECTGeometryAreaWindowDoor
 	End Sub
-	Public Sub AddGenericParameter(ByVal pECTGenericGeometryParameter As ECTGeometryGenericParameter)
-		Dim myArray() As ECTGeometryGenericParameter
-		If GenericParameters Is Nothing Then
-			ReDim myArray(0)
-			GenericParameters = myArray
+
+	Public Sub AddECTGeometry(ByVal pECTGeometry As ECTGeometry)
+		Dim ArrGeometries() As ECTGeometry
+		If Me.ECTGeometries Is Nothing Then
+			ReDim Me.ECTGeometries(0)
 		Else
-			myArray = GenericParameters
-			ReDim Preserve myArray(UBound(GenericParameters) + 1)
-			GenericParameters = myArray
+			ArrGeometries = Me.ECTGeometries
+			ReDim Preserve ArrGeometries(UBound(Me.ECTGeometries) + 1)
+			Me.ECTGeometries = ArrGeometries
 		End If
-		GenericParameters(UBound(GenericParameters)) = pECTGenericGeometryParameter
+		Me.ECTGeometries(UBound(Me.ECTGeometries)) = pECTGeometry
 	End Sub
-	Private nameField As String
+	Public Sub AddECTZone(ByVal pECTZone As ECTZone)
+		Dim ArrECTZones() As ECTZone
+		If Me.ECTZones Is Nothing Then
+			ReDim Me.ECTZones(0)
+		Else
+			ArrECTZones = Me.ECTZones
+			ReDim Preserve ArrECTZones(UBound(Me.ECTZones) + 1)
+			Me.ECTZones = ArrECTZones
 
-	Private uniqueIDField As String
+		End If
+		Me.ECTZones(UBound(Me.ECTZones)) = pECTZone
+	End Sub
+	''' <summary>
+	''' Changes the passed zone directly and appends a new unit entry holding only pUniqueID. A
+	''' repeated ID is appended again.
+	''' </summary>
+	Public Sub AddAssignedECTGeometryUnitToECTZone(ByVal pECTZone As ECTZone, ByVal pUniqueID As String)
 
-	Private eCTConstructionUniqueIDField As String
+		Dim eczl As ECTZoneAssignedECTGeometryUnit()
 
-	Private eCTGeometryUnit1UniqueIDField As String
+		If pECTZone.AssignedECTGeometryUnits Is Nothing Then
+			ReDim pECTZone.AssignedECTGeometryUnits(0)
+		Else
+			With pECTZone
+				eczl = .AssignedECTGeometryUnits
+				ReDim Preserve eczl(UBound(pECTZone.AssignedECTGeometryUnits) + 1)
+				.AssignedECTGeometryUnits = eczl
+			End With
+		End If
+		pECTZone.AssignedECTGeometryUnits(UBound(pECTZone.AssignedECTGeometryUnits)) = New ECTZoneAssignedECTGeometryUnit With {.ECTGeometryUnitUniqueId = pUniqueID}
 
-	Private eCTGeometryUnit2UniqueIDField As String
+	End Sub
+	''' <summary>
+	''' Only the five arrays are merged; ECTConstructionsRes, ECTProjectData and SchemaVersion of
+	''' this object stay as they are. Materials and window/doors follow the newest-wins rule, and
+	''' the rest are appended.
+	''' </summary>
+	Public Sub AddECTClasslib(ByVal pECTClasslib As ECTClasslib)
+		If pECTClasslib.ECTMaterials IsNot Nothing Then
+			For Each lMaterial As ECTMaterial In pECTClasslib.ECTMaterials
+				AddECTMaterial(lMaterial)
+			Next
+		End If
 
-	Private bruttoAreaField() As ECTGeometryShape
-
-	Private windowsDoorsField() As ECTGeometryAreaWindowDoor
-
-	Private perimeterToGroundField As Single
-
-	Private orientationField As Single
-
-	Private pitchField As Single
-
-	Private boundingDim1Field As Single
-
-	Private boundingDim2Field As Single
-
-	Private genericParametersField() As ECTGeometryGenericParameter
-
-	Private shapePictureField() As Byte
-
-	Private Shared sSerializer As System.Xml.Serialization.XmlSerializer
-	Private mVarConstruction As ECTConstruction
+		If pECTClasslib.ECTConstructions IsNot Nothing Then
+			For Each lConstruction As ECTConstruction In pECTClasslib.ECTConstructions
+				AddECTConstruction(lConstruction)
+			Next
+		End If
+		If pECTClasslib.ECTWindowDoors IsNot Nothing Then
+			For Each lECTWindowDoor As ECTWindowDoor In pECTClasslib.ECTWindowDoors
+				AddECTWindowDoor(lECTWindowDoor)
+			Next
+		End If
+		If pECTClasslib.ECTGeometries IsNot Nothing Then
+			For Each lECTGeometry As ECTGeometry In pECTClasslib.ECTGeometries
+				AddECTGeometry(lECTGeometry)
+			Next
+		End If
+		If pECTClasslib.ECTZones IsNot Nothing Then
+			For Each lECTZone As ECTZone In pECTClasslib.ECTZones
+				AddECTZone(lECTZone)
+			Next
+		End If
+	End Sub
+#End Region
 
 End Class
-
-#End Region
-
-#Region " ECTGeometryShape "
-<Serializable()> _
-<ComClass(ECTGeometryShape.ClassId, ECTGeometryShape.InterfaceId, ECTGeometryShape.EventsId)> _
-Public Class ECTGeometryShape
-
-#Region "Class Methods"
-	Public Const ClassId As String = "C1247D5C-A3BB-47E8-BB22-BE9C7F6EA44F"
-	Public Const InterfaceId As String = "85B09EF0-1193-4B4F-A8D8-91DF99F56D46"
-	Public Const EventsId As String = "0D706925-A3D2-431B-901C-CFF8A3E0B785"
-#End Region
-
-	Public Property Name() As String
-		Get
-			Name = nameField
-		End Get
-		Set(ByVal value As String)
-			nameField = value
-		End Set
-	End Property
-
-	Public Property Type() As ENUMECTGeometryShapeType
-		Get
-			Type = typeField
-		End Get
-		Set(ByVal value As ENUMECTGeometryShapeType)
-			typeField = value
-		End Set
-	End Property
-
-	Public Property Sign() As String
-		Get
-			Sign = signField
-		End Get
-		Set(ByVal value As String)
-			signField = value
-		End Set
-	End Property
-
-	Public Property Parameters() As String
-		Get
-			Parameters = parametersField
-		End Get
-		Set(ByVal value As String)
-			parametersField = value
-		End Set
-	End Property
-
-	Public Property Area() As Single
-		Get
-			Area = areaField
-		End Get
-		Set(ByVal value As Single)
-			areaField = value
-		End Set
-	End Property
-
-	Private Shared ReadOnly Property Serializer() As System.Xml.Serialization.XmlSerializer
-		Get
-			If (sSerializer Is Nothing) Then
-				sSerializer = New System.Xml.Serialization.XmlSerializer(GetType(ECTGeometryShape))
-			End If
-			Return sSerializer
-		End Get
-	End Property
-
-	Public Overridable Function Serialize() As String
-		Dim ms As System.IO.MemoryStream = Nothing
-		Dim sr As System.IO.StreamReader = Nothing
-		Try
-			ms = New System.IO.MemoryStream
-			ECTGeometryShape.Serializer.Serialize(ms, Me)
-			ms.Seek(0, System.IO.SeekOrigin.Begin)
-			sr = New System.IO.StreamReader(ms)
-			Return sr.ReadToEnd
-		Finally
-			If (Not sr Is Nothing) Then
-				sr.Dispose()
-			End If
-			If (Not ms Is Nothing) Then
-				ms.Dispose()
-			End If
-		End Try
-	End Function
-	''' <summary>
-	''' obj and exception are reset first, so on failure obj is always Nothing and exception holds
-	''' the cause.
-	''' </summary>
-	Public Shared Function Deserialize(ByVal xml As String, ByRef obj As ECTGeometryShape, ByRef exception As Exception) As Boolean
-		exception = Nothing
-		obj = Nothing
-		Try
-			obj = ECTGeometryShape.Deserialize(xml)
-			Return True
-		Catch ex As Exception
-			exception = ex
-			Return False
-		End Try
-	End Function
-		Public Shared Function Deserialize(ByVal xml As String, ByRef obj As ECTGeometryShape) As Boolean
-				Dim exception As Exception = Nothing
-				Return ECTGeometryShape.Deserialize(xml, obj, exception)
-		End Function
-	Public Shared Function Deserialize(ByVal xml As String) As ECTGeometryShape
-		Dim sr As System.IO.StringReader = Nothing
-		Try
-			sr = New System.IO.StringReader(xml)
-			Return CType(ECTGeometryShape.Serializer.Deserialize(System.Xml.XmlReader.Create(sr)), ECTGeometryShape)
-		Finally
-			If (Not sr Is Nothing) Then
-				sr.Dispose()
-			End If
-		End Try
-	End Function
-	Public Overridable Function SaveToFile(ByVal fileName As String, ByRef exception As Exception) As Boolean
-		exception = Nothing
-		Try
-			Me.SaveToFile(fileName)
-			Return True
-		Catch ex As Exception
-			exception = ex
-			Return False
-		End Try
-	End Function
-		Public Overridable Sub SaveToFile(ByVal fileName As String)
-				Dim sw As System.IO.StreamWriter = Nothing
-				Try
-						Dim xml As String = Me.Serialize
-						Dim info As System.IO.FileInfo = New System.IO.FileInfo(fileName)
-						sw = info.CreateText
-						sw.WriteLine(xml)
-						sw.Close()
-				Finally
-						If (Not sw Is Nothing) Then
-								sw.Dispose()
-						End If
-				End Try
-		End Sub
-	Public Shared Function LoadFromFile(ByVal fileName As String, ByRef obj As ECTGeometryShape, ByRef exception As Exception) As Boolean
-		exception = Nothing
-		obj = Nothing
-		Try
-			obj = ECTGeometryShape.LoadFromFile(fileName)
-			Return True
-		Catch ex As Exception
-			exception = ex
-			Return False
-		End Try
-	End Function
-		Public Shared Function LoadFromFile(ByVal fileName As String, ByRef obj As ECTGeometryShape) As Boolean
-				Dim exception As Exception = Nothing
-				Return ECTGeometryShape.LoadFromFile(fileName, obj, exception)
-		End Function
-	Public Shared Function LoadFromFile(ByVal fileName As String) As ECTGeometryShape
-		Dim fileStream As System.IO.FileStream = Nothing
-		Dim streamReader As System.IO.StreamReader = Nothing
-		Try
-			fileStream = New System.IO.FileStream(fileName, System.IO.FileMode.Open, System.IO.FileAccess.Read)
-			streamReader = New System.IO.StreamReader(fileStream)
-			Dim xml As String = streamReader.ReadToEnd
-			streamReader.Close()
-			fileStream.Close()
-			Return ECTGeometryShape.Deserialize(xml)
-		Finally
-			If (Not fileStream Is Nothing) Then
-				fileStream.Dispose()
-			End If
-			If (Not streamReader Is Nothing) Then
-				streamReader.Dispose()
-			End If
-		End Try
-	End Function
-	''' <summary>
-	''' Every field here is a String, an enum or a Single, so a member-wise copy already gives a
-	''' clone that changes independently of the original.
-	''' </summary>
-	Public Overridable Function Clone() As ECTGeometryShape
-		Return CType(Me.MemberwiseClone, ECTGeometryShape)
-	End Function
-	Private nameField As String
-
-	Private typeField As ENUMECTGeometryShapeType
-
-	Private signField As String
-
-	Private parametersField As String
-
-	Private areaField As Single
-
-	Private Shared sSerializer As System.Xml.Serialization.XmlSerializer
-End Class
-#End Region

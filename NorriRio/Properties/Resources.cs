@@ -117,7 +117,7 @@ namespace NorriRio.Properties
 
 namespace EcoLine.Properties
 {
-    /// <summary>The same resources under the name ecoline.4.cs and ecoline.5.cs import.</summary>
+    /// <summary>The same resources under the name ecoline.ProjectFiles.cs and ecoline.Commands.cs import.</summary>
     public class Resources : NorriRio.Properties.Resources
     {
     }
