@@ -20,7 +20,7 @@ using System.Data;
 using System.Diagnostics;
 using System.Security.Policy;
 
-using EcoLine.Properties;
+using NorriRio.Properties;
 
 using Microsoft.Win32;
 

@@ -11,7 +11,7 @@ using System.Windows.Forms;
 using System.Windows.Media.Media3D;
 using ComponentFactory.Krypton.Toolkit;
 using GeometryDB;
-using EcoLine.Properties;
+using NorriRio.Properties;
 
 namespace NorriRio
 {

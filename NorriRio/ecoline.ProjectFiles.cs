@@ -22,7 +22,7 @@ using ADEWrapper;
 using ARCHlineReader;
 using ClipperWrapper;
 using GeometryDB;
-using EcoLine.Properties;
+using NorriRio.Properties;
 using TORRODOR.ECTBuildingpartsGUI;
 
 namespace NorriRio

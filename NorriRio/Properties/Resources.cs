@@ -4,8 +4,7 @@ using System.Drawing;
 namespace NorriRio.Properties
 {
     /// <summary>
-    /// Strings and images of the main program. EcoLine.Properties.Resources derives from this class,
-    /// so both names read the same values.
+    /// Strings and images of the main program.
     /// </summary>
     public class Resources
     {
@@ -112,13 +111,5 @@ namespace NorriRio.Properties
         public static Bitmap ButtonFormMinimize { get { return Image("ButtonFormMinimize", 16, Color.Gray); } }
         public static Bitmap ButtonFormMaximize { get { return Image("ButtonFormMaximize", 16, Color.Gray); } }
         public static Bitmap ButtonFormRestore { get { return Image("ButtonFormRestore", 16, Color.Gray); } }
-    }
-}
-
-namespace EcoLine.Properties
-{
-    /// <summary>The same resources under the name ecoline.ProjectFiles.cs and ecoline.Commands.cs import.</summary>
-    public class Resources : NorriRio.Properties.Resources
-    {
     }
 }
