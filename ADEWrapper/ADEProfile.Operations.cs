@@ -39,7 +39,7 @@ namespace ADEWrapper
                         else if (((ADEVirPrim)_Prims[start + count - 1])._type == ADEVirPrimType.ADELine)
                             previous = ((ADEVirPrim)_Prims[start + count - 1])._p2;
                         List<ADEPoint> points = ArcPoints(vp, n);
-                        if (previous != null && Module1.pg(previous, points[points.Count - 1]) < Module1.pg(previous, points[0]))
+                        if (previous != null && GeometryHelpers.Distance(previous, points[points.Count - 1]) < GeometryHelpers.Distance(previous, points[0]))
                             points.Reverse();
                         for (int k = 1; k < points.Count; k++)
                         {
@@ -127,8 +127,8 @@ namespace ADEWrapper
             ADEProfile profile = ToLines(360);
             foreach (ADEVirPrim vp in profile._Prims)
             {
-                vp._p1 = Module1.pa(vp._p1, a, b, origin, 0);
-                vp._p2 = Module1.pa(vp._p2, a, b, origin, 0);
+                vp._p1 = GeometryHelpers.ToFrontal(vp._p1, a, b, origin, 0);
+                vp._p2 = GeometryHelpers.ToFrontal(vp._p2, a, b, origin, 0);
             }
             profile.CalcExtents();
             return profile;

@@ -261,18 +261,18 @@ namespace ADEWrapper
                     p = vp.p1;
                     p1 = p;
                     p2 = p;
-                    vp.p1 = Module1.pa(p2, v1, v2, v3, inclination);
+                    vp.p1 = GeometryHelpers.ToFrontal(p2, v1, v2, v3, inclination);
                     p = vp.p2;
                     p1 = p;
                     p2 = p;
-                    vp.p2 = Module1.pa(p2, v1, v2, v3, inclination);
+                    vp.p2 = GeometryHelpers.ToFrontal(p2, v1, v2, v3, inclination);
                     break;
 
                 case ADEVirPrimType.ADECircArc:
                     p = vp.p1;
                     p1 = p;
                     p2 = p;
-                    vp.p1 = Module1.pa(p1, v1, v2, v3, inclination);
+                    vp.p1 = GeometryHelpers.ToFrontal(p1, v1, v2, v3, inclination);
                     break;
 
             }
@@ -300,11 +300,11 @@ namespace ADEWrapper
         p = vp.p1;
         p1=p;
         p2=p;
-        vp.p1 = Module1.pb(p1,a,b,r,inclination);
+        vp.p1 = GeometryHelpers.FromFrontal(p1,a,b,r,inclination);
         p = vp.p2;
         p1 = p;
         p2 = p;
-        vp.p2 = Module1.pb(p2,a,b,r,inclination);
+        vp.p2 = GeometryHelpers.FromFrontal(p2,a,b,r,inclination);
        break;
        
        case ADEVirPrimType.ADECircArc:
@@ -312,7 +312,7 @@ namespace ADEWrapper
         p = vp.p1;
         p1=p;
         p2=p;
-        vp.p1 = Module1.pb(p1,a,b,r,inclination);
+        vp.p1 = GeometryHelpers.FromFrontal(p1,a,b,r,inclination);
 
        break;
 
@@ -539,7 +539,7 @@ namespace ADEWrapper
     prims.Add((ADEVirPrim)_Prims[j+k]);
    }
 
-   newPrims = Module1.pf(prims);
+   newPrims = GeometryHelpers.LinesToArcs(prims);
    if (newPrims.Count!=prims.Count) //arcs were formed
    {
     //remove from profile and add these ones

@@ -132,12 +132,12 @@ public void CreateCircArc(ADEPoint p1, ADEPoint p2, ADEPoint p3)
     _p1.X = (fb * ic - tb * a) * c;
     _p1.Y = (tb * db - fb * b) * c;
 
-    _r = Module1.pg(_p1,p1);
+    _r = GeometryHelpers.Distance(_p1,p1);
 
 
-    double angs = Module1.ph(_p1, p1);
-    double ange = Module1.ph(_p1, p2);
-    double angm = Module1.ph(_p1, p3);
+    double angs = GeometryHelpers.Direction(_p1, p1);
+    double ange = GeometryHelpers.Direction(_p1, p2);
+    double angm = GeometryHelpers.Direction(_p1, p3);
 
     center  =_p1;
 
@@ -192,7 +192,7 @@ public double GetLength()
             len = 0.0;
             break;
         case ADEVirPrimType.ADELine:
-            len = Module1.pg(_p1, _p2);
+            len = GeometryHelpers.Distance(_p1, _p2);
             break;
         case ADEVirPrimType.ADECircArc:
             len = _b * _r * Math.PI / 180;
@@ -212,13 +212,13 @@ public bool IsPointOnPrim(ADEPoint p)
    result = object.ReferenceEquals(this._p1, p);
    break;
   case ADEVirPrimType.ADELine:
-   if (Module1.ph(_p1,p) == Module1.ph(_p1,_p2)) //angle
-    result = ((Module1.pg(_p1,p) <= Module1.pg(_p1,_p2)) &&
-       (Module1.pg(_p2,p) <= Module1.pg(_p1,_p2)));
+   if (GeometryHelpers.Direction(_p1,p) == GeometryHelpers.Direction(_p1,_p2)) //angle
+    result = ((GeometryHelpers.Distance(_p1,p) <= GeometryHelpers.Distance(_p1,_p2)) &&
+       (GeometryHelpers.Distance(_p2,p) <= GeometryHelpers.Distance(_p1,_p2)));
     break;    
   case ADEVirPrimType.ADECircArc:
-      if (Math.Abs(Module1.pg(_p1,p) - _r) < 0.0001){
-      double testPointAngle = Module1.ph(_p1,p);
+      if (Math.Abs(GeometryHelpers.Distance(_p1,p) - _r) < 0.0001){
+      double testPointAngle = GeometryHelpers.Direction(_p1,p);
       double arcEndAngle = _b + _a;
       if (arcEndAngle >= 360){ //arcs that cross 360 angular position
        result = ((testPointAngle > _a) || (testPointAngle < arcEndAngle - 360));

@@ -5,10 +5,10 @@ using System.Windows.Media.Media3D;
 namespace ADEWrapper
 {
     // plane and point helpers of the profile classes
-    internal static class Module1
+    internal static class GeometryHelpers
     {
         // distance of two points
-        internal static double pg(ADEPoint a, ADEPoint b)
+        internal static double Distance(ADEPoint a, ADEPoint b)
         {
             double dx = b.X - a.X;
             double dy = b.Y - a.Y;
@@ -16,14 +16,14 @@ namespace ADEWrapper
         }
 
         // direction of b seen from a, degrees 0..360
-        internal static double ph(ADEPoint a, ADEPoint b)
+        internal static double Direction(ADEPoint a, ADEPoint b)
         {
             double angle = Math.Atan2(b.Y - a.Y, b.X - a.X) * 180.0 / Math.PI;
             return angle < 0 ? angle + 360.0 : angle;
         }
 
         // point of a profile in the plane (v1, v2, origin r) to the frontal frame: 3-D = x*v2 + y*(v1 x v2) + r, rotated about v2 by inclination
-        internal static ADEPoint pa(ADEPoint p, ValueType v1, ValueType v2, ValueType r, double inclination)
+        internal static ADEPoint ToFrontal(ADEPoint p, ValueType v1, ValueType v2, ValueType r, double inclination)
         {
             Vector3D a = (Vector3D)v1;
             Vector3D b = (Vector3D)v2;
@@ -34,7 +34,7 @@ namespace ADEWrapper
         }
 
         // frontal frame back to the plane: rotate about v2 by inclination, subtract r, transposed plane matrix (callers pass the negated inclination)
-        internal static ADEPoint pb(ADEPoint p, ValueType v1, ValueType v2, ValueType r, double inclination)
+        internal static ADEPoint FromFrontal(ADEPoint p, ValueType v1, ValueType v2, ValueType r, double inclination)
         {
             Vector3D a = (Vector3D)v1;
             Vector3D b = (Vector3D)v2;
@@ -47,7 +47,7 @@ namespace ADEWrapper
         }
 
         // runs of at least three short lines whose points lie on one circle become circular arcs
-        internal static ArrayList pf(ArrayList prims)
+        internal static ArrayList LinesToArcs(ArrayList prims)
         {
             ArrayList result = new ArrayList();
             int i = 0;
@@ -58,7 +58,7 @@ namespace ADEWrapper
                 if (first._type == ADEVirPrimType.ADELine && i + 1 < prims.Count)
                 {
                     ADEVirPrim second = (ADEVirPrim)prims[i + 1];
-                    if (second._type == ADEVirPrimType.ADELine && pg(first._p2, second._p1) < 1e-6)
+                    if (second._type == ADEVirPrimType.ADELine && Distance(first._p2, second._p1) < 1e-6)
                     {
                         ADEVirPrim circle = new ADEVirPrim();
                         if (!IsCollinear(first._p1, first._p2, second._p2))
@@ -71,8 +71,8 @@ namespace ADEWrapper
                             while (end + 1 < prims.Count)
                             {
                                 ADEVirPrim next = (ADEVirPrim)prims[end + 1];
-                                if (next._type != ADEVirPrimType.ADELine || pg(((ADEVirPrim)prims[end])._p2, next._p1) > 1e-6 ||
-                                    Math.Abs(pg(circle._p1, next._p2) - circle._r) > tolerance || next.GetLength() >= circle._r / 2 ||
+                                if (next._type != ADEVirPrimType.ADELine || Distance(((ADEVirPrim)prims[end])._p2, next._p1) > 1e-6 ||
+                                    Math.Abs(Distance(circle._p1, next._p2) - circle._r) > tolerance || next.GetLength() >= circle._r / 2 ||
                                     IsLeftTurn(first._p1, first._p2, second._p2) != IsLeftTurn(((ADEVirPrim)prims[end])._p1, next._p1, next._p2))
                                     break;
                                 end++;
@@ -100,7 +100,7 @@ namespace ADEWrapper
 
         private static bool IsCollinear(ADEPoint a, ADEPoint b, ADEPoint c)
         {
-            return Math.Abs((b.X - a.X) * (c.Y - a.Y) - (b.Y - a.Y) * (c.X - a.X)) < 1e-9 * Math.Max(1.0, pg(a, c) * pg(a, c));
+            return Math.Abs((b.X - a.X) * (c.Y - a.Y) - (b.Y - a.Y) * (c.X - a.X)) < 1e-9 * Math.Max(1.0, Distance(a, c) * Distance(a, c));
         }
 
         private static bool IsLeftTurn(ADEPoint a, ADEPoint b, ADEPoint c)
