@@ -195,8 +195,8 @@ namespace ADEWrapper
  {
   ADEVirPrim vp;
   int i;
-  double ol;
-  ol = _Left;
+  double oldLeft;
+  oldLeft = _Left;
 
    for ( i= 0; i< this._nPrims;i++){
     vp = (ADEVirPrim) this._Prims[i];
@@ -222,7 +222,7 @@ namespace ADEWrapper
    }
 
   CalcExtents();
-   Translate(ol- _Left,0);
+   Translate(oldLeft- _Left,0);
  }
 
  public ADEProfile Intersect(ADEProfile profile2)
@@ -566,8 +566,8 @@ namespace ADEWrapper
   ADEVirPrim vp;
   int i;
   ADEProfile extentProfile = this.ToLines(360); //breaks circle into 360 lines
-  double oldY, oldX, newX, newY;
-  oldY = 0; newY = 0; newX = 0; oldX = 0;
+  double minY, minX, maxX, maxY;
+  minY = 0; maxY = 0; maxX = 0; minX = 0;
   
   for (i=0; i<extentProfile._nPrims;i++)
   {
@@ -575,24 +575,24 @@ namespace ADEWrapper
    if (i == 0)
    {
         ADEPoint p = vp._p1;
-        oldX = p.X;
-        newX = oldX; oldY = p.Y; newY = oldY;
+        minX = p.X;
+        maxX = minX; minY = p.Y; maxY = minY;
    }
    else
    {
-       oldX = Math.Min(oldX, vp._p1.X);
-       newX = Math.Max(newX, vp._p1.X);
+       minX = Math.Min(minX, vp._p1.X);
+       maxX = Math.Max(maxX, vp._p1.X);
 
-       oldY = Math.Min(oldY, vp._p1.Y);
-       newY = Math.Max(newY, vp._p1.Y);
+       minY = Math.Min(minY, vp._p1.Y);
+       maxY = Math.Max(maxY, vp._p1.Y);
    }
 
   }
-  this._Top = newY;
-  this._Bottom = oldY;
+  this._Top = maxY;
+  this._Bottom = minY;
 
-  this._Left = oldX;
-  this._Right = newX;
+  this._Left = minX;
+  this._Right = maxX;
  }
 
 

@@ -109,11 +109,11 @@ public void CreateCircArc(ADEPoint p1, ADEPoint p2, ADEPoint p3)
 
     ADEPoint center;
 
-    float y2sqy3sq = (float)((double)x2 * x2 + (double)y2 * y2);
-    double y1sqy3sq = (double)x1 * x1 + (double)y1 * y1;
-    float fb = (float)((y1sqy3sq - y2sqy3sq) * 0.5);
+    float sq2 = (float)((double)x2 * x2 + (double)y2 * y2);
+    double sq1 = (double)x1 * x1 + (double)y1 * y1;
+    float fb = (float)((sq1 - sq2) * 0.5);
 
-    float tb = (float)((y2sqy3sq - (double)x3 * x3 - (double)y3 * y3) * 0.5);
+    float tb = (float)((sq2 - (double)x3 * x3 - (double)y3 * y3) * 0.5);
 
     double ic = (double)y2 - y3;
     double a =  (double)y1 - y2;
