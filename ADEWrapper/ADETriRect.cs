@@ -177,13 +177,10 @@ namespace ADEWrapper
             string retVal = "";
 
             retVal += string.Format(nfi, "<TriRect Kind=\"{0}\" a=\"{1}\" b=\"{2}\" c=\"{3}\" Area=\"{4}\">", (int)_aType, _a, _b, _c, _Area);
-            string formula = _Formula;
-            retVal += "<Formula>" + formula + "</Formula>";
-            string result = _Result;
-            retVal += "<Result>" + result + "</Result>";
-            ADEProfile prof = _Profile;
+            retVal += "<Formula>" + _Formula + "</Formula>";
+            retVal += "<Result>" + _Result + "</Result>";
 
-            retVal += prof.ToXML(nfi, false);
+            retVal += _Profile.ToXML(nfi, false);
             retVal += "</TriRect>";
 
             return retVal;
