@@ -17,17 +17,17 @@ namespace Clipper
 
         public double LengthOfLine(Point3D p1, Point3D p2)
         {
-            double yd = p2.X - p1.X;  // delta x
-            double xd = p2.Y - p1.Y;  // delta y
-            double lengthOfLine = (double)Math.Sqrt(Math.Pow(xd, 2) + Math.Pow(yd, 2));
+            double dx = p2.X - p1.X;  // delta x
+            double dy = p2.Y - p1.Y;  // delta y
+            double lengthOfLine = (double)Math.Sqrt(Math.Pow(dy, 2) + Math.Pow(dx, 2));
             return lengthOfLine;
         }
 
         public double LengthOfLine(IntPoint p1, IntPoint p2)
         {
-            double yd = p2.X - p1.X;  // delta x
-            double xd = p2.Y - p1.Y;  // delta y
-            double lengthOfLine = (double)Math.Sqrt(Math.Pow(xd, 2) + Math.Pow(yd, 2));
+            double dx = p2.X - p1.X;  // delta x
+            double dy = p2.Y - p1.Y;  // delta y
+            double lengthOfLine = (double)Math.Sqrt(Math.Pow(dy, 2) + Math.Pow(dx, 2));
             return lengthOfLine;
         }
 
@@ -40,10 +40,10 @@ namespace Clipper
 
         public double DirectionOfLine(Point3D p1, Point3D p2)
         {
-            double yd = p2.X - p1.X;  // delta x
-            double xd = p2.Y - p1.Y;  // delta y
+            double dx = p2.X - p1.X;  // delta x
+            double dy = p2.Y - p1.Y;  // delta y
 
-            return DirectionOfVector(new System.Windows.Media.Media3D.Vector3D(yd, xd, 0));
+            return DirectionOfVector(new System.Windows.Media.Media3D.Vector3D(dx, dy, 0));
         }
 
         public double GetSlope(IntPoint p1, IntPoint p2)
