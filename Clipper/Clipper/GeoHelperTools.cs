@@ -19,7 +19,7 @@ namespace Clipper
         {
             double dx = p2.X - p1.X;  // delta x
             double dy = p2.Y - p1.Y;  // delta y
-            double lengthOfLine = (double)Math.Sqrt(Math.Pow(dy, 2) + Math.Pow(dx, 2));
+            double lengthOfLine = Math.Sqrt(Math.Pow(dy, 2) + Math.Pow(dx, 2));
             return lengthOfLine;
         }
 
@@ -27,13 +27,13 @@ namespace Clipper
         {
             double dx = p2.X - p1.X;  // delta x
             double dy = p2.Y - p1.Y;  // delta y
-            double lengthOfLine = (double)Math.Sqrt(Math.Pow(dy, 2) + Math.Pow(dx, 2));
+            double lengthOfLine = Math.Sqrt(Math.Pow(dy, 2) + Math.Pow(dx, 2));
             return lengthOfLine;
         }
 
         public double DirectionOfVector(System.Windows.Media.Media3D.Vector3D v)
         {
-            double direction = (double)Math.Atan2(v.Y, v.X);
+            double direction = Math.Atan2(v.Y, v.X);
 
             return RadToDeg(direction);
         }
@@ -106,7 +106,7 @@ namespace Clipper
                 //1 Line is not vertical with respect to global co-ords
                 slope = dy / dx; //2Return slope of local y axis
 
-            slope = (double)(Math.Abs(Math.Atan(slope) * 180 / Math.PI));
+            slope = Math.Abs(Math.Atan(slope) * 180 / Math.PI);
 
             //1st Quad
             if ((dx >= 0) && (dy >= 0))
