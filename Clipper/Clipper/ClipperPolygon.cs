@@ -592,8 +592,7 @@ namespace Clipper
                 prims.Add(ptc);
                 primCount = primCount + 1;
             }
-            ADEProfile prof = new ADEProfile(_polyPoly.Count, primCount, loops, prims);
-            return prof;
+            return new ADEProfile(_polyPoly.Count, primCount, loops, prims);
         }
 
 
@@ -844,8 +843,7 @@ namespace Clipper
             double r1 = r.X;
             double r2 = r.Y;
             double r3 = r.Z;
-            Matrix3D matrix = new Matrix3D(xv, yv, zv, 0, yu * zv - zu * yv, zu * xv - xu * zv, xu * yv - yu * xv, 0, xu, yu, zu, 0, r1, r2, r3, 1);
-            return matrix;
+            return new Matrix3D(xv, yv, zv, 0, yu * zv - zu * yv, zu * xv - xu * zv, xu * yv - yu * xv, 0, xu, yu, zu, 0, r1, r2, r3, 1);
         }
 
         private Matrix3D GetRotationMatrix(Vector3D a, double an)
@@ -858,12 +856,11 @@ namespace Clipper
             double sinA = Math.Sin(an);
             double oneMinusCosA = 1 - cosA;
 
-            Matrix3D m = new Matrix3D(
+            return new Matrix3D(
                 (cosA + vx * vx * oneMinusCosA), (vx * vy * oneMinusCosA + vz * sinA), (vx * vz * oneMinusCosA - vy * sinA), 0,
                 (vx * vy * oneMinusCosA - vz * sinA), (cosA + vy * vy * oneMinusCosA), (vy * vz * oneMinusCosA + vx * sinA), 0,
                 (vx * vz * oneMinusCosA + vy * sinA), (vy * vz * oneMinusCosA - vx * sinA), (cosA + vz * vz * oneMinusCosA), 0,
                 0, 0, 0, 1);
-            return m;
         }
 
         private Matrix3D TransposeMatrix(Matrix3D m1)

@@ -19,16 +19,14 @@ namespace Clipper
         {
             double dx = p2.X - p1.X;  // delta x
             double dy = p2.Y - p1.Y;  // delta y
-            double lengthOfLine = Math.Sqrt(Math.Pow(dy, 2) + Math.Pow(dx, 2));
-            return lengthOfLine;
+            return Math.Sqrt(Math.Pow(dy, 2) + Math.Pow(dx, 2));
         }
 
         public double LengthOfLine(IntPoint p1, IntPoint p2)
         {
             double dx = p2.X - p1.X;  // delta x
             double dy = p2.Y - p1.Y;  // delta y
-            double lengthOfLine = Math.Sqrt(Math.Pow(dy, 2) + Math.Pow(dx, 2));
-            return lengthOfLine;
+            return Math.Sqrt(Math.Pow(dy, 2) + Math.Pow(dx, 2));
         }
 
         public double DirectionOfVector(System.Windows.Media.Media3D.Vector3D v)
