@@ -330,9 +330,9 @@ namespace Clipper
             Clipper c = new Clipper();
             c.AddPolygons(_polyPoly, PolyType.ptSubject);
             c.AddPolygons(otherPoly._polyPoly, PolyType.ptClip);
-            List<List<IntPoint>> ok = new List<List<IntPoint>>(); //this is polypoly
-            c.Execute(clipType, ok, PolyFillType.pftEvenOdd, PolyFillType.pftEvenOdd);
-            return new ClipperPolygon(ok);
+            List<List<IntPoint>> solution = new List<List<IntPoint>>(); //this is polypoly
+            c.Execute(clipType, solution, PolyFillType.pftEvenOdd, PolyFillType.pftEvenOdd);
+            return new ClipperPolygon(solution);
         }
 
         public ClipperPolygon BooleanOperation(List<ClipperPolygon> otherPolys, ClipType clipType)
@@ -343,9 +343,9 @@ namespace Clipper
             {
                 c.AddPolygons(otherPoly._polyPoly, PolyType.ptClip);
             }
-            List<List<IntPoint>> ok = new List<List<IntPoint>>(); //this is polypoly
-            c.Execute(clipType, ok, PolyFillType.pftEvenOdd, PolyFillType.pftEvenOdd);
-            return new ClipperPolygon(ok);
+            List<List<IntPoint>> solution = new List<List<IntPoint>>(); //this is polypoly
+            c.Execute(clipType, solution, PolyFillType.pftEvenOdd, PolyFillType.pftEvenOdd);
+            return new ClipperPolygon(solution);
         }
 
         public ClipperPolygon CreateOffset(double delta)
@@ -580,16 +580,16 @@ namespace Clipper
                 IntPoint p0 = poly[0];
                 for (int i = 1; i < poly.Count; i++)
                 {
-                    ADEVirPrim prc = new ADEVirPrim();
-                    prc.CreateLine(IntPointToADEPoint(p0), IntPointToADEPoint(poly[i]));
+                    ADEVirPrim line = new ADEVirPrim();
+                    line.CreateLine(IntPointToADEPoint(p0), IntPointToADEPoint(poly[i]));
                     p0 = poly[i];
-                    prims.Add(prc);
+                    prims.Add(line);
 
                     primCount = primCount + 1;
                 }
-                ADEVirPrim ptc = new ADEVirPrim();
-                ptc.CreateLine(IntPointToADEPoint(p0), IntPointToADEPoint(poly[0]));
-                prims.Add(ptc);
+                ADEVirPrim closingLine = new ADEVirPrim();
+                closingLine.CreateLine(IntPointToADEPoint(p0), IntPointToADEPoint(poly[0]));
+                prims.Add(closingLine);
                 primCount = primCount + 1;
             }
             return new ADEProfile(_polyPoly.Count, primCount, loops, prims);
@@ -1001,17 +1001,17 @@ namespace Clipper
 
         public void Solve()
         {
-            List<ClipperEdge> scorpio = new List<ClipperEdge>();
-            scorpio.Add(new ClipperEdge(_polyPoly[0][_polyPoly[0].Count -1], _polyPoly[0][0], _polyPoly[0][1], _polyPoly[0][2]));
-            ClipperEdge skorpion = scorpio[0];
+            List<ClipperEdge> edges = new List<ClipperEdge>();
+            edges.Add(new ClipperEdge(_polyPoly[0][_polyPoly[0].Count -1], _polyPoly[0][0], _polyPoly[0][1], _polyPoly[0][2]));
+            ClipperEdge priorityEdge = edges[0];
             for(int i = 1; i < this._polyPoly[0].Count-2; i++)
             {
-                ClipperEdge vector = new ClipperEdge(_polyPoly[0][i - 1], _polyPoly[0][i], _polyPoly[0][i+1], _polyPoly[0][i+2]);
-                if(vector.Priority > skorpion.Priority)
+                ClipperEdge edge = new ClipperEdge(_polyPoly[0][i - 1], _polyPoly[0][i], _polyPoly[0][i+1], _polyPoly[0][i+2]);
+                if(edge.Priority > priorityEdge.Priority)
                 {
-                    skorpion = vector;
+                    priorityEdge = edge;
                 }
-                scorpio.Add(vector);
+                edges.Add(edge);
             }
         }
 
