@@ -864,17 +864,17 @@ namespace ARCHlineReader
 			ArrayList newOpenings = new ArrayList();
 			foreach (Opening open in enBuilding.Openings)
 			{
-				bool contOut = false;
+				bool isDuplicate = false;
 				foreach (Opening op in newOpenings)
 				{
 					if (op.CadID == open.CadID)
 					{
-						contOut = true;
+						isDuplicate = true;
 						break;
 					}
 				}
 
-				if (!contOut)
+				if (!isDuplicate)
 					newOpenings.Add(open);
 			}
 			enBuilding.Openings = newOpenings;
@@ -951,7 +951,7 @@ namespace ARCHlineReader
 					bool faceIsContained = Math.Abs(iArea1 - p1.Area) < mSignificantDecimals;
 					bool otherIsContained = Math.Abs(iArea1 - p2.Area) < mSignificantDecimals;
 					Wall newWall = null;
-					Wall ot = null;
+					Wall newWall2 = null;
 
 					if (faceIsContained)
 					{
@@ -999,13 +999,13 @@ namespace ARCHlineReader
 						{
 							wall2.Profile = wallProf;
 							UpdatePrimProperties(wall2, wall2.EnergyArea - iArea);
-							ot = (Wall)wall2.Clone();
-							ot.UniqueID = pairUid;
-							ot.Profile = is1.ToADEProfile().GetRealProfileFromFrontal(wall2.NormalVector, wall2.TransformVector,
+							newWall2 = (Wall)wall2.Clone();
+							newWall2.UniqueID = pairUid;
+							newWall2.Profile = is1.ToADEProfile().GetRealProfileFromFrontal(wall2.NormalVector, wall2.TransformVector,
 							                                                          wall2.ReferencePoint, wall2.Inclination);
-							ot.NeighborRoomID = wall1.RoomID;
-							UpdatePrimProperties(ot, iArea);
-							enBuilding.AddWall(ot);
+							newWall2.NeighborRoomID = wall1.RoomID;
+							UpdatePrimProperties(newWall2, iArea);
+							enBuilding.AddWall(newWall2);
 						}
 					}
 
@@ -1084,7 +1084,7 @@ namespace ARCHlineReader
 					if (Math.Abs(iArea1) <= mSignificantDecimals)
 						continue;
 
-					ADEProfile t1 = is1.ToADEProfile();
+					ADEProfile intersectionProfile = is1.ToADEProfile();
 					np1 = p1.Difference(p2).ToADEProfile();
 					np2 = p2.Difference(p1).ToADEProfile();
 
@@ -1096,7 +1096,7 @@ namespace ARCHlineReader
 					bool faceIsContained = Math.Abs(iArea1 - p1.Area) < mSignificantDecimals;
 					bool otherIsContained = Math.Abs(iArea1 - p2.Area) < mSignificantDecimals;
 					Slab newSlab = null;
-					Slab ot = null;
+					Slab newSlab2 = null;
 
 					if (faceIsContained)
 					{
@@ -1117,7 +1117,7 @@ namespace ARCHlineReader
 							slab1.Profile = wallProf;
 							this.UpdatePrimProperties(slab1, slab1.EnergyArea - iArea);
 							newSlab = (Slab) slab1.Clone();
-							newSlab.Profile = t1.GetRealProfileFromFrontal(slab1.NormalVector, slab1.TransformVector, slab1.ReferencePoint, -slab1.Inclination);
+							newSlab.Profile = intersectionProfile.GetRealProfileFromFrontal(slab1.NormalVector, slab1.TransformVector, slab1.ReferencePoint, -slab1.Inclination);
 							newSlab.NeighborRoomID = slab2.RoomID;
 							newSlab.UniqueID = pairUid;
 							UpdatePrimProperties(newSlab, iArea);
@@ -1142,12 +1142,12 @@ namespace ARCHlineReader
 						{
 							slab2.Profile = wallProf;
 							this.UpdatePrimProperties(slab2, slab2.EnergyArea - iArea);
-							ot = (Slab)slab2.Clone();
-							ot.UniqueID = pairUid;
-							ot.Profile = t1.GetRealProfileFromFrontal(slab2.NormalVector, slab2.TransformVector, slab2.ReferencePoint, slab2.Inclination);
-							ot.NeighborRoomID = slab1.RoomID;
-							this.UpdatePrimProperties(ot, iArea);
-							enBuilding.AddSlab(ot);
+							newSlab2 = (Slab)slab2.Clone();
+							newSlab2.UniqueID = pairUid;
+							newSlab2.Profile = intersectionProfile.GetRealProfileFromFrontal(slab2.NormalVector, slab2.TransformVector, slab2.ReferencePoint, slab2.Inclination);
+							newSlab2.NeighborRoomID = slab1.RoomID;
+							this.UpdatePrimProperties(newSlab2, iArea);
+							enBuilding.AddSlab(newSlab2);
 						}
 					}
 				}
@@ -1278,7 +1278,7 @@ namespace ARCHlineReader
 
 		private void AssignWalls(Building alBuilding, ref Building enBuilding, RoomBook room, ArrayList areaItems)
 		{
-			ArrayList round = new ArrayList();
+			ArrayList cadWalls = new ArrayList();
 
 			// Only add the VERTICAL surfaces to the walls
 			ArrayList tAreaItems = new ArrayList();
@@ -1286,37 +1286,37 @@ namespace ARCHlineReader
 
 			if (room.HasRoundSegments)
 			{
-				round.Clear();
+				cadWalls.Clear();
 				foreach (Wall w in alBuilding.Walls)
 				{
 					if (w.Floor == room.Floor && w.IsWallRound)
-						round.Add(w);
+						cadWalls.Add(w);
 				}
-				this.GetRoundWalls(room, ref tAreaItems, alBuilding, ref enBuilding, round);
+				this.GetRoundWalls(room, ref tAreaItems, alBuilding, ref enBuilding, cadWalls);
 			}
 			
 			
 			// Walls filtern
-			round.Clear();
+			cadWalls.Clear();
 			foreach (Wall w in alBuilding.Walls)
 			{
 				if (w.Floor == room.Floor && !w.IsWallRound)
-					round.Add(w);
+					cadWalls.Add(w);
 			}
 
 			// keep only walls that touch the room along a noticeable length
-			for (int i = round.Count - 1; i >= 0; i--)
+			for (int i = cadWalls.Count - 1; i >= 0; i--)
 			{
-				Wall wall = (Wall)round[i];
+				Wall wall = (Wall)cadWalls[i];
 				ClipperPolygon common = room.ClipperPolygon.Intersect(wall.ClipperPolygon.CreateOffset(10));
 				if (common.GetLongestPart() <= 50)
-					round.RemoveAt(i);
+					cadWalls.RemoveAt(i);
 			}
 			
 			foreach (RoomAreaItem item in tAreaItems)
 			{
 				
-				List<Wall> wa = GetWallsOnAreaItem(room, item, enBuilding, round);
+				List<Wall> wa = GetWallsOnAreaItem(room, item, enBuilding, cadWalls);
 				for (int j = 0; j < wa.Count; j++)
 				{
 					Wall wi = wa[j];
