@@ -1692,7 +1692,7 @@ namespace ARCHlineReader
 				double height = -10000;
 				double depth = ((Primitive)room).Height * 10;
 
-				double start = (double) part.startPosition;
+				double start = part.startPosition;
 
 				double left = rItem.ClipperPolygon.Extents.left + start;
 				double right = left + width;
