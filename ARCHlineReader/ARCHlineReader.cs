@@ -1187,9 +1187,7 @@ namespace ARCHlineReader
 
 		private ArrayList Get3dTriangles(ADEProfile prof, Vector3D nv, Vector3D tv, Point3D rp)
 		{
-			ArrayList ret = new ArrayList();
-			ret = mGeo.Triangulate(new ClipperPolygon(prof), nv, tv, rp);
-			return ret;
+			return mGeo.Triangulate(new ClipperPolygon(prof), nv, tv, rp);
 		}
 
 		private void UpdatePrimProperties(Primitive prim)
