@@ -54,10 +54,10 @@ namespace ARCHlineReader.Tests
             Assert.Equal(new[] { "1/6 Reading ProjectData", "2/6 Reading Data", "3/6 Reading Data", "4/6 Reading Data", "5/6 Reading Data", "6/6 Converting Data" }, _progress.ToArray());
 
             // walls: areas in mm², orientation from the north direction (north along +y)
-            GeometryDataSet.AreasRow[] wallsA = Areas(data, "Wohnen", 1);
+            GeometryDataSet.AreasRow[] wallsA = Areas(data, "Wohnen", (int)Geometry.Primitive.PrimitiveType.Wall);
             Assert.Equal(new[] { "N", "O", "S", "W" }, wallsA.Select(a => a.OrientationString).ToArray());
             Assert.Equal(new[] { 12e6, 15e6, 12e6, 15e6 }, wallsA.Select(a => Math.Round(a.BruttoArea)).ToArray());
-            GeometryDataSet.AreasRow[] wallsB = Areas(data, "Atelier", 1);
+            GeometryDataSet.AreasRow[] wallsB = Areas(data, "Atelier", (int)Geometry.Primitive.PrimitiveType.Wall);
             Assert.Equal(new[] { 16e6, 17.5e6, 12e6, 17.5e6 }, wallsB.Select(a => Math.Round(a.BruttoArea)).ToArray());
             Assert.Equal(new[] { "AW", "IW", "AW", "AW" }, wallsA.Select(a => a.Name).ToArray());
 
@@ -65,17 +65,17 @@ namespace ARCHlineReader.Tests
             GeometryDataSet.OpeningsRow window = data.Openings.Cast<GeometryDataSet.OpeningsRow>().Single();
             GeometryDataSet.AreasRow south = wallsA[2];
             Assert.Equal(south.AreaID, window.AreaID);
-            Assert.Equal(5, window.AreaTypeID);
+            Assert.Equal((int)Geometry.Primitive.PrimitiveType.Window, window.AreaTypeID);
             Assert.Equal("S", window.OrientationString);
             Assert.Equal(1.44e6, window.BruttoArea);
             Assert.Equal(12e6 - 1.44e6, Math.Round(south.NettoArea));
 
             // floors below, the ceiling above, the pitched roof
-            Assert.Equal(20e6, Math.Round(Areas(data, "Wohnen", 3).Single().BruttoArea));
-            Assert.Equal(20e6, Math.Round(Areas(data, "Wohnen", 2).Single().BruttoArea));
-            Assert.Single(Areas(data, "Atelier", 3));
-            Assert.Empty(Areas(data, "Atelier", 2));
-            GeometryDataSet.AreasRow roof = Areas(data, "Atelier", 4).Single();
+            Assert.Equal(20e6, Math.Round(Areas(data, "Wohnen", (int)Geometry.Primitive.PrimitiveType.Floor).Single().BruttoArea));
+            Assert.Equal(20e6, Math.Round(Areas(data, "Wohnen", (int)Geometry.Primitive.PrimitiveType.Slab).Single().BruttoArea));
+            Assert.Single(Areas(data, "Atelier", (int)Geometry.Primitive.PrimitiveType.Floor));
+            Assert.Empty(Areas(data, "Atelier", (int)Geometry.Primitive.PrimitiveType.Slab));
+            GeometryDataSet.AreasRow roof = Areas(data, "Atelier", (int)Geometry.Primitive.PrimitiveType.RoofPlane).Single();
             Assert.Equal("S", roof.OrientationString);
             Assert.Equal(11.31, Math.Round(roof.Inclination, 2));
             Assert.Equal(20396078, Math.Round(roof.BruttoArea), 0);
