@@ -34,7 +34,7 @@ namespace Globals.Tests
                 "</Item></ECTConstructions></ECTClasslib>";
 
             Assert.Equal(PrimitiveType.OPENING, globals.GetDragDropTypeFromXML(window));
-            Assert.Equal(8, (int)globals.GetDragDropTypeFromXML(wall));
+            Assert.Equal(PrimitiveType.Wall_Int, globals.GetDragDropTypeFromXML(wall));
             Assert.Equal("W1", globals.GetNameFromQuavolioDragEventString(window));
             Assert.Equal("AW 30", globals.GetNameFromEcotechDragEventString(wall));
             Assert.Equal("1.1", globals.GetUValueFromEnergyParam(window));
