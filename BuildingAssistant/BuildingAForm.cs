@@ -395,31 +395,31 @@ namespace NorriRio
             this.AddRoom(true, true);
         }
 
-        private void AddRoom(bool copy, bool geometryOnly, int floorID = -999)
+        private void AddRoom(bool copy, bool geometryOnly, int floorIndex = -999)
         {
-            if (floorID == -999) floorID = Convert.ToInt32(nudActualFloor.Value);
+            if (floorIndex == -999) floorIndex = Convert.ToInt32(nudActualFloor.Value);
             SendEcoDBEvent(new EcoDBEventArgs(EcoDBEvent.DrawingMustBeStored));
             if (copy)
             {
-                var foo = _actualShape.Clone();
-                if (floorID == Convert.ToInt32(nudActualFloor.Value))
+                var newShape = _actualShape.Clone();
+                if (floorIndex == Convert.ToInt32(nudActualFloor.Value))
                 {
-                    foo.OffsetX = _actualShape.Length1 + _actualShape.OffsetX; //shift new room so that it is adjacent to old and doesn't overlap
+                    newShape.OffsetX = _actualShape.Length1 + _actualShape.OffsetX; //shift new room so that it is adjacent to old and doesn't overlap
                 }
-                foo.CreatePolygon();
+                newShape.CreatePolygon();
                 decimal roomHeight = (bool)cbZoneOwnZoneHeight.Checked ? nudZoneHeight.Value : numValFloorHeight.Value;
-                _bAssistant.AddRoom(foo, floorID, cbZone.Text, NorriRio.Properties.Resources.Str_Room + " " + floorID.ToString() + "/" + (nudActualRoom.Maximum + 1).ToString(), Convert.ToDouble(nudOffsetZ.Value * 1000), Convert.ToDouble(roomHeight * 1000), Convert.ToInt32(nudActualRoom.Value), Convert.ToInt32(nudActualFloor.Value), !geometryOnly);
+                _bAssistant.AddRoom(newShape, floorIndex, cbZone.Text, NorriRio.Properties.Resources.Str_Room + " " + floorIndex.ToString() + "/" + (nudActualRoom.Maximum + 1).ToString(), Convert.ToDouble(nudOffsetZ.Value * 1000), Convert.ToDouble(roomHeight * 1000), Convert.ToInt32(nudActualRoom.Value), Convert.ToInt32(nudActualFloor.Value), !geometryOnly);
             }
             else
             {
-                var foo = new Rectangle(10000, 7500);
-                foo.HasRoof = false;
-                if (floorID == Convert.ToInt32(nudActualFloor.Value))
+                var newShape = new Rectangle(10000, 7500);
+                newShape.HasRoof = false;
+                if (floorIndex == Convert.ToInt32(nudActualFloor.Value))
                 {
-                    foo.OffsetX = _actualShape.Length1 + _actualShape.OffsetX;
+                    newShape.OffsetX = _actualShape.Length1 + _actualShape.OffsetX;
                 }
-                foo.CreatePolygon();
-                _bAssistant.AddRoom(foo, floorID, cbZone.Items[0].ToString(), NorriRio.Properties.Resources.Str_Room + " " + floorID.ToString() + "/" + (nudActualRoom.Maximum + 1).ToString(), 0, Convert.ToDouble(numValFloorHeight.Value * 1000), -1, -1, false);
+                newShape.CreatePolygon();
+                _bAssistant.AddRoom(newShape, floorIndex, cbZone.Items[0].ToString(), NorriRio.Properties.Resources.Str_Room + " " + floorIndex.ToString() + "/" + (nudActualRoom.Maximum + 1).ToString(), 0, Convert.ToDouble(numValFloorHeight.Value * 1000), -1, -1, false);
             }
             nudActualRoom.Maximum = _bAssistant.GetRoomCount(Convert.ToInt32(nudActualFloor.Value));
             lNumRooms.Text = "/" + _bAssistant.GetRoomCount(Convert.ToInt32(nudActualFloor.Value)).ToString();
