@@ -133,7 +133,7 @@ namespace EcotechWriter
                 //-- save roofs, walls and slabs
                 XmlElement xRoofs    = (XmlElement)mEcoDoc.GetElementsByTagName("Roofs").Item(0);
                 XmlElement xWalls    = (XmlElement)mEcoDoc.GetElementsByTagName("Walls").Item(0);
-                XmlElement xFloors1 = (XmlElement)mEcoDoc.GetElementsByTagName("Slabs").Item(0);
+                XmlElement xSlabs = (XmlElement)mEcoDoc.GetElementsByTagName("Slabs").Item(0);
                 foreach (GeometryDataSet.AreasRow row in geoDB.Areas.Rows)
                 {
                     if (row.GeoPropertiesRow.Deleted)
@@ -204,11 +204,11 @@ namespace EcotechWriter
                             break;
                         case 2:  //--Slab
                             xArea.SetAttribute("Position", "upper");
-                            xFloors1.AppendChild(xArea);
+                            xSlabs.AppendChild(xArea);
                             break;
                         case 3:  //--grund 
                             xArea.SetAttribute("Position", "lower");
-                            xFloors1.AppendChild(xArea);                        
+                            xSlabs.AppendChild(xArea);                        
                             break;
                         case 4:  //--Roof
                             xRoofs.AppendChild(xArea);
