@@ -284,9 +284,9 @@ namespace NorriRio
 
             nudZoneHeight.Enabled = cbZoneOwnZoneHeight.Checked;
 
-            _bAssistant.SetRoomHeight(Convert.ToInt32(nudActualRoom.Value), Convert.ToInt32(nudActualFloor.Value), !(bool)cbZoneOwnZoneHeight.Checked, Convert.ToDouble(nudZoneHeight.Value) * 1000);
+            _bAssistant.SetRoomHeight(Convert.ToInt32(nudActualRoom.Value), Convert.ToInt32(nudActualFloor.Value), !cbZoneOwnZoneHeight.Checked, Convert.ToDouble(nudZoneHeight.Value) * 1000);
             _bAssistant.SetRoomBaseHeight(Convert.ToInt32(nudActualRoom.Value), Convert.ToInt32(nudActualFloor.Value), Convert.ToDouble(this.nudOffsetZ.Value) * 1000);
-            decimal roomHeight = (bool)cbZoneOwnZoneHeight.Checked ? nudZoneHeight.Value : numValFloorHeight.Value;
+            decimal roomHeight = cbZoneOwnZoneHeight.Checked ? nudZoneHeight.Value : numValFloorHeight.Value;
 
             _bAssistant.UpdateRoom(
                 Convert.ToInt32(nudActualRoom.Value),
@@ -407,7 +407,7 @@ namespace NorriRio
                     newShape.OffsetX = _actualShape.Length1 + _actualShape.OffsetX; //shift new room so that it is adjacent to old and doesn't overlap
                 }
                 newShape.CreatePolygon();
-                decimal roomHeight = (bool)cbZoneOwnZoneHeight.Checked ? nudZoneHeight.Value : numValFloorHeight.Value;
+                decimal roomHeight = cbZoneOwnZoneHeight.Checked ? nudZoneHeight.Value : numValFloorHeight.Value;
                 _bAssistant.AddRoom(newShape, floorIndex, cbZone.Text, NorriRio.Properties.Resources.Str_Room + " " + floorIndex.ToString() + "/" + (nudActualRoom.Maximum + 1).ToString(), Convert.ToDouble(nudOffsetZ.Value * 1000), Convert.ToDouble(roomHeight * 1000), Convert.ToInt32(nudActualRoom.Value), Convert.ToInt32(nudActualFloor.Value), !geometryOnly);
             }
             else

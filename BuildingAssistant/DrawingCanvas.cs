@@ -102,7 +102,7 @@ namespace NorriRio
                 IntPoint prev = first;
                 for (int i = 1; i < poly.PolyPoly[j].Count; i++)
                 {
-                    IntPoint actual = (IntPoint)poly.PolyPoly[j][i];
+                    IntPoint actual = poly.PolyPoly[j][i];
                     line = new Line(new UnitPoint((double)prev.X / mul, (double)prev.Y / mul),
                          new UnitPoint((double)actual.X / mul, (double)actual.Y / mul), 1, _drawColor);
                     line.UseLayerColor = false;
