@@ -845,8 +845,7 @@ namespace NorriRio
         private Vector3D GetTransformVector(double orientation, double inclination)
         {
             double rOri = _geo.DegToRad(orientation);
-            Vector3D tVector = new Vector3D(-Math.Sin(rOri), Math.Cos(rOri), 0);
-            return tVector;
+            return new Vector3D(-Math.Sin(rOri), Math.Cos(rOri), 0);
         }
     }
 }

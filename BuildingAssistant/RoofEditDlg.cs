@@ -193,8 +193,7 @@ namespace NorriRio
             int count = 0;
             foreach( double d in this._Shape.RoofAngles)
             {
-                double d2 = (double)d;
-                if( d2 == 90)
+                if( d == 90)
                 {
                     count++;
                 }

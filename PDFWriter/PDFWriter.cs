@@ -350,8 +350,7 @@ namespace NorriRio
 
             g.DrawPath(outlinePen, gp);
 
-            Image iImage = GetInstance(bitmap, BaseColor.White);
-            return iImage;
+            return GetInstance(bitmap, BaseColor.White);
         }
 
         // The PDF package takes a picture as encoded bytes: drawn on the background colour, passed as PNG
@@ -391,8 +390,7 @@ namespace NorriRio
             get
             {
                 var gray = new BaseColor(128, 128, 128);
-                var contentFont = FontFactory.GetFont("Arial", 8, Font.NORMAL, gray);
-                return contentFont;
+                return FontFactory.GetFont("Arial", 8, Font.NORMAL, gray);
             }
         }
 
