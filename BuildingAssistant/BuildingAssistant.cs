@@ -216,7 +216,7 @@ namespace NorriRio
         { 
             for (int i = _geoData.Areas.Count - 1; i >= 0; i--)
             {
-                if (_geoData.Areas[i].AreaTypeID == 8)
+                if (_geoData.Areas[i].AreaTypeID == (int)Primitive.PrimitiveType.InnerWall)
                 {
                     _geoData.RecursiveDeleteDataRow(_geoData.Areas[i]);
                 }

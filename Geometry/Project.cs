@@ -380,47 +380,47 @@ namespace Geometry
             GeometryDataSet dataSet = new GeometryDataSet();
             GeometryDataSet.AreaTypesRow tmpATRow = dataSet.AreaTypes.NewAreaTypesRow();
             tmpATRow.Name = Primitive.PrimitiveType.RoomBook.ToString();
-            tmpATRow.AreaTypeID = 0;
+            tmpATRow.AreaTypeID = (int)Primitive.PrimitiveType.RoomBook;
             dataSet.AreaTypes.Rows.Add(tmpATRow);
 
             tmpATRow = dataSet.AreaTypes.NewAreaTypesRow();
             tmpATRow.Name = Primitive.PrimitiveType.Wall.ToString();
-            tmpATRow.AreaTypeID = 1;
+            tmpATRow.AreaTypeID = (int)Primitive.PrimitiveType.Wall;
             dataSet.AreaTypes.Rows.Add(tmpATRow);
 
             tmpATRow = dataSet.AreaTypes.NewAreaTypesRow();
             tmpATRow.Name = Primitive.PrimitiveType.InnerWall.ToString();
-            tmpATRow.AreaTypeID = 8;
+            tmpATRow.AreaTypeID = (int)Primitive.PrimitiveType.InnerWall;
             dataSet.AreaTypes.Rows.Add(tmpATRow);
 
             tmpATRow = dataSet.AreaTypes.NewAreaTypesRow();
             tmpATRow.Name = Primitive.PrimitiveType.Slab.ToString();
-            tmpATRow.AreaTypeID = 2;
+            tmpATRow.AreaTypeID = (int)Primitive.PrimitiveType.Slab;
             dataSet.AreaTypes.Rows.Add(tmpATRow);
 
             tmpATRow = dataSet.AreaTypes.NewAreaTypesRow();
             tmpATRow.Name = Primitive.PrimitiveType.Floor.ToString();
-            tmpATRow.AreaTypeID = 3;
+            tmpATRow.AreaTypeID = (int)Primitive.PrimitiveType.Floor;
             dataSet.AreaTypes.Rows.Add(tmpATRow);
 
             tmpATRow = dataSet.AreaTypes.NewAreaTypesRow();
             tmpATRow.Name = Primitive.PrimitiveType.RoofPlane.ToString();
-            tmpATRow.AreaTypeID = 4;
+            tmpATRow.AreaTypeID = (int)Primitive.PrimitiveType.RoofPlane;
             dataSet.AreaTypes.Rows.Add(tmpATRow);
 
             tmpATRow = dataSet.AreaTypes.NewAreaTypesRow();
             tmpATRow.Name = Primitive.PrimitiveType.Window.ToString();
-            tmpATRow.AreaTypeID = 5;
+            tmpATRow.AreaTypeID = (int)Primitive.PrimitiveType.Window;
             dataSet.AreaTypes.Rows.Add(tmpATRow);
 
             tmpATRow = dataSet.AreaTypes.NewAreaTypesRow();
             tmpATRow.Name = Primitive.PrimitiveType.Door.ToString();
-            tmpATRow.AreaTypeID = 6;
+            tmpATRow.AreaTypeID = (int)Primitive.PrimitiveType.Door;
             dataSet.AreaTypes.Rows.Add(tmpATRow);
 
             tmpATRow = dataSet.AreaTypes.NewAreaTypesRow();
             tmpATRow.Name = Primitive.PrimitiveType.Unknown.ToString();
-            tmpATRow.AreaTypeID = 7;
+            tmpATRow.AreaTypeID = (int)Primitive.PrimitiveType.Unknown;
             dataSet.AreaTypes.Rows.Add(tmpATRow);
             
             GeometryDataSet.ProjectsRow prj = dataSet.Projects.NewProjectsRow();
@@ -491,7 +491,7 @@ namespace Geometry
                         tmpRBRow.Name = room.Name;
                         tmpRBRow.BuildingID = tmpBuld.BuildingID;
                         tmpRBRow.FloorID = dataSet.GetFloorIDByIndex(room.Floor, tmpBuld.BuildingID);
-                        tmpRBRow.SetID = this.SaveSetToDataSet(ref dataSet, prj, room.Setname, 0); // PrimitiveType = 0 => RoomBook
+                        tmpRBRow.SetID = this.SaveSetToDataSet(ref dataSet, prj, room.Setname, (int)Primitive.PrimitiveType.RoomBook);
                         tmpRBRow.LayerID = dataSet.GetLayerIDByIndex(room.Layer);
                         tmpRBRow.ZoneID = dataSet.GetZoneIDByIndex(room.Zone);
                         GeometryDataSet.GeoPropertiesRow tmpGeoPropertyRow = dataSet.GeoProperties.NewGeoPropertiesRow();
@@ -523,11 +523,11 @@ namespace Geometry
                         tmpAreaRow.RoomBookID = dataSet.GetRoomBookIDByCadID(wall.RoomID);
                         if (tmpAreaRow.NeighborRoomID >= 0)
                         {
-                            tmpAreaRow.AreaTypeID = 8;
+                            tmpAreaRow.AreaTypeID = (int)Primitive.PrimitiveType.InnerWall;
                         }
                         else
                         {
-                            tmpAreaRow.AreaTypeID = 1;
+                            tmpAreaRow.AreaTypeID = (int)Primitive.PrimitiveType.Wall;
                         }
                         tmpAreaRow.SetID = this.SaveSetToDataSet(ref dataSet, prj, wall.Setname, tmpAreaRow.AreaTypeID);
 
@@ -602,12 +602,12 @@ namespace Geometry
                         tmpAreaRow.RoomBookID = dataSet.GetRoomBookIDByCadID(slab.RoomID);
                         if (slab.PositionIndex == 0)
                         {
-                            tmpAreaRow.AreaTypeID = 2;
+                            tmpAreaRow.AreaTypeID = (int)Primitive.PrimitiveType.Slab;
                             tmpAreaRow.OrientationString = Primitive.PrimitiveType.Slab.ToString();
                         }
                         else
                         {
-                            tmpAreaRow.AreaTypeID = 3;
+                            tmpAreaRow.AreaTypeID = (int)Primitive.PrimitiveType.Floor;
                             tmpAreaRow.OrientationString = Primitive.PrimitiveType.Floor.ToString();
                         }
                         // Slab und Floor sind generisch ohne möglicher Notation der Orientierung
@@ -640,8 +640,8 @@ namespace Geometry
                         tmpAreaRow.UniqueID = roof.UniqueID;
                         tmpAreaRow.RoomBookID = dataSet.GetRoomBookIDByCadID(roof.RoomID);
                         tmpAreaRow.NeighborRoomID = dataSet.GetRoomBookIDByCadID(roof.NeighborRoomID);
-                        tmpAreaRow.SetID = this.SaveSetToDataSet(ref dataSet, prj, roof.Setname, 4);
-                        tmpAreaRow.AreaTypeID = 4;
+                        tmpAreaRow.SetID = this.SaveSetToDataSet(ref dataSet, prj, roof.Setname, (int)Primitive.PrimitiveType.RoofPlane);
+                        tmpAreaRow.AreaTypeID = (int)Primitive.PrimitiveType.RoofPlane;
 
                         GeometryDataSet.GeoPropertiesRow tmpGeoPropertyRow = dataSet.GeoProperties.NewGeoPropertiesRow();
                         tmpGeoPropertyRow.Polygon = roof.ClipperPolygon.ToXML();
