@@ -119,7 +119,7 @@ namespace NorriRio
                 if (!cbUseSettingForAll.Checked && ShowDialog() != DialogResult.OK)
                     return null;
 
-                if (!(aRow.AreaTypeID == 4 && !cbRoofAreasToo.Checked && cbUseSettingForAll.Checked))
+                if (!(aRow.AreaTypeID == (int)Area.Types.Roofplane && !cbRoofAreasToo.Checked && cbUseSettingForAll.Checked))
                     rows.AddRange(GetAllOpenings(aRow));
             }
             return rows;
@@ -225,9 +225,9 @@ namespace NorriRio
             poly.Add(window.IntPointFromDouble(width, height));
             poly.Add(window.IntPointFromDouble(0, height));
             window.PolyPoly.Add(poly);
-            if (areaRow.AreaTypeID != 1 &&
-                areaRow.AreaTypeID != 8 &&
-                areaRow.AreaTypeID != 4)
+            if (areaRow.AreaTypeID != (int)Area.Types.OuterWall &&
+                areaRow.AreaTypeID != (int)Area.Types.InnerWall &&
+                areaRow.AreaTypeID != (int)Area.Types.Roofplane)
                 return null;
             if (areaRow.GeoPropertiesRow.IsTransfromVectorNull())
                 return null;

@@ -75,11 +75,11 @@ namespace NorriRio
               DataRow mapRow = (row.DataBoundItem as DataRowView).Row;
               iRowType = int.Parse(mapRow["Type"].ToString());
             }
-            if (iRowType == (int)dragdropType || (((dgv == dgvAreas) || (dgv == dgvSets) || (dgv == dgvMappings)) && ((dragdropType == PrimitiveType.OPENING || dragdropType == PrimitiveType.DOOR) && iRowType == 1)) ||
-              (iRowType == 8) || ((iRowType == 4) && (dragdropType == PrimitiveType.OPENING)) ||
-              ((iRowType == 2) && (dragdropType == PrimitiveType.APERTURE)) ||
-              ((iRowType == 3) && (dragdropType == PrimitiveType.WALL)) ||
-              ((dragdropType == PrimitiveType.ATTIC && iRowType == 1)) || ((dragdropType == PrimitiveType.FLOOR) && iRowType == 8))
+            if (iRowType == (int)dragdropType || (((dgv == dgvAreas) || (dgv == dgvSets) || (dgv == dgvMappings)) && ((dragdropType == PrimitiveType.OPENING || dragdropType == PrimitiveType.DOOR) && iRowType == (int)Area.Types.OuterWall)) ||
+              (iRowType == (int)Area.Types.InnerWall) || ((iRowType == (int)Area.Types.Roofplane) && (dragdropType == PrimitiveType.OPENING)) ||
+              ((iRowType == (int)Area.Types.Slab) && (dragdropType == PrimitiveType.APERTURE)) ||
+              ((iRowType == (int)Area.Types.Floor) && (dragdropType == PrimitiveType.WALL)) ||
+              ((dragdropType == PrimitiveType.ATTIC && iRowType == (int)Area.Types.OuterWall)) || ((dragdropType == PrimitiveType.FLOOR) && iRowType == (int)Area.Types.InnerWall))
             {
               e.Effect = DragDropEffects.Copy;
               row.DefaultCellStyle.BackColor = HighlightColor;
@@ -178,7 +178,7 @@ namespace NorriRio
           GeometryDataSet.AreasRow dgvRow = (row.DataBoundItem as DataRowView).Row as GeometryDataSet.AreasRow;
           if (addOpenings)
           {
-            if (dgvRow.AreaTypeID == 1 || dgvRow.AreaTypeID == 8 || dgvRow.AreaTypeID == 4)
+            if (dgvRow.AreaTypeID == (int)Area.Types.OuterWall || dgvRow.AreaTypeID == (int)Area.Types.InnerWall || dgvRow.AreaTypeID == (int)Area.Types.Roofplane)
             {
               addRows.Add(dgvRow);
               continue;
@@ -236,7 +236,7 @@ namespace NorriRio
           foreach (DataGridViewRow row in dgvAreas.SelectedRows)
           {
             GeometryDataSet.AreasRow dgvRow = (row.DataBoundItem as DataRowView).Row as GeometryDataSet.AreasRow;
-            if (dgvRow.AreaTypeID == 1 || dgvRow.AreaTypeID == 8 || dgvRow.AreaTypeID == 4)
+            if (dgvRow.AreaTypeID == (int)Area.Types.OuterWall || dgvRow.AreaTypeID == (int)Area.Types.InnerWall || dgvRow.AreaTypeID == (int)Area.Types.Roofplane)
               addRows.Add(dgvRow);
           }
           if (addRows.Count <= 0)
@@ -530,7 +530,7 @@ namespace NorriRio
         return;
 
       // Ensure that the first area is a slab or wall
-      for (int i = 1; walls[0].AreaTypeID != 1 && i < walls.Count; i++)
+      for (int i = 1; walls[0].AreaTypeID != (int)Area.Types.OuterWall && i < walls.Count; i++)
       {
         GeometryDataSet.AreasRow tempRow = walls[0];
         walls[0] = walls[i];

@@ -326,22 +326,22 @@ namespace NorriRio
                 if (String.IsNullOrEmpty(row.EnergyParam2))
                     switch (row.AreaTypeID)
                     {
-                        case 1:
+                        case (int)Area.Types.OuterWall:
                             MapUValues(row, XML_Schemas.TFlaechenTyp.Aussenwand, xsOut);
                             break;
-                        case 8:
+                        case (int)Area.Types.InnerWall:
                             MapUValues(row, XML_Schemas.TFlaechenTyp.Innenwand, xsOut);
                             break;
-                        case 4:
+                        case (int)Area.Types.Roofplane:
                             MapUValues(row, XML_Schemas.TFlaechenTyp.UK_Steildach, xsOut);
                             break;
-                        case 2:
+                        case (int)Area.Types.Slab:
                             if (row.NeighborRoomID == -1)
                                 MapUValues(row, XML_Schemas.TFlaechenTyp.Flachdach_Aussenkuehl, xsOut);
                             else
                                 MapUValues(row, XML_Schemas.TFlaechenTyp.Geschoßdecke, xsOut);
                             break;
-                        case 3: // floors between rooms are an internal floor, the others lie on the ground
+                        case (int)Area.Types.Floor: // floors between rooms are an internal floor, the others lie on the ground
                             if (row.NeighborRoomID == -1)
                                 MapUValues(row, XML_Schemas.TFlaechenTyp.UK_Boden, xsOut);
                             else
@@ -354,7 +354,7 @@ namespace NorriRio
             foreach (GeometryDB.GeometryDataSet.OpeningsRow row in geoData.Openings)
                 if (String.IsNullOrEmpty(row.EnergyParam2))
                 {
-                    if (row.AreaTypeID == 6) // door
+                    if (row.AreaTypeID == (int)Area.Types.Door) // door
                         MapUValues(row, XML_Schemas.TFlaechenTyp.Aussentuer, xsOut);
                     else
                         MapUValues(row, XML_Schemas.TFlaechenTyp.Fenster, xsOut);

@@ -39,7 +39,7 @@ namespace NorriRio.Tests
 
         static List<GeometryDataSet.AreasRow> Walls(ecoline win)
         {
-            return Data(win).Areas.Cast<GeometryDataSet.AreasRow>().Where(a => a.AreaTypeID == 1).ToList();
+            return Data(win).Areas.Cast<GeometryDataSet.AreasRow>().Where(a => a.AreaTypeID == (int)Area.Types.OuterWall).ToList();
         }
 
         [Fact]
@@ -319,7 +319,7 @@ namespace NorriRio.Tests
                 Assert.Equal(2, mappings.SelectedRows.Count);
                 Ui.Set(win, "dragdropType", PrimitiveType.Wall_Ext);
                 Ui.Call(win, "dgvMappings_DragDrop", mappings, new DragEventArgs(new DataObject(WallXml), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy));
-                Assert.All(Data(win).Areas.Cast<GeometryDataSet.AreasRow>().Where(a => a.AreaTypeID == 1 || a.AreaTypeID == 3), a => Assert.Equal("AW 30", a.EnergyParam1));
+                Assert.All(Data(win).Areas.Cast<GeometryDataSet.AreasRow>().Where(a => a.AreaTypeID == (int)Area.Types.OuterWall || a.AreaTypeID == (int)Area.Types.Floor), a => Assert.Equal("AW 30", a.EnergyParam1));
 
                 // dropped beside the rows: nothing is mapped and later edits still count as changes
                 mappings.ClearSelection();
@@ -353,7 +353,7 @@ namespace NorriRio.Tests
                 object outerWall = new EPBDBauteildaten.EPBDBauteildatenC().rechnen(input).Bauteile.Single(b => b.FlaechenTyp == XML_Schemas.TFlaechenTyp.Aussenwand).Item;
                 Assert.All(Walls(win), w => Assert.Equal(((XML_Schemas.TBauteilDaten)outerWall).UWert.ToString(System.Globalization.CultureInfo.InvariantCulture), w.UValue));
                 Assert.Equal(Walls(win).Count, Ui.Get<DataGridView>(win, "dgvAreas").Rows.Cast<DataGridViewRow>()
-                    .Count(r => ((GeometryDataSet.AreasRow)((DataRowView)r.DataBoundItem).Row).AreaTypeID == 1));
+                    .Count(r => ((GeometryDataSet.AreasRow)((DataRowView)r.DataBoundItem).Row).AreaTypeID == (int)Area.Types.OuterWall));
                 Assert.True(Ui.Get<bool>(win, "projectChanged"));
 
                 // editing the building again, then cancelling the assistant, brings the project back
@@ -385,7 +385,7 @@ namespace NorriRio.Tests
 
                 GeometryDataSet data = Data(win);
                 Assert.Equal(2, Ui.Get<DataGridView>(win, "dgvRooms").RowCount);
-                List<GeometryDataSet.AreasRow> inner = data.Areas.Cast<GeometryDataSet.AreasRow>().Where(a => a.AreaTypeID == 8).ToList();
+                List<GeometryDataSet.AreasRow> inner = data.Areas.Cast<GeometryDataSet.AreasRow>().Where(a => a.AreaTypeID == (int)Area.Types.InnerWall).ToList();
                 Assert.Equal(data.RoomBooks.Cast<GeometryDataSet.RoomBooksRow>().Select(r => r.RoomBookID).OrderBy(i => i), inner.Select(a => a.RoomBookID).OrderBy(i => i));
                 Assert.All(inner, a => Assert.NotEqual(a.RoomBookID, a.NeighborRoomID));
             }
@@ -482,7 +482,7 @@ namespace NorriRio.Tests
                 GeometryDataSet.OpeningsRow opening = data.Openings[data.Openings.Count - 1];
                 Assert.Equal(openings + 1, data.Openings.Count);
                 Assert.Equal(wall.AreaID, opening.AreaID);
-                Assert.Equal(5, opening.AreaTypeID);
+                Assert.Equal((int)Area.Types.Window, opening.AreaTypeID);
                 Assert.Equal("Window 1", opening.EnergyParam1);
                 Assert.Equal(1200, opening.Length, 3);
                 Assert.Equal(1400, opening.Height, 3);
