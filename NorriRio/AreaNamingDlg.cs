@@ -466,16 +466,16 @@ namespace NorriRio
             {
                 switch (int.Parse(c.ToString()))
                 {
-                    case 0: flowNaming.Controls.Add(btFloor); break;
-                    case 2: flowNaming.Controls.Add(btNeighbour); break;
-                    case 1: flowNaming.Controls.Add(btRoom); break;
-                    case 4: flowNaming.Controls.Add(btSet); break;
-                    case 5: flowNaming.Controls.Add(btType); break;
-                    case 3: flowNaming.Controls.Add(btZone); break;
-                    case 6: flowNaming.Controls.Add(btNeighbourZone); break;
-                    case 7: flowNaming.Controls.Add(btNeighbourFloor); break;
-                    case 8: flowNaming.Controls.Add(btOrientation); break;
-                    case 9: flowNaming.Controls.Add(btEnergy); break;
+                    case (int)AreaSplit.Level: flowNaming.Controls.Add(btFloor); break;
+                    case (int)AreaSplit.Neighbour: flowNaming.Controls.Add(btNeighbour); break;
+                    case (int)AreaSplit.Room: flowNaming.Controls.Add(btRoom); break;
+                    case (int)AreaSplit.Set: flowNaming.Controls.Add(btSet); break;
+                    case (int)AreaSplit.ConstructionType: flowNaming.Controls.Add(btType); break;
+                    case (int)AreaSplit.Zone: flowNaming.Controls.Add(btZone); break;
+                    case (int)AreaSplit.NeighbourZone: flowNaming.Controls.Add(btNeighbourZone); break;
+                    case (int)AreaSplit.NeighbourLevel: flowNaming.Controls.Add(btNeighbourFloor); break;
+                    case (int)AreaSplit.OrientationShort: flowNaming.Controls.Add(btOrientation); break;
+                    case (int)AreaSplit.EnergyLine: flowNaming.Controls.Add(btEnergy); break;
                 }
             }
             UpdatePreview();
@@ -549,16 +549,16 @@ namespace NorriRio
 
                 switch (int.Parse(c.ToString()))
                 {
-                    case 0: sName += "01"; break;
-                    case 1: sName += "Office"; break;
-                    case 2: sName += "Garage"; break;
-                    case 3: sName += "heated"; break;
-                    case 4: sName += "STB 30"; break;
-                    case 5: sName += tbIW.Text; break;
-                    case 6: sName += "unheated"; break;
-                    case 7: sName += "02"; break;
-                    case 8: sName += "WSW"; break;
-                    case 9: sName += "AW 0.3/0.65"; break;
+                    case (int)AreaSplit.Level: sName += "01"; break;
+                    case (int)AreaSplit.Room: sName += "Office"; break;
+                    case (int)AreaSplit.Neighbour: sName += "Garage"; break;
+                    case (int)AreaSplit.Zone: sName += "heated"; break;
+                    case (int)AreaSplit.Set: sName += "STB 30"; break;
+                    case (int)AreaSplit.ConstructionType: sName += tbIW.Text; break;
+                    case (int)AreaSplit.NeighbourZone: sName += "unheated"; break;
+                    case (int)AreaSplit.NeighbourLevel: sName += "02"; break;
+                    case (int)AreaSplit.OrientationShort: sName += "WSW"; break;
+                    case (int)AreaSplit.EnergyLine: sName += "AW 0.3/0.65"; break;
                 }
 
                 if (i < sTag.Length - 1)
