@@ -349,7 +349,7 @@ public partial class ecoline : KryptonForm{
 			}
 			
 			if(this.dgvOpenings.Columns[e.ColumnIndex].Name.Equals("Icon")&&this.dgvOpenings.Rows[e.RowIndex].DataBoundItem!=null){
-				switch((int)row.AreaTypesRow.AreaTypeID){
+				switch(row.AreaTypesRow.AreaTypeID){
 					case (int)Area.Types.Door:
 						e.Value = global::NorriRio.Properties.Resources.door_small;
 						this.dgvOpenings.Rows[e.RowIndex].Cells[e.ColumnIndex].ToolTipText = global::NorriRio.Properties.Resources.Header_Door;
@@ -402,7 +402,7 @@ public partial class ecoline : KryptonForm{
 			
 			//Changing the Icon according to the type
 			if(this.dgvAreas.Columns[e.ColumnIndex].Name.Equals("Icon")&&this.dgvAreas.Rows[e.RowIndex].DataBoundItem!=null){
-				switch((int)row.AreaTypesRow.AreaTypeID){
+				switch(row.AreaTypesRow.AreaTypeID){
 					case (int)Area.Types.InnerWall:
 						e.Value = global::NorriRio.Properties.Resources.innerWall_small;
 						this.dgvAreas.Rows[e.RowIndex].Cells[e.ColumnIndex].ToolTipText = global::NorriRio.Properties.Resources.Header_InnerWall;

@@ -391,7 +391,7 @@ namespace NorriRio
 
         private void pageGraphics_MouseEnter(object sender, EventArgs e)
         {
-            ((Control)ehView3D).Focus();
+            ehView3D.Focus();
         }
 
         #endregion
