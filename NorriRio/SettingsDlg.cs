@@ -186,8 +186,7 @@ namespace NorriRio
 
         private void btNamingConvention_Click(object sender, EventArgs e)
         {
-            AreaNamingDlg dlg = new AreaNamingDlg(_globals);
-            dlg.ShowDialog();
+            new AreaNamingDlg(_globals).ShowDialog();
         }
 
         private void btReset_Click(object sender, EventArgs e)

@@ -502,8 +502,7 @@ namespace NorriRio
 
         private void cmAppAbout_Execute(object sender, EventArgs e)
         {
-            AboutDlg ad = new AboutDlg();
-            ad.ShowDialog();
+            new AboutDlg().ShowDialog();
         }
 
         private void cmdExit_Execute(object sender, EventArgs e)

@@ -514,8 +514,7 @@ namespace NorriRio
       // Create a handle to the new Cursor.
       IntPtr iPtr = pic.GetHicon();
       // and return it to the caller.
-      Cursor cur = new Cursor(iPtr);
-      return cur;
+      return new Cursor(iPtr);
     }
 
     private void AddNewOpenings(string param, List<DataRow> addRows)
