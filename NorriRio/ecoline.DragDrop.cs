@@ -192,17 +192,17 @@ namespace NorriRio
       }
       else
       {
-        GeometryDataSet.AreasRow set = GetDropTargetRow(dgvAreas, e) as GeometryDataSet.AreasRow;
-        if (set == null)
+        GeometryDataSet.AreasRow target = GetDropTargetRow(dgvAreas, e) as GeometryDataSet.AreasRow;
+        if (target == null)
           return;
         if (addOpenings)
         {
-          addRows.Add(set);
+          addRows.Add(target);
         }
         else
         {
           ApplyMapping(geoData.Areas.UniqueIDColumn,
-            set.UniqueID,
+            target.UniqueID,
             -1, (int)dragdropType, param, true);
         }
       }
@@ -258,11 +258,11 @@ namespace NorriRio
       }
       else
       {
-        GeometryDataSet.OpeningsRow set = GetDropTargetRow(dgvOpenings, e) as GeometryDataSet.OpeningsRow;
-        if (set == null)
+        GeometryDataSet.OpeningsRow target = GetDropTargetRow(dgvOpenings, e) as GeometryDataSet.OpeningsRow;
+        if (target == null)
           return;
         ApplyMapping(geoData.Openings.CadIDColumn,
-          set.CadID,
+          target.CadID,
           -1, (int)dragdropType, param, true);
       }
     }
@@ -294,11 +294,11 @@ namespace NorriRio
       }
       else
       {
-        GeometryDataSet.RoomBooksRow set = GetDropTargetRow(dgvRooms, e) as GeometryDataSet.RoomBooksRow;
-        if (set == null)
+        GeometryDataSet.RoomBooksRow target = GetDropTargetRow(dgvRooms, e) as GeometryDataSet.RoomBooksRow;
+        if (target == null)
           return;
         ApplyMapping(geoData.RoomBooks.CadIDColumn,
-          set.CadID,
+          target.CadID,
           -1, (int)dragdropType, param, true, addOpenings);
       }
     }
@@ -312,10 +312,10 @@ namespace NorriRio
           GeometryDataSet.RoomBooksRow roomRow = (e.Data.GetData(typeof(GeometryDataSet.RoomBooksRow))) as GeometryDataSet.RoomBooksRow;
           if (roomRow == null)
             return;
-          GeometryDataSet.ZonesRow set;
-          set = GetDropTargetRow(dgvZones, e) as GeometryDataSet.ZonesRow;
-          if (set != null)
-            roomRow.ZoneID = set.ZoneID;
+          GeometryDataSet.ZonesRow target;
+          target = GetDropTargetRow(dgvZones, e) as GeometryDataSet.ZonesRow;
+          if (target != null)
+            roomRow.ZoneID = target.ZoneID;
         }
         catch { }
         return;
@@ -341,11 +341,11 @@ namespace NorriRio
       }
       else
       {
-        GeometryDataSet.ZonesRow set = GetDropTargetRow(dgvZones, e) as GeometryDataSet.ZonesRow;
-        if (set == null)
+        GeometryDataSet.ZonesRow target = GetDropTargetRow(dgvZones, e) as GeometryDataSet.ZonesRow;
+        if (target == null)
           return;
         ApplyMapping(geoData.Zones.NameColumn,
-          set.Name,
+          target.Name,
           -1, (int)dragdropType, param, true, addOpenings);
       }
     }
@@ -377,11 +377,11 @@ namespace NorriRio
       }
       else
       {
-        GeometryDataSet.FloorsRow set = GetDropTargetRow(dgvFloors, e) as GeometryDataSet.FloorsRow;
-        if (set == null)
+        GeometryDataSet.FloorsRow target = GetDropTargetRow(dgvFloors, e) as GeometryDataSet.FloorsRow;
+        if (target == null)
           return;
         ApplyMapping(geoData.Floors.IndexColumn,
-          set.Index, set.BuildingID,
+          target.Index, target.BuildingID,
           (int)dragdropType, param, true, addOpenings);
       }
     }
