@@ -654,7 +654,7 @@ namespace NorriRio
                 string oldProjectSaveFileName = projectSaveFileName;
                 //set this temporarily
                 string tempFile = Path.GetTempFileName();
-                bool OldFileCanBeRemvoed = SaveEcolineProject( tempFile );
+                bool oldProjectSaved = SaveEcolineProject( tempFile );
                 if (geoData == null || newProject)
                     {
                     geoData = new GeometryDataSet();
@@ -671,7 +671,7 @@ namespace NorriRio
                 bt3DZoomReset_Click( null, null );
                 if (ba.ShowDialog() == DialogResult.Cancel)
                     {
-                    if (OldFileCanBeRemvoed)
+                    if (oldProjectSaved)
                         {
                         OpenEcolineProject( tempFile );
                         if (oldProjectSaveFileName == null)
