@@ -39,7 +39,7 @@ Public Module ECTClassLibToARCHline
             Throw New Exception("ECTConstruction.Addons.Layers is nothing")
         End If
 
-        Dim lArchlineNrOflayers As Single
+        Dim lGlobalThickness As Single
         Dim lDescriptionConstructionLayers As String = ""
         For Each lECTConstructionAddonsLayer As TORRODOR.ECTClasslib.ECTConstructionAddonsLayer _
         In ECTConstruction.Addons.Layers
@@ -81,7 +81,7 @@ Public Module ECTClassLibToARCHline
             lDescriptionConstructionLayers = lDescriptionConstructionLayers _
             & IIf(lDescriptionConstructionLayers = "", "", vbCr) _
             & lDescriptionLayerMaterial
-            lArchlineNrOflayers += lECTConstructionAddonsLayer.Thickness
+            lGlobalThickness += lECTConstructionAddonsLayer.Thickness
         Next
 
         'create xml output
@@ -113,7 +113,7 @@ Public Module ECTClassLibToARCHline
             .WriteStartElement("defaults")
             '
             .WriteStartElement("globalthickness")
-            .WriteAttributeString("value", CStr(lArchlineNrOflayers))
+            .WriteAttributeString("value", CStr(lGlobalThickness))
             .WriteEndElement() 'globalthickness
             '
             .WriteStartElement("globalheight")
