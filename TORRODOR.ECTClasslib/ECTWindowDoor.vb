@@ -429,23 +429,23 @@ Public Class ECTWindowDoor
         c = -AreaFrame
 
         If a <> 0 Then
-            Dim aDurchB As Single
-            Dim cDurchB As Single
-            Dim Winkel As Single
+            Dim bDurchA As Single
+            Dim cDurchA As Single
+            Dim Diskriminante As Single
 
             ' Dividing by a gives x² + p x + q = 0, so x = -p/2 ± sqrt((p/2)² - q).
-            aDurchB = b / a
-            cDurchB = c / a
+            bDurchA = b / a
+            cDurchA = c / a
 
-            Winkel = (aDurchB / 2) ^ 2 - cDurchB
+            Diskriminante = (bDurchA / 2) ^ 2 - cDurchA
 
             ' This is negative only when the requested frame area exceeds (L + H)² / 4, for
             ' example with a negative share. No width fits then.
-            If Winkel >= 0 Then
+            If Diskriminante >= 0 Then
                 Dim x1Var As Single
                 Dim x2Var As Single
-                x1Var = -aDurchB / 2 + System.Math.Sqrt(Winkel)
-                x2Var = -aDurchB / 2 - System.Math.Sqrt(Winkel)
+                x1Var = -bDurchA / 2 + System.Math.Sqrt(Diskriminante)
+                x2Var = -bDurchA / 2 - System.Math.Sqrt(Diskriminante)
                 ' Example: L = 1.23, H = 1.48 and share 0.7 give a frame area of 0.546 and roots
                 ' 1.245 and 0.110. 1.245 exceeds the bound 0.615, so 0.110 is taken.
                 If x1Var > 0 And x1Var <= pB Then
