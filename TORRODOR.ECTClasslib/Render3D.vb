@@ -57,13 +57,13 @@ Public Module Render3D
         Else
             Dim mColor As Long
             mColor = Val(mWorkTextureName)
-            Dim mBlue, mGreen, mRed As Byte
+            Dim mRed, mGreen, mBlue As Byte
             ' The low byte goes to FromRgb's first (red) argument, so 255 gives red and 16711680
             ' (255*65536) gives blue.
-            mBlue = mColor Mod 256
+            mRed = mColor Mod 256
             mGreen = Int(mColor / 256) Mod 256
-            mRed = Int(mColor / 256 / 256) Mod 256
-            mWorkMaterial = New Media3D.DiffuseMaterial(New Windows.Media.SolidColorBrush(Windows.Media.Color.FromRgb(mBlue, mGreen, mRed)))
+            mBlue = Int(mColor / 256 / 256) Mod 256
+            mWorkMaterial = New Media3D.DiffuseMaterial(New Windows.Media.SolidColorBrush(Windows.Media.Color.FromRgb(mRed, mGreen, mBlue)))
         End If
 
         model.Geometry = geometry
