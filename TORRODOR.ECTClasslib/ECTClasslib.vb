@@ -455,15 +455,15 @@ Public Class ECTClasslib
 	''' </summary>
 	Public Sub AddAssignedECTGeometryUnitToECTZone(ByVal pECTZone As ECTZone, ByVal pUniqueID As String)
 
-		Dim eczl As ECTZoneAssignedECTGeometryUnit()
+		Dim ArrAssignedUnits As ECTZoneAssignedECTGeometryUnit()
 
 		If pECTZone.AssignedECTGeometryUnits Is Nothing Then
 			ReDim pECTZone.AssignedECTGeometryUnits(0)
 		Else
 			With pECTZone
-				eczl = .AssignedECTGeometryUnits
-				ReDim Preserve eczl(UBound(pECTZone.AssignedECTGeometryUnits) + 1)
-				.AssignedECTGeometryUnits = eczl
+				ArrAssignedUnits = .AssignedECTGeometryUnits
+				ReDim Preserve ArrAssignedUnits(UBound(pECTZone.AssignedECTGeometryUnits) + 1)
+				.AssignedECTGeometryUnits = ArrAssignedUnits
 			End With
 		End If
 		pECTZone.AssignedECTGeometryUnits(UBound(pECTZone.AssignedECTGeometryUnits)) = New ECTZoneAssignedECTGeometryUnit With {.ECTGeometryUnitUniqueId = pUniqueID}
