@@ -214,8 +214,8 @@ Public Class ECTWindowDoor
     ''' </summary>
     Public Sub ConvertToReferenceWindow()
         Me.Addons.Body.IsReferenceWindow = True
-        Me.Addons.Body.Width = CDbl(1.23)
-        Me.Addons.Body.Height = CDbl(1.48)
+        Me.Addons.Body.Width = 1.23
+        Me.Addons.Body.Height = 1.48
     End Sub
 
 
