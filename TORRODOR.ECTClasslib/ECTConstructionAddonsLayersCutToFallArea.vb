@@ -185,9 +185,7 @@ Public Class ECTConstructionAddonsLayersCutToFallArea
             ' This property is read-only, so XmlSerializer neither writes nor reads it. It is
             ' always derived from area and Count. Count is a Single, so area 6 with Count 2.5
             ' gives 15.
-            Dim areaTotal_Renamed As Single
-            areaTotal_Renamed = Me.area * Me.Count
-            Return areaTotal_Renamed
+            Return Me.area * Me.Count
         End Get
     End Property
     

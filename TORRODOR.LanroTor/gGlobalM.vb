@@ -285,9 +285,7 @@ Err1:
             gGlobalSonderzeichenCont.Add("\t", vbTab) 'Tabulator
         End If
 
-        Dim sreturnstr As String
-        sreturnstr = SearchAndReplaceStrContainer(lstr, gGlobalSonderzeichenCont)
-        Return sreturnstr
+        Return SearchAndReplaceStrContainer(lstr, gGlobalSonderzeichenCont)
     End Function
 
     ''' <summary>
@@ -309,7 +307,6 @@ Err1:
     ''' <param name="cont">key/value dictonary</param>
     ''' <returns>The changed string</returns>
     Private Function SearchAndReplaceStrContainer(pStr As String, cont As Dictionary(Of String, String)) As String
-        Dim ret As String
         Dim rets As String = ""
         Dim sretStr As String = ""
         Dim tStr As String
@@ -323,7 +320,6 @@ Err1:
             sretStr = cont(rets)
             tStr = SearchAndReplaceStr(tStr, rets, sretStr)
         Next
-        ret = tStr
-        SearchAndReplaceStrContainer = ret
+        SearchAndReplaceStrContainer = tStr
     End Function
 End Module
