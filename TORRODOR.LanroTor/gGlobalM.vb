@@ -106,9 +106,9 @@ Err1:
         Select Case resCur
             Case VariantType.Short
                 If bIsMinus Then
-                    vb_val = CShort(-32768)
+                    vb_val = Short.MinValue
                 Else
-                    vb_val = CShort(32767)
+                    vb_val = Short.MaxValue
                 End If
             Case VariantType.Integer
                 If bIsMinus Then
@@ -130,9 +130,9 @@ Err1:
                 End If
             Case VariantType.Byte
                 If bIsMinus Then
-                    vb_val = CByte(0)
+                    vb_val = Byte.MinValue
                 Else
-                    vb_val = CByte(255)
+                    vb_val = Byte.MaxValue
                 End If
             Case Else
                 vb_val = vRetAny
