@@ -52,8 +52,8 @@ Public Module gGlobalM
                 vRetAny = nVal1
             Case VariantType.Integer
                 resCur = VariantType.Integer
-                Dim cString As Single = SafeCSng(str1, True)
-                If cString = Single.MaxValue Then Exit Function
+                Dim cString As Double = SafeCDbl(str1, True)
+                If cString = Double.MaxValue Then Exit Function
                 lVal2 = Math.Round(cString)
                 vRetAny = lVal2
             Case VariantType.Single

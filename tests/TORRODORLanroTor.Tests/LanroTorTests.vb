@@ -30,6 +30,7 @@ Public Class LanroTorTests
         Assert.Equal(CShort(32767), vb_val("40000", VariantType.Short))
         Assert.Equal(CShort(-32768), vb_val(" -40000", VariantType.Short))
         Assert.Equal(Int32.MaxValue, vb_val("1e12", VariantType.Integer))
+        Assert.Equal(123456789, vb_val("123456789", VariantType.Integer))
     End Sub
 
     <Fact>
