@@ -33,10 +33,11 @@ Public Class gGlobalTexturesC
                     'read this file and add Content
                     mNewtexture = New gGlobalTextureC
                     mNewtexture.LoadFromProfile(mFile, pGlobals)
-                    ' Add throws ArgumentException on a duplicate name, which aborts the whole
-                    ' constructor. A file whose Version is not 1 leaves TextureName as Nothing, so
-                    ' ToUpper throws here.
-                    textures.Add(mNewtexture.TextureName.ToUpper, mNewtexture)
+                    ' A file whose Version is not 1 leaves TextureName as Nothing and is skipped.
+                    ' On a duplicate name the first file read is kept.
+                    If mNewtexture.TextureName IsNot Nothing AndAlso Not textures.ContainsKey(mNewtexture.TextureName.ToUpper) Then
+                        textures.Add(mNewtexture.TextureName.ToUpper, mNewtexture)
+                    End If
                 End If
             Next
             legacyTexturesPath = pGlobals.DefinedPaths("$$TEXTUREPATH$$") & "\legacy"

@@ -119,6 +119,8 @@ Public Class ECTClasslibTests
                 "[Texture 1]", "TextureRenderType=1", "TextureFile=$$TEXTUREPATH$$/brick_wide.png", "propx=4", "propy=1", "Rot=UNI", "TextureType=SCHEMA",
                 "[Texture 2]", "TextureRenderType=1", "TextureFile=$$TEXTUREPATH$$/brick_square.png", "propx=1", "propy=1", "Rot=H", "TextureType=SCHEMA",
                 "[Texture 3]", "TextureRenderType=6", "TextureColor=255", "propx=1", "propy=1", "TextureType=3D_FRONT"})
+            File.WriteAllLines(Path.Combine(mFolder, "old.tex"), {"[System]", "Version=2", "Name=Old"})
+            File.Copy(Path.Combine(mFolder, "brick.tex"), Path.Combine(mFolder, "brick copy.tex"))
             Dim mGlobals As New ECTClasslibGlobals()
             mGlobals.DefinedPaths("$$TEXTUREPATH$$") = mFolder
             Dim mTextures As New gGlobalTexturesC(mGlobals)
