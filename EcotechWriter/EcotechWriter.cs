@@ -200,6 +200,7 @@ namespace EcotechWriter
                     {
                         case 1:  //--Wall
                         case 8:  //--Virtual wall
+                        default: //-- unknown, is wall
                             xWalls.AppendChild(xArea);
                             break;
                         case 2:  //--Slab

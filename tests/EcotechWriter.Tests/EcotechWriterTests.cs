@@ -103,13 +103,16 @@ namespace EcotechWriter.Tests
         [Fact]
         public void WriteProject_IntermediateFileNamesFloorIndexAndWritesPointNumbers()
         {
-            WriteProject(TestProject.Create());
+            GeometryDataSet geo = TestProject.Create();
+            TestProject.AddArea(geo, 101, -1, 7, "Unknown area", 2000, 2500, 90);
+            WriteProject(geo);
 
             XmlDocument xDoc = new XmlDocument();
             xDoc.Load(Path.ChangeExtension(Target, ".ecoline"));
             Assert.Equal("12.5", xDoc.SelectSingleNode("/EnergyXML/Project/@NorthDirection").Value);
             Assert.Equal("2750.5", xDoc.SelectSingleNode("//Floor/@Height").Value);
-            Assert.Equal(Enumerable.Repeat("1", 7), xDoc.SelectNodes("//Room/@Floor|//Wall/@Floor|//Roof/@Floor").Cast<XmlNode>().Select(n => n.Value));
+            Assert.Equal("Wall", xDoc.SelectSingleNode("//*[@Name='Unknown area']").Name);
+            Assert.Equal(Enumerable.Repeat("1", 8), xDoc.SelectNodes("//Room/@Floor|//Wall/@Floor|//Roof/@Floor").Cast<XmlNode>().Select(n => n.Value));
         }
     }
 }
