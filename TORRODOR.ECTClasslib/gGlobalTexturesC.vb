@@ -239,9 +239,8 @@ Public Class gGlobalTexturesC
 
         ''' <summary>
         ''' Picks the variant of the requested type whose rotation is UNI or equal to the requested
-        ''' one and whose proportion ratio is closest to the surface ratio. At least one variant
-        ''' must match, otherwise mFoundTextureType stays Nothing and the reads below throw
-        ''' NullReferenceException.
+        ''' one and whose proportion ratio is closest to the surface ratio. When no variant matches,
+        ''' the out values are left as they are.
         ''' </summary>
         Public Sub DecideTexture(ByVal pInTextureType As gGlobalTextureTypeNUM, ByVal pInTextureRot As gGlobalTextureRotENUM, ByVal pInWidth As Single, ByVal pInHeight As Single, ByRef pOutMusterFile As String, ByRef pOutTextureRenderType As gGlobalTextureRenderTypeENUM, ByRef pOutTextureWidth As Short, ByRef pOutTextureHeight As Short)
 
@@ -279,6 +278,7 @@ Public Class gGlobalTexturesC
                     End If
                 End If
             Next
+            If mFoundTextureType Is Nothing Then Exit Sub
             pOutTextureRenderType = mFoundTextureType.TextureRenderType
             If pOutTextureRenderType = gGlobalTextureRenderTypeENUM.gGlobalTextureRenderTypFillWithColor Then
                 ' The color integer is returned as decimal text, e.g. "255", and the renderer

@@ -136,6 +136,9 @@ Public Class ECTClasslibTests
             mTextures.DecideTexture("brick", gGlobalTexturesC.gGlobalTextureTypeNUM.gGlobalTextureTyp3D_front, gGlobalTexturesC.gGlobalTextureRotENUM.gGlobalTextureRotV, 1, 1, mFile, mRenderType, mWidth, mHeight)
             Assert.Equal(gGlobalTexturesC.gGlobalTextureRenderTypeENUM.gGlobalTextureRenderTypFillWithColor, mRenderType)
             Assert.Equal("255", mFile)
+            mFile = ""
+            mTextures.DecideTexture("brick", gGlobalTexturesC.gGlobalTextureTypeNUM.gGlobalTextureTyp3D_Top, gGlobalTexturesC.gGlobalTextureRotENUM.gGlobalTextureRotV, 1, 1, mFile, mRenderType, mWidth, mHeight)
+            Assert.Equal("", mFile)
             mTextures.DecideTexture("Wood", gGlobalTexturesC.gGlobalTextureTypeNUM.gGlobalTextureTypSchema, gGlobalTexturesC.gGlobalTextureRotENUM.gGlobalTextureRotH, 1, 1, mFile, mRenderType, mWidth, mHeight)
             Assert.Equal(mFolder & "\legacy\Wood", mFile)
         Finally
