@@ -117,7 +117,10 @@ namespace NorriRio
             {
                 _currentAreaRow = aRow;
                 if (!cbUseSettingForAll.Checked && ShowDialog() != DialogResult.OK)
+                {
+                    rows.ForEach(r => _geoData.GeoProperties.RemoveGeoPropertiesRow(r.GeoPropertiesRow));
                     return null;
+                }
 
                 if (!(aRow.AreaTypeID == (int)Area.Types.Roofplane && !cbRoofAreasToo.Checked && cbUseSettingForAll.Checked))
                     rows.AddRange(GetAllOpenings(aRow));

@@ -490,6 +490,13 @@ namespace NorriRio.Tests
                 Assert.Equal("Window 1", data.Sets.Cast<GeometryDataSet.SetsRow>().Single(s => s.SetID == opening.SetID).Name);
                 Assert.All(data.GeoProperties.Cast<GeometryDataSet.GeoPropertiesRow>(),
                     g => Assert.True(g.GetAreasRows().Length + g.GetOpeningsRows().Length + g.GetRoomBooksRows().Length > 0));
+
+                // cancelled at the second wall: the first wall's openings are dropped with their geometry
+                int geoRows = data.GeoProperties.Count, dialogs = 0;
+                ui.Answer = f => ++dialogs == 1 ? DialogResult.OK : DialogResult.Cancel;
+                Ui.Call(win, "AddNewOpenings", WindowXml, Walls(win).Take(2).Cast<DataRow>().ToList());
+                Assert.Equal(2, dialogs);
+                Assert.Equal(geoRows, data.GeoProperties.Count);
             }
         }
 
