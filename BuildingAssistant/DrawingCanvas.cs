@@ -122,16 +122,25 @@ namespace NorriRio
             ClipperPolygon res = new ClipperPolygon();
             int mul = res.Resolution;
             List<IntPoint> lp = new List<IntPoint>();
+            UnitPoint first = new UnitPoint();
             DrawingLayer layer = (DrawingLayer)this._data.Layers[0];
             foreach (IDrawObject obj in layer.Objects)
             {
                 if (obj is Line)
                 {
                     Line l = (Line)obj;
+                    if (lp.Count == 0)
+                        first = l.P1;
                     lp.Add(new IntPoint((long)(l.P1.X * mul), (long)(l.P1.Y * mul)));
+                    if (l.P2.Equals(first)) // line back to the ring's first point: the ring is closed
+                    {
+                        res.PolyPoly.Add(lp);
+                        lp = new List<IntPoint>();
+                    }
                 }
             }
-            res.PolyPoly.Add(lp);
+            if (lp.Count > 0)
+                res.PolyPoly.Add(lp);
             return res;
         }
 

@@ -1,7 +1,9 @@
 using System;
+using System.Collections.Generic;
 using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
+using Clipper;
 using ComponentFactory.Krypton.Toolkit;
 using GeometryDB;
 using NorriRio;
@@ -87,6 +89,21 @@ namespace BuildingAssistant.Tests
             Assert.Equal(floor.FloorID, room.FloorID);
             Assert.Equal("0,0,500", FloorArea(room).GeoPropertiesRow.ReferencePoint);
             Assert.All(_data.Areas.Cast<GeometryDataSet.AreasRow>(), a => Assert.Equal(room.RoomBookID, a.RoomBookID));
+        }
+
+        [Fact]
+        public void DrawingCanvasGivesBackAPolygonWithAHoleAsTwoRings()
+        {
+            var outer = new List<IntPoint> { new IntPoint(0, 0), new IntPoint(1000, 0), new IntPoint(1000, 800), new IntPoint(0, 800) };
+            var hole = new List<IntPoint> { new IntPoint(300, 300), new IntPoint(300, 500), new IntPoint(600, 500) };
+            using (DrawingCanvas canvas = new DrawingCanvas())
+            {
+                canvas.Polygon = new ClipperPolygon(new List<List<IntPoint>> { outer, hole });
+                ClipperPolygon back = canvas.Polygon;
+
+                Assert.Equal(new[] { outer, hole }.Select(r => r.Select(p => p.X + "," + p.Y)),
+                    back.PolyPoly.Select(r => r.Select(p => p.X + "," + p.Y)));
+            }
         }
     }
 }
