@@ -89,6 +89,14 @@ namespace NorriRio
                 double width = (double)nudWidth.Value * 1000;
                 double height = (double)nudHeight.Value * 1000;
                 double parapet = (double)nudParapetHeight.Value * 1000;
+                if (_percentageMode)
+                {
+                    // the sizes that GetSingleOpeningPolygon draws from the percentage
+                    width = Math.Sqrt(_currentAreaRow.Length * _currentAreaRow.Length * Convert.ToDouble(nudPercentage.Value) / 100);
+                    height = _currentAreaRow.BruttoArea / 100 * Convert.ToDouble(nudPercentage.Value) / width;
+                    distance = _currentAreaRow.Length / 2 - width / 2;
+                    parapet = _currentAreaRow.Height / 2 - height / 2;
+                }
 
                 Vector3D normalVec = Vector3D.Parse(_currentAreaRow.GeoPropertiesRow.NormalVector);
                 Vector3D transVec = Vector3D.Parse(_currentAreaRow.GeoPropertiesRow.TransfromVector);

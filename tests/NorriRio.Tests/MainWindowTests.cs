@@ -216,6 +216,17 @@ namespace NorriRio.Tests
                 Assert.Equal(2000, opening.Length, 3);
                 Assert.Equal(2000 * 1400, opening.BruttoArea, 0);
                 Assert.Equal(2000, new Clipper.ClipperPolygon(opening.GeoPropertiesRow.Polygon).ToGraphicsPath().GetBounds().Width, 0);
+
+                // on the percentage page the row keeps the sizes of the opening drawn from the percentage
+                ui.Answer = f =>
+                {
+                    Ui.Get<ComponentFactory.Krypton.Navigator.KryptonNavigator>(f, "dnAddOpening").SelectedIndex = 1;
+                    ((NumericUpDown)Ui.All(f).First(c => c.Name == "nudPercentage")).Value = 10m;
+                    return DialogResult.OK;
+                };
+                Ui.Call(win, "EditOpening", opening);
+                Assert.Equal(opening.AreasRow.BruttoArea / 10, opening.BruttoArea, 0);
+                Assert.Equal(new Clipper.ClipperPolygon(opening.GeoPropertiesRow.Polygon).ToGraphicsPath().GetBounds().Width, opening.Length, 0);
             }
         }
 
