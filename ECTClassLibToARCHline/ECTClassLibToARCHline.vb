@@ -113,7 +113,7 @@ Public Module ECTClassLibToARCHline
             .WriteStartElement("defaults")
             '
             .WriteStartElement("globalthickness")
-            .WriteAttributeString("value", CStr(lGlobalThickness))
+            .WriteAttributeString("value", lGlobalThickness.ToString(Globalization.CultureInfo.InvariantCulture))
             .WriteEndElement() 'globalthickness
             '
             .WriteStartElement("globalheight")
@@ -178,9 +178,8 @@ Public Module ECTClassLibToARCHline
                 ' is not tied to the layer order.
                 lHashSet.Add(lECTMaterial)
                 .WriteStartElement("component")
-                ' CStr formats with the current culture, so the decimal separator follows the
-                ' machine's locale.
-                .WriteAttributeString("thickness", CStr(lECTConstructionAddonsLayer.Thickness))
+                ' Written with the invariant culture, so the decimal separator is always a point.
+                .WriteAttributeString("thickness", lECTConstructionAddonsLayer.Thickness.ToString(Globalization.CultureInfo.InvariantCulture))
                 .WriteAttributeString("id", lECTMaterialUniqueID)
                 .WriteAttributeString("core", "XXX")
                 .WriteAttributeString("filltype", "XXX")

@@ -37,6 +37,26 @@ Public Class ConvertTests
     End Sub
 
     <Fact>
+    Public Sub ThicknessesUseAPointOnACommaLocale()
+        Dim mLib As New ECTClasslib()
+        Dim mBrick As New ECTMaterial() With {.Name = "Brick"}
+        mLib.AddECTMaterial(mBrick)
+        Dim mWall As New ECTConstruction() With {.Name = "Wall"}
+        AddLayer(mWall, 0.25F, mBrick)
+        mLib.AddECTConstruction(mWall)
+        Dim mCulture As Globalization.CultureInfo = Globalization.CultureInfo.CurrentCulture
+        Dim mXml As String
+        Try
+            Globalization.CultureInfo.CurrentCulture = New Globalization.CultureInfo("de-DE")
+            mXml = ECTClassLibToARCHline.ConvertECTConstruction2ARCHlineSet(mLib)
+        Finally
+            Globalization.CultureInfo.CurrentCulture = mCulture
+        End Try
+        Assert.Contains("<globalthickness value=""0.25"" />", mXml)
+        Assert.Contains("<component thickness=""0.25""", mXml)
+    End Sub
+
+    <Fact>
     Public Sub InhomogeneousLayerUsesItsLargestShareAndEmptyLayerIsRefused()
         Dim mLib As New ECTClasslib()
         Dim mWood As New ECTMaterial() With {.Name = "Wood"}
