@@ -328,7 +328,7 @@ namespace ARCHlineReader
 
 					
 					Building building = mARCHlineProject.GetBuildingByIndex(xpRoombooks.Current.SelectSingleNode("GeneralParams/Attributes/@BuildingID").ValueAsInt);
-					if (! building.ImportIt)
+					if (building == null || !building.ImportIt)
 						continue;
 
 					roombook.UniqueID = xpRoombooks.Current.SelectSingleNode("@ID").Value;
@@ -413,8 +413,9 @@ namespace ARCHlineReader
 					if (building != null)
 						building.AddRoom(roombook);
 				}
-				catch
+				catch (Exception ex)
 				{
+					mD.SendTraceMsg(String.Format("Room {0} could not be read: {1}", xpRoombooks.Current.GetAttribute("ID", ""), ex.Message));
 				}
 			}
 		}
@@ -806,7 +807,7 @@ namespace ARCHlineReader
 							tempSlab.Floor = room.Floor;
 							tempSlab.Layer = room.Layer;
 							tempSlab.RoomID = room.CadID;
-							tempSlab.CadID = int.Parse(room.CadID.ToString() + "000" + slabCount.ToString());
+							tempSlab.CadID = unchecked((int)long.Parse(room.CadID.ToString() + "000" + slabCount.ToString()));
 							tempSlab.Profile = aItem.ADEProfile;
 							tempSlab.ClipperPolygon = aItem.ClipperPolygon;
 							tempSlab.ReferencePoint = aItem.Origin;
@@ -835,7 +836,7 @@ namespace ARCHlineReader
 							tempPlane.Floor = room.Floor;
 							tempPlane.Layer = room.Layer;
 							tempPlane.RoomID = room.CadID;
-							tempPlane.CadID = int.Parse(room.CadID.ToString() + "001" + slabCount.ToString());
+							tempPlane.CadID = unchecked((int)long.Parse(room.CadID.ToString() + "001" + slabCount.ToString()));
 							tempPlane.Profile = aItem.ADEProfile;
 							tempPlane.ClipperPolygon = aItem.ClipperPolygon;
 							tempPlane.ReferencePoint = aItem.Origin;
@@ -1400,22 +1401,23 @@ namespace ARCHlineReader
 					newWalls.Add(newWall);
 				}
 
-				double eps = 22.5 * (2.0/3);
+				double[] eps = new double[16]; // per sector the deviation of its item so far
 				foreach (RoomAreaItem rItem in w.AreaItems)
 				{
 					double x = FixAngle(360 - (rItem.NormalDirection + 90));
 					double y = CalculateOrientation(x) / 22.5;
 					int itemIndex = (int)Math.Round(y, 0);
+					double deviation = Math.Abs(y - itemIndex);
 
 					if (itemIndex > 15)
 						itemIndex = itemIndex - 16;
 
-					if (Math.Abs(y - itemIndex) < eps) // Schwellwert - 15°
+					if (((Wall)newWalls[itemIndex]).AreaItems.Count == 0 || deviation < eps[itemIndex]) // the item nearest the sector's middle
 					{
 						((Wall)newWalls[itemIndex]).AreaItems.Clear();
 						((Wall)newWalls[itemIndex]).AreaItems.Add(rItem);
+						eps[itemIndex] = deviation;
 					}
-					eps = Math.Abs(y - itemIndex);
 
 					if( ((Wall)newWalls[itemIndex]).EnergyArea == 0)
 						((Wall)newWalls[itemIndex]).StartPoint = rItem.Origin;

@@ -82,6 +82,17 @@ namespace ARCHlineReader.Tests
         }
 
         [Fact]
+        public void SurfacesOfARoundWallEachKeepTheirSector()
+        {
+            string round = Path.Combine(_dir, "RoundRoom.xml");
+            GeometryDataSet data = Import(round, round);
+
+            GeometryDataSet.AreasRow[] walls = Areas(data, "Rund", (int)Geometry.Primitive.PrimitiveType.Wall);
+            Assert.Equal(new[] { 1.2e6, 1.2e6 }, walls.Select(a => a.BruttoArea).ToArray());
+            Assert.Contains(data.Openings.Cast<GeometryDataSet.OpeningsRow>().Single().AreaID, walls.Select(a => a.AreaID));
+        }
+
+        [Fact]
         public void ImportFromTheRunningHostAsksForTheExport()
         {
             string export = Path.Combine(_temp, "export.xml");
@@ -121,6 +132,47 @@ namespace ARCHlineReader.Tests
             int[] slabIDs = house.Slabs.Cast<Geometry.Slab>().Select(s => s.CadID).ToArray();
             Assert.Equal(3, slabIDs.Length);
             Assert.Equal(slabIDs.Length, slabIDs.Distinct().Count());
+        }
+
+        [Fact]
+        public void LargeRoomIDsStillGiveSlabsTheirOwnCadID()
+        {
+            XmlDocument doc = new XmlDocument();
+            doc.Load(Drawing);
+            doc.SelectSingleNode("/ARCHlineXP/Roombooks/Roombook[@RoomName='Wohnen']/@ID").Value = "300000";
+            string file = Path.Combine(_temp, "largeids.xml");
+            doc.Save(file);
+
+            Environment.SetEnvironmentVariable(CADHost.Host.DrawingSetting, file);
+            ARCHlineReader reader = new ARCHlineReader(_dir, file, _globals);
+            Assert.True(reader.ReadData());
+
+            Geometry.Building house = (Geometry.Building)reader.EnergyProject.Buildings[0];
+            Assert.Equal(3, house.Slabs.Cast<Geometry.Slab>().Select(s => s.CadID).Distinct().Count());
+        }
+
+        [Fact]
+        public void ARoomThatCannotBeReadIsReported()
+        {
+            XmlDocument doc = new XmlDocument();
+            doc.Load(Drawing);
+            doc.SelectSingleNode("/ARCHlineXP/Roombooks/Roombook[@RoomName='Atelier']/GeneralParams/Attributes/@LayerName").Value = "Unknown";
+            string file = Path.Combine(_temp, "unknownlayer.xml");
+            doc.Save(file);
+            StringWriter trace = new StringWriter();
+            System.Diagnostics.TextWriterTraceListener listener = new System.Diagnostics.TextWriterTraceListener(trace);
+            System.Diagnostics.Trace.Listeners.Add(listener);
+            try
+            {
+                GeometryDataSet data = Import(file, file);
+                Assert.Equal(new[] { "Wohnen" }, data.RoomBooks.Cast<GeometryDataSet.RoomBooksRow>().Select(r => r.Name).ToArray());
+            }
+            finally
+            {
+                System.Diagnostics.Trace.Listeners.Remove(listener);
+            }
+            listener.Flush();
+            Assert.Contains("Room 202 could not be read", trace.ToString());
         }
 
         [Fact]
