@@ -125,12 +125,15 @@ public void CreateCircArc(ADEPoint p1, ADEPoint p2, ADEPoint p3)
     if (Math.Abs(c) < 0.000001)
     {
         //colinear
-        _p1.X = ((double)x3 + x2) * 0.5;
-        _p1.Y = ((double)y2 + y1) * 0.5;
+        _p1.X = ((double)x3 + x1) * 0.5;
+        _p1.Y = ((double)y3 + y1) * 0.5;
     }
-    c = (float)(1.0 / c);
-    _p1.X = (fb * ic - tb * a) * c;
-    _p1.Y = (tb * db - fb * b) * c;
+    else
+    {
+        c = (float)(1.0 / c);
+        _p1.X = (fb * ic - tb * a) * c;
+        _p1.Y = (tb * db - fb * b) * c;
+    }
 
     _r = GeometryHelpers.Distance(_p1,p1);
 
@@ -209,10 +212,10 @@ public bool IsPointOnPrim(ADEPoint p)
  switch (_type)
  {
   case ADEVirPrimType.ADEPoint:
-   result = object.ReferenceEquals(this._p1, p);
+   result = GeometryHelpers.Distance(_p1, p) < 0.0001;
    break;
   case ADEVirPrimType.ADELine:
-   if (GeometryHelpers.Direction(_p1,p) == GeometryHelpers.Direction(_p1,_p2)) //angle
+   if (Math.Abs((_p2.X - _p1.X) * (p.Y - _p1.Y) - (_p2.Y - _p1.Y) * (p.X - _p1.X)) <= 0.0001 * GeometryHelpers.Distance(_p1,_p2)) //distance from the line
     result = ((GeometryHelpers.Distance(_p1,p) <= GeometryHelpers.Distance(_p1,_p2)) &&
        (GeometryHelpers.Distance(_p2,p) <= GeometryHelpers.Distance(_p1,_p2)));
     break;    

@@ -54,6 +54,25 @@ namespace ADEWrapper.Tests
         }
 
         [Fact]
+        public void ArcThroughPointsInARowAndPointsOnPrims()
+        {
+            // three points in a row: the centre is the middle of the chord
+            ADEVirPrim arc = new ADEVirPrim();
+            arc.CreateCircArc(new ADEPoint(0, 0), new ADEPoint(1000, 500), new ADEPoint(2000, 1000));
+            Assert.Equal(1000, arc.p1.X, 6);
+            Assert.Equal(500, arc.p1.Y, 6);
+
+            ADEVirPrim point = new ADEVirPrim();
+            point.CreatePoint(10, 20);
+            Assert.True(point.IsPointOnPrim(new ADEPoint(10, 20)));
+
+            ADEVirPrim line = new ADEVirPrim();
+            line.CreateLine(0.1, 0.1, 0.4, 0.7);
+            Assert.True(line.IsPointOnPrim(new ADEPoint(0.1, 0.1)));
+            Assert.False(line.IsPointOnPrim(new ADEPoint(0.2, 0.4)));
+        }
+
+        [Fact]
         public void TriRectsOfAnLShapedProfile()
         {
             ADEProfile profile = Profiles.Polygon(new double[] { 0, 0, 6000, 0, 6000, 2000, 2000, 2000, 2000, 5000, 0, 5000 });
