@@ -217,6 +217,7 @@ namespace ADEWrapper
          p1 = p;
          p2 = p;
          vp.p1 = new ADEPoint(p1.X * -1,p2.Y);
+         vp._a = ((180 - vp._a - vp._b) % 360 + 360) % 360; //counter-clockwise again: starts at the mirrored end
         break;
        }
    }

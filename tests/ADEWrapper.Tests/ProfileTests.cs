@@ -73,6 +73,28 @@ namespace ADEWrapper.Tests
         }
 
         [Fact]
+        public void MirroredArcStillMeetsItsLines()
+        {
+            // quarter circle around (0,0) from (2000,0) to (0,2000), mirrored about the y axis and moved back to the left edge
+            string xml = "<Profile Perimeter=\"0\" Area=\"0\"><Loops Count=\"1\"><Loop Count=\"3\">" +
+                "<VirPrim Kind=\"2\"><StartPoint x=\"0\" y=\"0\"/><EndPoint x=\"2000\" y=\"0\"/></VirPrim>" +
+                "<VirPrim Kind=\"5\" Radius=\"2000\" StartAngle=\"0\" EndAngle=\"90\"><CenterPoint x=\"0\" y=\"0\"/></VirPrim>" +
+                "<VirPrim Kind=\"2\"><StartPoint x=\"0\" y=\"2000\"/><EndPoint x=\"0\" y=\"0\"/></VirPrim>" +
+                "</Loop></Loops></Profile>";
+            ADEProfile profile = new ADEProfile(xml);
+            profile.Mirror(false);
+
+            // now the line runs from (2000,0) to (0,0), the arc from there up to (2000,2000)
+            ADEProfile lines = profile.ToLines(360);
+            ADEVirPrim firstArcLine = (ADEVirPrim)lines.Prims[1];
+            Assert.Equal(0, firstArcLine.p1.X, 6);
+            Assert.Equal(0, firstArcLine.p1.Y, 6);
+            ADEVirPrim lastArcLine = (ADEVirPrim)lines.Prims[90];
+            Assert.Equal(2000, lastArcLine.p2.X, 6);
+            Assert.Equal(2000, lastArcLine.p2.Y, 6);
+        }
+
+        [Fact]
         public void TriRectsOfAnLShapedProfile()
         {
             ADEProfile profile = Profiles.Polygon(new double[] { 0, 0, 6000, 0, 6000, 2000, 2000, 2000, 2000, 5000, 0, 5000 });
