@@ -962,7 +962,7 @@ namespace Clipper
             //font
             if (font == null)
             {
-                font = new Font(FontFamily.GenericSansSerif, (float)Math.Abs((this.Extents.top - this.Extents.bottom) / 5));
+                font = new Font(FontFamily.GenericSansSerif, (float)Math.Abs((double)(Bounds().top - Bounds().bottom) / _resolution / 5));
             }
             GraphicsPath gp = new GraphicsPath();
             foreach (List<IntPoint> poly in _polyPoly)

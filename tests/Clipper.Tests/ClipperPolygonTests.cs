@@ -117,5 +117,12 @@ namespace Clipper.Tests
             Assert.Equal(7.5, points.Max(p => p.Y) / (double)l.Resolution, 9);
             Assert.True(l.IsInside(new ClipperPolygon(9.0, 5.0)));
         }
+
+        [Fact]
+        public void MeasuresOfAStripLessThanOneUnitTall()
+        {
+            ClipperPolygon strip = new ClipperPolygon(0, 10, 0.5, 0);
+            Assert.True(strip.CreateMeasuresPath().PointCount > 0);
+        }
     }
 }
