@@ -962,7 +962,8 @@ namespace Clipper
             //font
             if (font == null)
             {
-                font = new Font(FontFamily.GenericSansSerif, (float)Math.Abs((double)(Bounds().top - Bounds().bottom) / _resolution / 5));
+                IntRect bounds = Bounds();
+                font = new Font(FontFamily.GenericSansSerif, (float)Math.Abs((double)(bounds.top - bounds.bottom) / _resolution / 5));
             }
             GraphicsPath gp = new GraphicsPath();
             foreach (List<IntPoint> poly in _polyPoly)
