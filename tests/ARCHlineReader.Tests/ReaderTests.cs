@@ -39,6 +39,17 @@ namespace ARCHlineReader.Tests
             return reader.EnergyProject.SaveToDataSet();
         }
 
+        // the drawing export with one change, saved in the temporary folder
+        private string ChangedDrawing(string name, Action<XmlDocument> change)
+        {
+            XmlDocument doc = new XmlDocument();
+            doc.Load(Drawing);
+            change(doc);
+            string file = Path.Combine(_temp, name);
+            doc.Save(file);
+            return file;
+        }
+
         private static GeometryDataSet.AreasRow[] Areas(GeometryDataSet data, string room, int areaType)
         {
             return data.Areas.Cast<GeometryDataSet.AreasRow>().Where(a => a.AreaTypeID == areaType && a.RoomBooksRow.Name == room).OrderBy(a => a.Orientation).ToArray();
@@ -137,11 +148,7 @@ namespace ARCHlineReader.Tests
         [Fact]
         public void LargeRoomIDsStillGiveSlabsTheirOwnCadID()
         {
-            XmlDocument doc = new XmlDocument();
-            doc.Load(Drawing);
-            doc.SelectSingleNode("/ARCHlineXP/Roombooks/Roombook[@RoomName='Wohnen']/@ID").Value = "300000";
-            string file = Path.Combine(_temp, "largeids.xml");
-            doc.Save(file);
+            string file = ChangedDrawing("largeids.xml", doc => doc.SelectSingleNode("/ARCHlineXP/Roombooks/Roombook[@RoomName='Wohnen']/@ID").Value = "300000");
 
             Environment.SetEnvironmentVariable(CADHost.Host.DrawingSetting, file);
             ARCHlineReader reader = new ARCHlineReader(_dir, file, _globals);
@@ -154,11 +161,7 @@ namespace ARCHlineReader.Tests
         [Fact]
         public void ARoomThatCannotBeReadIsReported()
         {
-            XmlDocument doc = new XmlDocument();
-            doc.Load(Drawing);
-            doc.SelectSingleNode("/ARCHlineXP/Roombooks/Roombook[@RoomName='Atelier']/GeneralParams/Attributes/@LayerName").Value = "Unknown";
-            string file = Path.Combine(_temp, "unknownlayer.xml");
-            doc.Save(file);
+            string file = ChangedDrawing("unknownlayer.xml", doc => doc.SelectSingleNode("/ARCHlineXP/Roombooks/Roombook[@RoomName='Atelier']/GeneralParams/Attributes/@LayerName").Value = "Unknown");
             StringWriter trace = new StringWriter();
             System.Diagnostics.TextWriterTraceListener listener = new System.Diagnostics.TextWriterTraceListener(trace);
             System.Diagnostics.Trace.Listeners.Add(listener);
@@ -211,12 +214,7 @@ namespace ARCHlineReader.Tests
         [Fact]
         public void ExportWithoutRoomsGivesADataSetWithoutRooms()
         {
-            XmlDocument doc = new XmlDocument();
-            doc.Load(Drawing);
-            XmlNode rooms = doc.SelectSingleNode("/ARCHlineXP/Roombooks");
-            rooms.RemoveAll();
-            string file = Path.Combine(_temp, "norooms.xml");
-            doc.Save(file);
+            string file = ChangedDrawing("norooms.xml", doc => doc.SelectSingleNode("/ARCHlineXP/Roombooks").RemoveAll());
 
             GeometryDataSet data = Import(file, file);
 
